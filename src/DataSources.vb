@@ -1,0 +1,593 @@
+Imports System.IO
+
+Friend Module RecordImporter
+
+    ''' <summary>
+    ''' Looks up each entry of the fileNames.id() file in the fileNames.ik() file and counts those
+    ''' whose status equals keyReference.ex(). With applyChanges, recordCollection.ew() is called
+    ''' for each counted entry. Returns the count. Throws ApplicationException if either open fails
+    ''' or any step fails.
+    ''' </summary>
+    Friend Function ImportRecords(ByVal applyChanges As Boolean) As Integer
+        Dim res As Short
+        Dim infoFile As ReportWriter
+        Dim recordCollection As New CacheLookup
+        Dim keyReference As ComClassExports.PrimaryComServer
+        Dim recordCopy As CacheLookup
+        Dim fileNames As ComClassExports.SecondaryComServer
+        Dim failures As Integer
+        Dim queue As New RecordQueue
+        recordCopy = New CacheLookup
+        Dim Result As Integer
+        Dim InfoFilePath As String
+        Dim accessor As New RecordAccessor3
+        fileNames = New ComClassExports.SecondaryComServer
+        keyReference = New ComClassExports.PrimaryComServer
+
+        res = 0
+        failures = 0
+        Result = 0
+        infoFile = Nothing
+        InfoFilePath = String.Empty
+        Dim lastID As String = String.Empty
+
+        res = recordCollection.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.id(), 0)
+        ' Statuses are compared with values from keyReference rather than literal numbers.
+        If (res <> keyReference.ec()) Then
+            Dim message As String = StringTable.uj(1208419858) & fileNames.id() & StringTable.uj(1208424956) & CStr(res)
+            ' References are cleared and collected before throwing, so nothing created above stays
+            ' referenced once the exception leaves.
+            recordCollection = Nothing
+            fileNames = Nothing
+            keyReference = Nothing
+            GC.Collect()
+            Throw New ApplicationException(message)
+        End If
+        res = recordCopy.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.ik(), -2)
+        If (res <> keyReference.ec()) Then
+            Dim message As String = StringTable.uj(1208419858) & fileNames.ik() & StringTable.uj(1208424956) & CStr(res)
+            recordCopy = Nothing
+            recordCollection = Nothing
+            fileNames = Nothing
+            keyReference = Nothing
+            GC.Collect()
+            Throw New ApplicationException(message)
+        End If
+        queue.ec(recordCollection.fd())
+        accessor.ec(recordCopy.fd())
+
+        If Options.up Then
+            infoFile = New ReportWriter(StringTable.uj(1208424938), StringTable.uj(1208424896))
+            InfoFilePath = infoFile.GetFilePath()
+            infoFile.WriteHeader()
+            infoFile.WriteLine(String.Empty)
+            If applyChanges Then
+                infoFile.WriteLine(StringTable.uj(1208424847))
+            Else
+                infoFile.WriteLine(StringTable.uj(1208424765))
+            End If
+            infoFile.WriteLine(String.Empty)
+        End If
+
+        res = recordCollection.ew(0, 0)
+
+        ' Iteration ends only at the status equal to keyReference.fc(). Any other status that is
+        ' not keyReference.ec() is counted as a failure, and the scan moves on.
+        Do Until (res = keyReference.fc())
+            If (res <> keyReference.ec()) Then
+                failures = failures + 1
+            Else
+                recordCopy.ec(queue.ec(), 0)
+                res = recordCopy.ee(5, 0)
+                If (res = keyReference.ex()) Then
+                    ' The report gets one line per run of consecutive entries with the same
+                    ' queue.ec() value, but Result counts every matching entry. Result can
+                    ' therefore exceed the number of reported lines.
+                    If Options.up AndAlso queue.ec() <> lastID Then
+                        infoFile.WriteLine(StringTable.uj(1208424715) & queue.ec())
+                        lastID = queue.ec()
+                    End If
+
+                    If applyChanges Then
+                        res = recordCollection.ew()
+                        If (res <> keyReference.ec()) Then
+                            failures = failures + 1
+                        End If
+                    End If
+                    Result = Result + 1
+                End If
+            End If
+            res = recordCollection.fc(0, 0)
+        Loop
+
+        recordCopy.ee()
+        recordCollection.ee()
+        recordCopy = Nothing
+        recordCollection = Nothing
+        accessor = Nothing
+        queue = Nothing
+        fileNames = Nothing
+        keyReference = Nothing
+        GC.Collect()
+
+        If Options.up Then
+            infoFile.WriteLine(String.Empty)
+            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.Close()
+            infoFile = Nothing
+            ' The report is opened only when something was counted and the file exists.
+            If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
+                Process.Start(InfoFilePath)
+            End If
+        End If
+
+        ' Failures are raised only after the report is closed and opened, so the report is kept.
+        ' Result is not returned in that case.
+        If failures <> 0 Then
+            Throw New ApplicationException(CStr(failures) & StringTable.uj(1208419893))
+        End If
+
+        Return Result
+    End Function
+
+End Module
+
+Friend Module MarkedLineCleaner
+
+    ''' <summary>
+    ''' Counts lines that start or end with the marker text. With applyChanges the trimmed text is
+    ''' written back. Returns 0 when the file cannot be opened.
+    ''' </summary>
+    Friend Function CleanMarkedLines(ByVal applyChanges As Boolean) As Integer
+        Dim infoFile As ReportWriter
+        Dim recordCollection As New CacheLookup
+        Dim res As Short
+        Dim Result As Integer
+        Dim lineReader As New LineReader
+
+        Result = 0
+        infoFile = Nothing
+        Dim InfoFilePath As String = String.Empty
+
+        res = recordCollection.ec(RecordStore.bbn & StringTable.uj(1208422469), 0)
+        If (res = 0) Then
+            lineReader.ec(recordCollection.fd())
+
+            If Options.up Then
+                infoFile = New ReportWriter(StringTable.uj(1208422449), StringTable.uj(1208422418))
+                InfoFilePath = infoFile.GetFilePath()
+                infoFile.WriteHeader()
+                infoFile.WriteLine(String.Empty)
+                If applyChanges Then
+                    infoFile.WriteLine(StringTable.uj(1208423396))
+                Else
+                    infoFile.WriteLine(StringTable.uj(1208423311))
+                End If
+                infoFile.WriteLine(String.Empty)
+            End If
+
+            res = recordCollection.ew(0)
+
+            ' Any nonzero status ends the scan.
+            Do While (res = 0)
+                Dim lineText As String = lineReader.ez()
+                ' Or evaluates both sides, and either a leading or a trailing marker is enough.
+                If lineText.StartsWith(StringTable.uj(1208420069)) Or lineText.EndsWith(StringTable.uj(1208420069)) Then
+                    Result = Result + 1
+                    If Options.up Then
+                        infoFile.WriteLine(StringTable.uj(1208423257) & lineReader.ez() & StringTable.uj(1208422477))
+                    End If
+                    If applyChanges Then
+                        lineReader.ey(lineText.Trim())
+                        res = recordCollection.hx(0, 0)
+                    End If
+                End If
+                res = recordCollection.ey(0)
+            Loop
+            recordCollection.ee()
+            lineReader = Nothing
+        Else
+            ' When the open fails, nothing is scanned, no report is created and 0 is returned.
+            ' infoFile stays Nothing, which the check after this block relies on.
+            MsgBox(StringTable.uj(1208423229) & CStr(res))
+        End If
+        recordCollection = Nothing
+
+        If Options.up AndAlso infoFile IsNot Nothing Then
+            infoFile.WriteLine(String.Empty)
+            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.Close()
+            infoFile = Nothing
+            If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
+                Process.Start(InfoFilePath)
+            End If
+        End If
+
+        Return Result
+    End Function
+
+End Module
+
+Friend Module TableSyncer
+
+    ''' <summary>
+    ''' Builds a summary per key from the source records, then counts keys with no target record.
+    ''' With applyChanges a target record is built from the summary plus the template record.
+    ''' Returns 0 if any file fails to open or no summary rows were collected.
+    ''' </summary>
+    Friend Function SyncTable(ByVal applyChanges As Boolean) As Integer
+        Dim sourceRecord As RecordAccessor
+        Dim summaryTable As DataTable
+        Dim targetRecord As BtrieveRecord
+        Dim infoFile As ReportWriter
+        Dim rowIndex As Integer
+        Dim res As Short
+        Dim targetFile As CacheLookup
+        Dim templateRecord As VersionedRecord
+        Dim row As DataRow
+        Dim Result As Integer
+        Dim sourceFile As New CacheLookup
+        sourceRecord = New RecordAccessor
+        Result = 0
+        infoFile = Nothing
+        Dim recordType As Short
+        Dim i As Integer
+        Dim templateFile As CacheLookup
+        Dim InfoFilePath As String = Nothing
+
+        ' One row per key: key, il(), earliest date, then the latest type 4 date text and its ee()
+        ' value, then the latest type 2 date text and its ec() value.
+        summaryTable = New DataTable
+        With summaryTable.Columns
+            .Add(StringTable.uj(1208446168), GetType(Integer))
+            .Add(StringTable.uj(1208446150), GetType(String))
+            .Add(StringTable.uj(1208446133), GetType(DateTime))
+            .Add(StringTable.uj(1208423636), GetType(String))
+            .Add(StringTable.uj(1208423614), GetType(Double))
+            .Add(StringTable.uj(1208423590), GetType(String))
+            .Add(StringTable.uj(1208423568), GetType(Double))
+        End With
+
+        res = sourceFile.ec(RecordStore.bbn & StringTable.uj(1208422750), -2)
+        If res = 0 Then
+            sourceRecord.ec(sourceFile.fd())
+            res = sourceFile.ew(1, 0)
+            Do While res = 0
+                recordType = sourceRecord.ex()
+                ' Only record types 2, 4 and 10 feed the summary. Type 10 contributes key, il()
+                ' and date but no value.
+                If recordType = 2 Or recordType = 4 Or recordType = 10 Then
+                    Dim found As Boolean = False
+                    If summaryTable.Rows.Count <> 0 Then
+                        For rowIndex = 0 To summaryTable.Rows.Count - 1
+                            Dim firstDateText As String
+                            Dim secondDateText As String
+                            If CInt(summaryTable.Rows(rowIndex)(StringTable.uj(1208446168))) = sourceRecord.ex() Then
+                                found = True
+                                ' The third column keeps the earliest hz() of any type 2, 4 or 10
+                                ' record with this key. The type 4 and type 2 columns keep the
+                                ' value from the latest record of that type. For example, type 4
+                                ' records on day 3 and day 9 leave day 9's ee() value.
+                                If sourceRecord.hz() < CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208446133))) Then
+                                    summaryTable.Rows(rowIndex)(StringTable.uj(1208446133)) = sourceRecord.hz()
+                                End If
+                                If recordType = 4 Then
+                                    firstDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)))
+                                    ' The date columns are String so that an empty string can mean
+                                    ' no record of this type has been seen yet. Once set, the text
+                                    ' is read back with CDate for comparison.
+                                    If firstDateText = String.Empty Then
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423614)) = sourceRecord.ee()
+                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208423636))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423614)) = sourceRecord.ee()
+                                    End If
+                                End If
+                                If recordType = 2 Then
+                                    secondDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)))
+                                    If secondDateText = String.Empty Then
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423568)) = sourceRecord.ec()
+                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208423590))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423568)) = sourceRecord.ec()
+                                    End If
+                                End If
+                                Exit For
+                            End If
+                        Next
+                    End If
+                    ' Not binds looser than =, so this reads Not (ex() = 0). A key of 0 never gets
+                    ' a summary row.
+                    If Not found And Not sourceRecord.ex() = 0 Then
+                        If recordType = 10 Then
+                            ' The row is created by the first record seen for a key, so il()
+                            ' always comes from that record. Later records only update dates and
+                            ' values.
+                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), String.Empty, 0D, String.Empty, 0D})
+                        ElseIf recordType = 4 Then
+                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), sourceRecord.hz().ToString(), sourceRecord.ee(), String.Empty, 0D})
+                        Else
+                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), String.Empty, 0D, sourceRecord.hz().ToString(), sourceRecord.ec()})
+                        End If
+                    End If
+                End If
+                res = sourceFile.fc(1, 0)
+            Loop
+            sourceFile.ee()
+            sourceRecord = Nothing
+            sourceFile = Nothing
+        Else
+            sourceFile = Nothing
+            MsgBox(StringTable.uj(1208424465) & CStr(res))
+            Return 0
+        End If
+
+        ' No summary rows means nothing to compare, so this returns 0 without opening the target
+        ' file or writing a report.
+        If summaryTable.Rows.Count = 0 Then
+            Return 0
+        End If
+
+        targetFile = New CacheLookup
+        targetRecord = New BtrieveRecord
+        templateFile = New CacheLookup
+        templateRecord = New VersionedRecord
+
+        res = targetFile.ec(RecordStore.bbn & StringTable.uj(1208446107), 0)
+        If res = 0 Then
+            res = templateFile.ec(RecordStore.bbn & StringTable.uj(1208424404), -2)
+            If res <> 0 Then
+                MsgBox(StringTable.uj(1208418448) & CStr(res))
+                templateFile = Nothing
+                targetFile = Nothing
+                Return 0
+            End If
+            targetRecord.ec(targetFile.fd())
+            templateRecord.ec(templateFile.fd())
+
+            If Options.up Then
+                infoFile = New ReportWriter(StringTable.uj(1208446089), StringTable.uj(1208446068))
+                InfoFilePath = infoFile.GetFilePath()
+                infoFile.WriteHeader()
+                infoFile.WriteLine(String.Empty)
+                If applyChanges Then
+                    infoFile.WriteLine(StringTable.uj(1208446046))
+                Else
+                    infoFile.WriteLine(StringTable.uj(1208446973))
+                End If
+                infoFile.WriteLine(String.Empty)
+            End If
+
+            templateFile.ec(2, 0)
+            res = templateFile.ee(0, 0)
+
+            For i = 0 To summaryTable.Rows.Count - 1
+                targetFile.ec(CInt(summaryTable.Rows(i)(StringTable.uj(1208446168))), 0)
+                res = targetFile.ee(5, 0)
+                ' A nonzero status means no target record exists for this key. Only those rows are
+                ' reported and counted.
+                If res <> 0 Then
+                    If Options.up Then
+                        infoFile.WriteLine(StringTable.uj(1208424348) & CStr(targetRecord.hy()) & StringTable.uj(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.uj(1208446168)))) & StringTable.uj(1208446873) & CStr(summaryTable.Rows(i)(StringTable.uj(1208446150))))
+                    End If
+                    If applyChanges Then
+                        targetRecord.ec()
+                        row = summaryTable.Rows(i)
+                        targetRecord.Number(CInt(row(StringTable.uj(1208446168))))
+                        targetRecord.Category(StringTable.uj(1208424348) & CStr(targetRecord.hy()))
+                        targetRecord.Comment(CStr(row(StringTable.uj(1208446150))))
+                        targetRecord.Timestamp(CDate(row(StringTable.uj(1208446133))))
+                        ' An empty date text leaves that date unset on the new record.
+                        If CStr(row(StringTable.uj(1208423636))) <> String.Empty Then
+                            targetRecord.CreatedDate(CDate(row(StringTable.uj(1208423636))))
+                        End If
+                        targetRecord.Total(CDbl(row(StringTable.uj(1208423614))))
+                        If CStr(row(StringTable.uj(1208423590))) <> String.Empty Then
+                            targetRecord.ModifiedDate(CDate(row(StringTable.uj(1208423590))))
+                        End If
+                        targetRecord.Rate(CDbl(row(StringTable.uj(1208423568))))
+                        targetRecord.IsEnabled(True)
+                        targetRecord.fc(templateRecord.ez())
+                        targetRecord.ee(templateRecord.ex())
+                        targetRecord.ec(templateRecord.ee())
+                        targetRecord.ew(templateRecord.ee())
+                        targetRecord.ec(templateRecord.ec())
+                        targetRecord.ec(templateRecord.ee())
+                        targetRecord.ey(templateRecord.ey())
+                        targetRecord.ew(templateRecord.ex())
+                        targetRecord.ee(templateRecord.ew())
+                        targetRecord.IsPosted(False)
+                        targetRecord.Label(String.Empty)
+                        targetRecord.ey(targetFile.ec())
+                        res = targetFile.ee(5)
+                        If res = 0 Then
+                            Result = Result + 1
+                        End If
+                        row = Nothing
+                    Else
+                        ' In a dry run every missing row counts. With applyChanges only rows whose
+                        ' write returns 0 count.
+                        Result = Result + 1
+                    End If
+                End If
+            Next
+            targetRecord = Nothing
+            targetFile.ee()
+            targetFile = Nothing
+        Else
+            targetFile = Nothing
+            MsgBox(StringTable.uj(1208420205) & CStr(res))
+            Return 0
+        End If
+
+        If Options.up Then
+            infoFile.WriteLine(String.Empty)
+            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            ' The trailing lines are written only when at least one row was counted.
+            If Result > 0 Then
+                infoFile.WriteLine(String.Empty)
+                infoFile.WriteLine(StringTable.uj(1208424332))
+                infoFile.WriteLine(StringTable.uj(1208424257))
+                infoFile.WriteLine(StringTable.uj(1208424185))
+                infoFile.WriteLine(StringTable.uj(1208424112))
+                infoFile.WriteLine(StringTable.uj(1208424045))
+                infoFile.WriteLine(StringTable.uj(1208423975))
+                infoFile.WriteLine(StringTable.uj(1208445409))
+                infoFile.WriteLine(StringTable.uj(1208445339))
+            End If
+            infoFile.Close()
+            infoFile = Nothing
+            If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
+                Process.Start(InfoFilePath)
+            End If
+        End If
+
+        Return Result
+    End Function
+
+End Module
+
+Friend Module PairImporter
+
+    ''' <summary>
+    ''' For each source entry with a nonempty pv(), finds its first linked target and counts targets
+    ''' whose qa() differs. With applyChanges the source value is copied over. Throws when the
+    ''' source or link open fails, or when any step failed.
+    ''' </summary>
+    Friend Function ImportPairs(ByVal applyChanges As Boolean) As Integer
+        Dim res As Short
+        Dim infoFile As ReportWriter
+        Dim sourceFile As New CacheLookup
+        Dim linkFile As CacheLookup
+        Dim keyReference As ComClassExports.PrimaryComServer
+        Dim sourceRecord As New RecordAccessor
+        Dim failures As Integer
+        Dim targetFile As New CacheLookup
+        Dim Result As Integer
+        Dim targetRecord As New RecordAccessor
+        linkFile = New CacheLookup
+        Dim linkRecord As New EntryReader
+        Dim fileNames As New ComClassExports.SecondaryComServer
+        keyReference = New ComClassExports.PrimaryComServer
+
+        res = 0
+        Result = 0
+        failures = 0
+        infoFile = Nothing
+        Dim InfoFilePath As String = String.Empty
+
+        res = sourceFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abk(), -2)
+        If (res <> keyReference.ec()) Then
+            sourceFile = Nothing
+            Throw New ApplicationException(StringTable.uj(1208424465) & CStr(res))
+        End If
+        res = linkFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abl(), -2)
+        If (res <> keyReference.ec()) Then
+            linkFile = Nothing
+            sourceFile.ee()
+            sourceFile = Nothing
+            Throw New ApplicationException(StringTable.uj(1208425895) & CStr(res))
+        End If
+        ' sourceFile and targetFile name the same file, opened with -2 and 0. Lookups and rewrites
+        ' go through targetFile and its record, so sourceFile only drives the scan.
+        res = targetFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abk(), 0)
+        sourceRecord.ec(sourceFile.fd())
+        linkRecord.ec(linkFile.fd())
+        targetRecord.ec(targetFile.fd())
+
+        If Options.up Then
+            infoFile = New ReportWriter(StringTable.uj(1208443460), StringTable.uj(1208443432))
+            InfoFilePath = infoFile.GetFilePath()
+            infoFile.WriteHeader()
+            infoFile.WriteLine(String.Empty)
+            If applyChanges Then
+                infoFile.WriteLine(StringTable.uj(1208443402))
+            Else
+                infoFile.WriteLine(StringTable.uj(1208444347))
+            End If
+            infoFile.WriteLine(String.Empty)
+        End If
+
+        res = sourceFile.ew(1, 0)
+
+        ' Only the status equal to keyReference.fc() ends the scan. Other statuses that are not
+        ' keyReference.ec() add a failure and the scan continues.
+        Do Until (res = keyReference.fc())
+            If (res <> keyReference.ec()) Then
+                failures = failures + 1
+            ElseIf sourceRecord.pv().Length > 0 Then
+                linkFile.ec(sourceRecord.fd(), 0)
+                linkFile.ec(1, 4)
+                res = linkFile.ee(1, 0)
+                ' Steps through the run of link entries until one has a nonzero hy(), the status
+                ' stops matching keyReference.ec(), or hx() no longer equals the source key. Only
+                ' the first entry with a nonzero hy() is used.
+                Do Until linkRecord.hy() <> 0 Or res <> keyReference.ec() Or linkRecord.hx() <> sourceRecord.fd()
+                    res = linkFile.fc(1, 0)
+                Loop
+                ' All three conditions are tested again because the loop also ends when the run is
+                ' exhausted or a read returns another status. In those cases the source entry is
+                ' skipped without counting a failure.
+                If linkRecord.hy() <> 0 And res = keyReference.ec() And linkRecord.hx() = sourceRecord.fd() Then
+                    targetFile.ec(linkRecord.hy(), 0)
+                    res = targetFile.ee(1, 0)
+                    If (res = keyReference.ec()) Then
+                        ' The target's qa() is replaced by the source's pv() whenever the two
+                        ' differ. A dry run counts the difference without writing.
+                        If sourceRecord.pv() <> targetRecord.qa() Then
+                            If Options.up Then
+                                infoFile.WriteLine(StringTable.uj(1208425594) & CStr(targetRecord.fd()) & StringTable.uj(1208446694) & CStr(targetRecord.hz()) & StringTable.uj(1208444292) & targetRecord.qa() & StringTable.uj(1208444255) & sourceRecord.pv())
+                            End If
+                            If applyChanges Then
+                                targetRecord.pz(sourceRecord.pv())
+                                res = targetFile.hx(1, 0)
+                                If (res = keyReference.ec()) Then
+                                    Result = Result + 1
+                                Else
+                                    failures = failures + 1
+                                End If
+                            Else
+                                Result = Result + 1
+                            End If
+                        End If
+                    Else
+                        failures = failures + 1
+                    End If
+                End If
+            End If
+            res = sourceFile.fc(1, 0)
+        Loop
+
+        targetFile.ee()
+        targetRecord = Nothing
+        targetFile = Nothing
+        linkFile.ee()
+        linkRecord = Nothing
+        linkFile = Nothing
+        sourceFile.ee()
+        sourceRecord = Nothing
+        sourceFile = Nothing
+        fileNames = Nothing
+        keyReference = Nothing
+
+        If Options.up Then
+            infoFile.WriteLine(String.Empty)
+            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.Close()
+            infoFile = Nothing
+            If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
+                Process.Start(InfoFilePath)
+            End If
+        End If
+
+        ' Raised after the report is closed and opened, so the report survives a failed run.
+        If failures <> 0 Then
+            Throw New ApplicationException(CStr(failures) & StringTable.uj(1208419893))
+        End If
+
+        Return Result
+    End Function
+
+End Module

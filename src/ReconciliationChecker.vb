@@ -1,0 +1,134 @@
+Module ReconciliationChecker
+
+    Friend Function CountMismatches(ByVal createMode As Boolean) As Integer
+
+        Dim lookup As New CacheLookup
+        Dim status As Short
+        Dim writer As ReportWriter
+        Dim accessor As New RecordAccessor
+        Dim entryLookup As New CacheLookup
+        Dim adjustment As Double                   ' Calculated adjustment amount
+        Dim server As ComClassExports.PrimaryComServer
+        Dim processedCount As Integer
+        Dim keyNumber As Integer
+        Dim secondaryServer As ComClassExports.SecondaryComServer
+        Dim reader As New EntryReader
+        Dim logFilePath As String                   ' Full path of log file
+
+        secondaryServer = New ComClassExports.SecondaryComServer
+        server = New ComClassExports.PrimaryComServer
+        processedCount = 0
+        keyNumber = 0
+        adjustment = 0.0
+        writer = Nothing
+        logFilePath = String.Empty
+
+        ' A failed query throws ApplicationException instead of showing a message and returning 0,
+        ' so callers must handle it.
+        status = lookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.abk(), 0)
+        If status <> server.ec() Then
+            lookup = Nothing
+            secondaryServer = Nothing
+            server = Nothing
+            Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
+        End If
+        status = entryLookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.abl(), -2)
+        If status <> server.ec() Then
+            ' The first lookup was opened successfully, so ee() is called on it before throwing.
+            lookup.ee()
+            lookup = Nothing
+            entryLookup = Nothing
+            secondaryServer = Nothing
+            server = Nothing
+            Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
+        End If
+        accessor.TrySelectRecord(lookup.fd())
+        reader.ec(entryLookup.fd())
+
+        If Options.up Then
+            writer = New ReportWriter(StringTable.uj(1208446517), StringTable.uj(1208446473))
+            logFilePath = writer.GetFilePath()
+            writer.WriteHeader()           ' write header to log file
+            writer.WriteLine(String.Empty)
+            If createMode = True Then
+                writer.WriteLine(StringTable.uj(1208443352))
+            Else
+                writer.WriteLine(StringTable.uj(1208443276))
+            End If
+            writer.WriteLine(String.Empty)
+        End If
+
+        ' The same key number is used to read the entries and to save the record, so both depend
+        ' on RecordStore.bbd.
+        If RecordStore.bbd >= 17 Then
+            keyNumber = 3
+        Else
+            keyNumber = 11
+        End If
+
+        lookup.ec(4, 0)
+        lookup.ec(0, 2)
+        lookup.ec("cp_AnalyzeApPayments_MarkCheckReviewed", 1, 4)
+
+        status = lookup.ey(7, 0)
+        ' The loop stops at the first record whose ex() is not 4, and records with 4 after it are
+        ' not visited.
+        While status = server.ec() And accessor.ex() = 4
+            ' Only records whose ey() is exactly 0.0 are checked.
+            If accessor.ey() = 0.0 Then
+                adjustment = 0.0
+                ' Adds up the negated reader.ec() of every entry whose hy() matches accessor.fd(),
+                ' stopping at the first entry that doesn't. Entries of 40.25 and 59.75 give -100.
+                entryLookup.ec(accessor.fd(), 0)
+                status = entryLookup.ey(CShort(keyNumber), 0)
+                While status = 0 And reader.hy() = accessor.fd()
+                    adjustment = adjustment - reader.ec()
+                    status = entryLookup.fc(CShort(keyNumber), 0)
+                End While
+                ' Rounding to 5 places turns leftover floating-point residue such as 1E-17 into 0,
+                ' so entries that sum to zero produce no adjustment.
+                adjustment = Math.Round(adjustment, 5)
+                If adjustment <> 0.0 Then
+                    If Options.up Then writer.WriteLine("Cust invoice = " & CStr(accessor.fd()) & _
+                                          " cs = " & accessor.qa() & _
+                                          " apPayD = " & CStr(accessor.hz()))
+                    If createMode = True Then
+                        accessor.ey(adjustment)
+                        status = lookup.hx(CShort(keyNumber), 0)
+                        ' Only a successful save is counted in create mode, while report mode
+                        ' counts every mismatch found.
+                        If status = server.ec() Then processedCount = processedCount + 1
+                    Else
+                        processedCount = processedCount + 1
+                    End If
+                End If
+            End If
+            status = lookup.fc(7, 0)
+        End While
+
+        entryLookup.ee()
+        reader = Nothing
+        entryLookup = Nothing
+        lookup.ee()
+        accessor = Nothing
+        lookup = Nothing
+        server = Nothing
+        secondaryServer = Nothing
+
+        If Options.up Then
+            ' writer exists only if Options.up was set at the start, so this relies on it being
+            ' unchanged.
+            writer.WriteLine(String.Empty)
+            writer.WriteLine("Successfully processed transactions: " & CStr(processedCount))
+            writer.Close()
+            writer = Nothing
+            If processedCount <> 0 Then
+                If System.IO.File.Exists(logFilePath) Then System.Diagnostics.Process.Start(logFilePath)
+            End If
+        End If
+
+        Return processedCount
+
+    End Function
+
+End Module

@@ -1,0 +1,175 @@
+Module ReconciliationModule
+
+  Friend Function ReconcileOpenItems(ByVal applyFixes As Boolean) As Integer
+    Dim GLAudTable As RecordAccessor, GLAnalTable As EntryReader
+    Dim header As New CacheLookup()
+    GLAudTable = New RecordAccessor()
+    Dim headerRecr As New CacheLookup()
+    GLAnalTable = New EntryReader()
+    Dim fileNames As New ComClassExports.SecondaryComServer()
+    Dim statusCodes As New ComClassExports.PrimaryComServer()
+    Dim abt As Short = 0
+    Dim gc As Integer = 0
+    Dim it As Integer = 0
+    Dim output As ReportWriter = Nothing
+    Dim fileName As String = String.Empty
+
+    Dim dt = New DataTable()
+    dt.TableName = "AnalysisVAlidation"
+    Dim cols = dt.Columns
+    cols.Add("TransRecNr", GetType(Integer))
+    cols.Add("JournalNr", GetType(Integer))
+    cols.Add("Description", GetType(String))
+    cols.Add("GLAlloc", GetType(Double))
+    cols.Add("GLAnal", GetType(Double))
+    cols = Nothing
+
+    abt = header.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransFileName(), 0)
+    If Not (abt = statusCodes.SuccessCode()) Then
+      header = Nothing
+      Throw New ApplicationException("An error occurred while Opening  GLTRANS file, Error Code:" & CInt(abt))
+    End If
+
+    abt = headerRecr.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransHeaderFileName(), -2)
+    If Not (abt = statusCodes.SuccessCode()) Then
+      headerRecr = Nothing
+      ' The first file is closed before throwing so it is not left open.
+      header.Close()
+      header = Nothing
+      Throw New ApplicationException("An error occurred while Opening  GLTRANSHDR file, Error Code:" & CInt(abt))
+    End If
+
+    GLAudTable.TrySelectRecord(header.GetHandle())
+    GLAnalTable.TrySelectRecord(headerRecr.GetHandle())
+
+    If Options.WriteToOutFile Then
+      output = New ReportWriter("Properties for GLTRANS has problems", "Analysis Code Table - Transactions with no related GLAnalysis trans")
+      fileName = output.GetFilePath()
+      output.WriteHeader()
+
+      output.WriteLine(String.Empty)
+
+      If applyFixes Then
+        output.WriteLine("Rows Fixed = ")
+      Else
+        output.WriteLine("Rows to Be Fixed = ")
+      End If
+      output.WriteLine(String.Empty)
+    End If
+
+    abt = header.MoveFirst(1, 0)
+    ' A failed read other than end of file is counted as an error and the scan goes on.
+    Do While abt <> statusCodes.EndOfFileCode()
+      If abt <> statusCodes.SuccessCode() Then
+        gc += 1
+      ElseIf GLAudTable.RecordType() = 3 Or GLAudTable.RecordType() = 4 Or (GLAudTable.RecordType() = 3 And GLAudTable.AllocAmount() = 2) Or (GLAudTable.RecordType() = 4 And GLAudTable.AllocAmount() = 3) Then
+        ' Journal types 9 and 12 are never listed or checked.
+        If Not (GLAudTable.JournalType() = 9 Or GLAudTable.JournalType() = 12) Then
+          dt.Rows.Add(GLAudTable.RecordType(), GLAudTable.JournalNumber(), GLAudTable.Description(), GLAudTable.AllocAmount(), 0D)
+        End If
+
+      End If
+      abt = header.MoveNext(1, 0)
+
+    Loop
+    Dim currJournaNr = -1
+    Dim rowCount = 0
+    abt = headerRecr.MoveFirst(1, 0)
+    ' This scan stops at the first status other than success.
+    Do While abt = statusCodes.SuccessCode()
+      GLAnalTable.ReadCurrent()
+      Dim isCASHMGMT As Boolean = (GLAnalTable.ModuleType() = 3 And (GLAnalTable.SourceType() >= 13 And GLAnalTable.SourceType() <= 15 Or (GLAnalTable.SourceType() = 0 And GLAnalTable.Status() = -1))) Or (GLAnalTable.ModuleType() = 4 And GLAnalTable.SourceType() >= 19 And GLAnalTable.SourceType() <= 21)
+      'header type cash management 
+      If GLAnalTable.JournalNumber() <> 0 And (GLAnalTable.ModuleType() = 1 Or GLAnalTable.ModuleType() = 2 Or isCASHMGMT) _
+          And (GLAnalTable.AllocationType() = 0 Or GLAnalTable.AllocationType() = 5 Or GLAnalTable.AllocationType() = 6) Then
+        Dim tmpJournaNr = GLAnalTable.JournalNumber()
+        ' The row is looked up only when the journal number changes, so consecutive entries of one
+        ' journal reuse the last match. Only the first row with that journal number receives
+        ' amounts.
+        If (Not currJournaNr = tmpJournaNr) Then
+          For index = 0 To dt.Rows.Count - 1
+            If CInt(dt.Rows(index).Item("JournalNr")) = tmpJournaNr Then
+              currJournaNr = tmpJournaNr
+              rowCount = index
+              Exit For
+            End If
+          Next
+        End If
+        ' An entry whose journal has no row is skipped, since currJournaNr is unchanged.
+        If currJournaNr = tmpJournaNr Then
+          If isCASHMGMT Then
+            ' Cash-management entries count with the opposite sign to other modules.
+            dt.Rows(rowCount).Item("GLAnal") = CDbl(dt.Rows(rowCount).Item("GLAnal")) - GLAnalTable.Amount()
+          Else
+            dt.Rows(rowCount).Item("GLAnal") = CDbl(dt.Rows(rowCount).Item("GLAnal")) + GLAnalTable.Amount()
+          End If
+        End If
+      End If
+      abt = headerRecr.MoveNext(1, 0)
+    Loop
+    Dim row As DataRow
+    Dim diff As Double
+    For index As Integer = 0 To dt.Rows.Count - 1
+      row = dt.Rows(index)
+      ' The ledger amount should be the negative of its analysis total, so the sum is zero on a
+      ' match. For example, -250.00 + 250.00 = 0, but -250.00 + 240.00 leaves 10.00 to report.
+      diff = System.Math.Abs(CDbl(row.Item("GLAlloc")) + CDbl(row.Item("GLAnal")))
+
+      ' The tolerance absorbs floating-point rounding in the summed amounts.
+      If diff > 0.00001 Then
+        If Options.WriteToOutFile Then
+          output.WriteLine("Rec Nr: " & CInt(row.Item("TransRecNr")) & " Journal Nr: " _
+                           & CInt(row.Item("JournalNr")) & " Description: " & row.Item("Description").ToString() _
+                           & " Alloc Amount : " & CDbl(row.Item("GLAlloc")) & " Anal Amount : " & CDbl(row.Item("GLAnal")))
+        End If
+        If (applyFixes) Then
+          header.Seek(CInt(row.Item("JournalNr").ToString()), 0)
+          abt = header.ReadForUpdate(1, 0)
+          If abt = statusCodes.SuccessCode() Then
+            ' Setting the ledger amount to the negated analysis total makes the check above come
+            ' out zero.
+            GLAudTable.SetAllocAmount(-CDbl(row.Item("GLAnal")))
+
+            abt = header.Update(1, 0)
+            If abt = statusCodes.SuccessCode() Then
+              it += 1
+            Else
+              gc += 1
+            End If
+          Else
+            gc += 1
+          End If
+        Else
+          ' Without fixes, this counts the rows that would need fixing.
+          it += 1
+        End If
+      End If
+      row = Nothing
+    Next
+    headerRecr.Close()
+    GLAnalTable = Nothing
+    headerRecr = Nothing
+    header.Close()
+    GLAudTable = Nothing
+    header = Nothing
+    fileNames = Nothing
+    statusCodes = Nothing
+
+    If Options.WriteToOutFile Then
+      output.WriteLine("")
+      output.WriteLine("Total Rows Fix/nedd to be fixed: " & it)
+      output.Close()
+      output = Nothing
+      If (it <> 0 AndAlso System.IO.File.Exists(fileName)) Then
+        System.Diagnostics.Process.Start(fileName)
+      End If
+
+    End If
+    ' The error count is raised only after both files are closed and the report is finished.
+    If Not gc = 0 Then
+      Throw New ApplicationException(gc & " Errors Found Check Log File")
+
+    End If
+    Return it
+  End Function
+End Module

@@ -1,0 +1,2863 @@
+''' <summary>
+''' Reads and writes the fields of the record chosen by TrySelectRecord through RecordStore. The
+''' byte offsets come from InitOffsets and depend on that record's format version. The three GUIDs
+''' are the class, interface and event identifiers that COM clients bind to, so changing any of them
+''' breaks clients built against the current values.
+''' </summary>
+<ComClass("8359E134-5608-46c3-BCC9-54BE79442717", "9C2A68B0-FCEB-4311-93A0-66271DDF8930", "0096B3F6-22FA-470b-B03B-4CB105BE93CF")>
+Public NotInheritable Class RecordAccessor
+    ''' <summary>
+    ''' Record number passed to every RecordStore call as CInt(recordIndex). TrySelectRecord sets
+    ''' it, even when that call rejects a negative value.
+    ''' </summary>
+    Private recordIndex As Short
+    ''' <summary>
+    ''' Format version of the selected record. It is a Double because InitOffsets compares it
+    ''' against fractional thresholds such as 8.02 and 11.5.
+    ''' </summary>
+    Private fileVersion As Double
+    ''' <summary>
+    ''' Byte offset of each field inside the record, filled by InitOffsets. A field set to -1 has no
+    ''' byte position in the selected version's layout. Until TrySelectRecord succeeds, every offset
+    ''' is 0.
+    ''' </summary>
+    Private posText01 As Short
+    Private posText02 As Short
+    Private posText03 As Short
+    Private posAmount01 As Short
+    Private posAmount02 As Short
+    Private posText04 As Short
+    Private posFlag01 As Short
+    Private posText05 As Short
+    Private posText06 As Short
+    Private posText07 As Short
+    Private posAmount03 As Short
+    Private posText08 As Short
+    Private posShort01 As Short
+    Private posText09 As Short
+    Private posText10 As Short
+    Private posText11 As Short
+    Private posReserved As Short
+    Private posDate01 As Short
+    Private posNumber01 As Short
+    Private posText14 As Short
+    Private posText15 As Short
+    Private posText16 As Short
+    Private posText13 As Short
+    Private posText17 As Short
+    Private posFlag02 As Short
+    Private posText18 As Short
+    Private posText19 As Short
+    Private posText20 As Short
+    Private posText21 As Short
+    Private posDate02 As Short
+    Private posDate03 As Short
+    Private posDate04 As Short
+    Private posDate05 As Short
+    Private posText22 As Short
+    Private posText23 As Short
+    Private posText24 As Short
+    Private posText25 As Short
+    ''' <summary>
+    ''' Start of the block of four line slots. A line's field sits at posLineBase + (line - 1) *
+    ''' lineStride plus one of the posLine* offsets below.
+    ''' </summary>
+    Private posLineBase As Short
+    Private posFlag03 As Short
+    Private posAmount04 As Short
+    Private posDate06 As Short
+    Private posFlag04 As Short
+    Private posNumber02 As Short
+    Private posNumber03 As Short
+    Private posText26 As Short
+    Private posFlag05 As Short
+    Private posByte01 As Short
+    Private posDate07 As Short
+    Private posText27 As Short
+    Private posFlag06 As Short
+    Private posNumber04 As Short
+    Private posText28 As Short
+    Private posFlag07 As Short
+    Private posText29 As Short
+    Private posShort03 As Short
+    Private posShort02 As Short
+    Private posNumber05 As Short
+    Private posNumber06 As Short
+    Private posNumber07 As Short
+    Private posText31 As Short
+    Private posNumber08 As Short
+    Private posNumber09 As Short
+    Private posText30 As Short
+    Private posText32 As Short
+    Private posText33 As Short
+    Private posFlag08 As Short
+    Private posNumber10 As Short
+    Private posShort04 As Short
+    Private posText34 As Short
+    Private posNumber11 As Short
+    Private posFlag09 As Short
+    Private posAmount05 As Short
+    Private posRateBase As Short
+    Private posDate08 As Short
+    Private posText35 As Short
+    Private posShort05 As Short
+    Private posNumber12 As Short
+    Private posDate09 As Short
+    Private posShort06 As Short
+    Private posFlag10 As Short
+    Private posFlag11 As Short
+    Private posFlag12 As Short
+    Private posFlag13 As Short
+    Private posFlag14 As Short
+    Private posText36 As Short
+    Private posText37 As Short
+    Private posDate10 As Short
+    Private posText38 As Short
+    Private posNumber13 As Short
+    Private posShort07 As Short
+    Private posText39 As Short
+    Private posText40 As Short
+    Private posFlag15 As Short
+    Private posNumber14 As Short
+    Private posText41 As Short
+    Private posDate11 As Short
+    Private posDate12 As Short
+    Private posNumber15 As Short
+    Private posText42 As Short
+    Private posText43 As Short
+    Private posText44 As Short
+    Private posText45 As Short
+    Private posText47 As Short
+    Private posText48 As Short
+    Private posText46 As Short
+    Private posText49 As Short
+    Private posText50 As Short
+    Private posText51 As Short
+    Private posByte02 As Short
+    Private posByte03 As Short
+    Private posNumber16 As Short
+    Private posText52 As Short
+    Private posText53 As Short
+    Private posText54 As Short
+    Private posNumber17 As Short
+    Private posText55 As Short
+    Private posText56 As Short
+    Private posText57 As Short
+    Private posText58 As Short
+    Private posText59 As Short
+    Private posText60 As Short
+    Private posDate13 As Short
+    Private posShort08 As Short
+    Private posNumber18 As Short
+    Private posNumber19 As Short
+    Private posNumber20 As Short
+    Private posFlag16 As Short
+    Private posShort09 As Short
+    Private posText61 As Short
+    ''' <summary>
+    ''' Offsets inside one line slot, measured from the slot's start. They change only at version
+    ''' 26, where the name and the label get wider.
+    ''' </summary>
+    Private posLineFlag As Short
+    Private posLineShort As Short
+    Private posLineName As Short
+    Private posLineLabel As Short
+    Private posLineText As Short
+    Private posLineAmount As Short
+    Private posLineDouble As Short
+    Private posLineInt As Short
+    ''' <summary>
+    ''' Byte distance between consecutive line slots. Every line property and Reset use it.
+    ''' </summary>
+    Private lineStride As Short
+    ''' <summary>
+    ''' Byte distance between consecutive rates. It equals the width of one amount in the same
+    ''' version: 8, 12 or 20 bytes. In version 19, rate 3 is at 854 + 2 * 20 = 894.
+    ''' </summary>
+    Private rateStride As Short
+
+    ''' <summary>
+    ''' Starts on record 0 with version 0. InitOffsets is not called here, so every field addresses
+    ''' offset 0 until TrySelectRecord runs.
+    ''' </summary>
+    Public Sub New()
+        recordIndex = 0
+        fileVersion = 0
+    End Sub
+
+    ''' <summary>
+    ''' Selects the record that all later property calls address and rebuilds the offset table for
+    ''' its version. It returns False for a negative index. In that case recordIndex still takes the
+    ''' negative value, while fileVersion and the offsets keep what the previous selection set.
+    ''' </summary>
+    Public Function TrySelectRecord(ByVal lItemOrder As Short) As Boolean
+        recordIndex = lItemOrder
+        If (recordIndex < 0) Then
+            Return False
+        End If
+        ' The version must be read before InitOffsets, because InitOffsets branches on it. With
+        ' the two lines swapped, the new record would be read with the previous record's layout.
+        fileVersion = RecordStore.bey(recordIndex).bfs
+        InitOffsets()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Zeroes these fields of the selected record: Amount05, Amount04, Amount02, Amount03, all 20
+    ''' rates, and the amount and double of each of the four lines. It always returns 0.
+    ''' </summary>
+    Public Function Reset() As Short
+        RecordStore.bez(CInt(recordIndex))
+        RecordStore.bez(CInt(recordIndex), posAmount05, 0.0)
+        RecordStore.bez(CInt(recordIndex), posAmount04, 0.0)
+        RecordStore.bez(CInt(recordIndex), posAmount02, 0.0)
+        RecordStore.bez(CInt(recordIndex), posAmount03, 0.0)
+        ' Twenty rates, the same count RateAtIndex accepts (1 to 20). The loop index here is
+        ' 0-based, so the first rate is at posRateBase itself.
+        For i As Short = 0 To 19
+            RecordStore.bez(CInt(recordIndex), posRateBase + i * rateStride, 0.0)
+        Next
+        For j As Short = 0 To 3
+            RecordStore.bez(CInt(recordIndex), posLineBase + j * lineStride + posLineAmount, 0.0)
+            RecordStore.bez(CInt(recordIndex), posLineBase + j * lineStride + posLineDouble, 0.0)
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' Returns yesterday's date in UTC, formatted with a format string taken from StringTable.
+    ''' Date.Now is local time, so converting to UTC can move the day before the one-day step back.
+    ''' </summary>
+    Public Function DemoVersionDate() As String
+        Dim d As Date = Date.Now
+        DemoVersionDate = Format(d.ToUniversalTime.AddDays(-1), StringTable.uj(1208449284))
+    End Function
+
+    Public Property Text01() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText01, 22S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText01, Value, 22S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Version 26 widens this slot from 31 to 51 bytes, and the width must match the layout
+    ''' InitOffsets chose. In versions 19 to 25, Text02 starts at 228 and Text03 at 259 (228 + 31).
+    ''' In version 26 they are at 240 and 291 (240 + 51). A 51-byte width in an older file would
+    ''' cover the start of Text03.
+    ''' </summary>
+    Public Property Text02() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText02, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText02, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText02, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText02, Value, 51S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' Same 31/51 switch as Text02. The slot ends where Text17 begins: 259 + 31 = 290 in versions
+    ''' 19 to 25, and 291 + 51 = 342 in version 26.
+    ''' </summary>
+    Public Property Text03() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText03, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText03, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText03, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText03, Value, 51S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' No width is passed, yet the amount slot is 8 bytes below version 13, 12 bytes from 13 and 20
+    ''' bytes from 19. Amount01 to Text39 spans 72 to 92 from version 19, 72 to 84 in version 18,
+    ''' and 70 to 78 in versions 11 and 12.
+    ''' </summary>
+    Public Property Amount01() As Double
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posAmount01))
+        End Get
+        Set(ByVal Value As Double)
+            RecordStore.bez(CInt(recordIndex), posAmount01, Value)
+        End Set
+    End Property
+    Public Property Amount02() As Double
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posAmount02))
+        End Get
+        Set(ByVal Value As Double)
+            RecordStore.bez(CInt(recordIndex), posAmount02, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 15 bytes, present only from version 12. In versions 19 to 25 it runs from 6261 to Number20
+    ''' at 6276.
+    ''' </summary>
+    Public Property Text04() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText04, 15S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText04, Value, 15S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' One byte wide (116, with Text41 at 117, in versions 19 to 25) and read through dhi. Flag03,
+    ''' Flag04 and the line flag use their own encodings instead.
+    ''' </summary>
+    Public Property Flag01() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag01))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag01, Value)
+        End Set
+    End Property
+    Public Property Text05() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText05, 17S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText05, Value, 17S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 31 bytes before version 26 and 51 from 26. Text07 follows at 3303 + 31 = 3334 in versions 19
+    ''' to 25, and at 3395 + 51 = 3446 in version 26.
+    ''' </summary>
+    Public Property Text06() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText06, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText06, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText06, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText06, Value, 51S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' Same 31/51 switch. Text09 follows at 3334 + 31 = 3365, or at 3446 + 51 = 3497 in version 26.
+    ''' </summary>
+    Public Property Text07() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText07, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText07, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText07, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText07, Value, 51S)
+            End If
+        End Set
+    End Property
+    Public Property Amount03() As Double
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posAmount03))
+        End Get
+        Set(ByVal Value As Double)
+            RecordStore.bez(CInt(recordIndex), posAmount03, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 7-byte slot. Short01 follows directly at 3469 + 7 = 3476 in versions 19 to 25.
+    ''' </summary>
+    Public Property Text08() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText08, 7S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText08, Value, 7S)
+        End Set
+    End Property
+    Public Property Short01() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort01))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort01, Value)
+        End Set
+    End Property
+    Public Property Text09() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText09, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText09, Value, 21S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 129 bytes. It ends at Date10: 3478 + 129 = 3607 in versions 19 to 25.
+    ''' </summary>
+    Public Property Text10() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText10, 129S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText10, Value, 129S)
+        End Set
+    End Property
+    Public Property Text11() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText11, 16S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText11, Value, 16S)
+        End Set
+    End Property
+    Public Property Text12() As String
+        Get
+            Return (String.Empty.ToString)
+        End Get
+        Set(ByVal Value As String)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Dates take 4 bytes in the record (Date01 at 3465, Text08 at 3469 in versions 19 to 25). dhg
+    ''' reads them back as Date.
+    ''' </summary>
+    Public Property Date01() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate01))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate01, Value)
+        End Set
+    End Property
+    Public Property Text13() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText13, 40S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText13, Value, 40S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Present only from version 23; earlier versions set its offset to -1. Integers take 4 bytes,
+    ''' here from 6296 up to Text05 at 6300.
+    ''' </summary>
+    Public Property Number01() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber01))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber01, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 3-byte slot. Text16 follows 3 bytes later (3386 to 3389 in versions 19 to 25).
+    ''' </summary>
+    Public Property Text14() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText14, 3S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText14, Value, 3S)
+        End Set
+    End Property
+    Public Property Text15() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText15, 16S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText15, Value, 16S)
+        End Set
+    End Property
+    Public Property Text16() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText16, 16S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText16, Value, 16S)
+        End Set
+    End Property
+    Public Property Text17() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText17, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText17, Value, 21S)
+        End Set
+    End Property
+    Public Property Flag02() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag02))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag02, Value)
+        End Set
+    End Property
+    Public Property Text18() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText18, 16S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText18, Value, 16S)
+        End Set
+    End Property
+    Public Property Text19() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText19, 31S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText19, Value, 31S)
+        End Set
+    End Property
+    Public Property Text20() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText20, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText20, Value, 21S)
+        End Set
+    End Property
+    Public Property Text21() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText21, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText21, Value, 21S)
+        End Set
+    End Property
+    Public Property Date02() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate02))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate02, Value)
+        End Set
+    End Property
+    Public Property Date03() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate03))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate03, Value)
+        End Set
+    End Property
+    Public Property Date04() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate04))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate04, Value)
+        End Set
+    End Property
+    Public Property Date05() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate05))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate05, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 9 bytes before version 26 and 21 from 26. Text22 stays at 171 in both layouts, but Date05
+    ''' moves from 180 (171 + 9) to 192 (171 + 21).
+    ''' </summary>
+    Public Property Text22() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText22, 9S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText22, 21S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText22, Value, 9S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText22, Value, 21S)
+            End If
+        End Set
+    End Property
+    Public Property Text23() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText23, 31S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText23, Value, 31S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Name of line lIndex. The index is first passed through RecordStore.bez with the bounds 1 and
+    ''' 4, and the result is used as a 1-based line number. The width is 18 bytes before version 26
+    ''' and 49 from 26. The label then starts at 6 + 18 = 24 or 6 + 49 = 55 inside the line, which
+    ''' is what posLineLabel holds.
+    ''' </summary>
+    Public Property NameAtIndex(ByVal lIndex As Short) As String
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 18S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 49S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 18S)
+            Else
+                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 49S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' 4-byte integer at posLineInt: 74 inside the line before version 26 and 136 from 26.
+    ''' </summary>
+    Public Property IntAtIndex(ByVal lIndex As Short) As Integer
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Return (RecordStore.dhm(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt)))
+        End Get
+        Set(ByVal Value As Integer)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt), Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Reset zeroes this value for all four lines. From version 26 it spans 116 to 136 inside the
+    ''' line; before that it spans 62 to 74.
+    ''' </summary>
+    Public Property DoubleAtIndex(ByVal lIndex As Short) As Double
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble)))
+        End Get
+        Set(ByVal Value As Double)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble), Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Reset zeroes this value for all four lines. It sits directly before the double: 96 to 116
+    ''' from version 26, 50 to 62 before.
+    ''' </summary>
+    Public Property AmountAtIndex(ByVal lIndex As Short) As Double
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount)))
+        End Get
+        Set(ByVal Value As Double)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount), Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 18 bytes before version 26 and 49 from 26. Text25 starts right after it: 5827 + 18 = 5845 in
+    ''' versions 19 to 25, and 5959 + 49 = 6008 in version 26.
+    ''' </summary>
+    Public Property Text24() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText24, 18S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText24, 49S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText24, Value, 18S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText24, Value, 49S)
+            End If
+        End Set
+    End Property
+    Public Property Text25() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText25, 10S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText25, 25S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText25, Value, 10S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText25, Value, 25S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' Read through dhj without a width, like Text27. The slot is 16 bytes: 34 to 50 inside the
+    ''' line before version 26, and 80 to 96 from 26.
+    ''' </summary>
+    Public Property TextAtIndex(ByVal lIndex As Short) As String
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Return (RecordStore.dhj(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText)))
+        End Get
+        Set(ByVal Value As String)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText), Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' The line flag is a 4-byte integer (posLineFlag 0 to posLineShort 4). Any nonzero value reads
+    ''' as True, so both the 1 written for older files and the -1 written for newer ones are
+    ''' recognised.
+    ''' </summary>
+    Public Property FlagAtIndex(ByVal lIndex As Short) As Boolean
+        Get
+            Dim nTemp As Long
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            nTemp = RecordStore.dhm(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag))
+            If nTemp = 0 Then
+                Return (False)
+            Else
+                Return (True)
+            End If
+        End Get
+        Set(ByVal Value As Boolean)
+            Dim nValue As Integer
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            ' True is written as 1 in files before version 14 and as -1 from 14 on. False is
+            ' always 0.
+            If Value Then
+                If fileVersion < 14.0 Then
+                    nValue = 1
+                Else
+                    nValue = -1
+                End If
+            Else
+                nValue = 0
+            End If
+            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag), nValue)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 10 bytes before version 26 and 25 from 26. The label ends at posLineText: 24 + 10 = 34 and
+    ''' 55 + 25 = 80.
+    ''' </summary>
+    Public Property LabelAtIndex(ByVal lIndex As Short) As String
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 10S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 25S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 10S)
+            Else
+                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 25S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' 2 bytes at offset 4, between the 4-byte flag and the name at 6.
+    ''' </summary>
+    Public Property ShortAtIndex(ByVal lIndex As Short) As Short
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Return (RecordStore.dhk(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort)))
+        End Get
+        Set(ByVal Value As Short)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            RecordStore.dhv(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort), Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Unlike the one-byte flags, Flag03 is a 4-byte integer (5823 up to Text24 at 5827 in versions
+    ''' 19 to 25). It is read with dhm, and any nonzero value counts as True. It is present from
+    ''' version 11.
+    ''' </summary>
+    Public Property Flag03() As Boolean
+        Get
+            Dim lValue As Integer = RecordStore.dhm(CInt(recordIndex), posFlag03)
+            If lValue = 0 Then
+                Return (False)
+            Else
+                Return (True)
+            End If
+        End Get
+        Set(ByVal Value As Boolean)
+            Dim nValue As Integer
+            ' Same 1 / -1 split at version 14 as FlagAtIndex.
+            If Value Then
+                If fileVersion < 14.0 Then
+                    nValue = 1
+                Else
+                    nValue = -1
+                End If
+            Else
+                nValue = 0
+            End If
+            RecordStore.bez(CInt(recordIndex), posFlag03, nValue)
+        End Set
+    End Property
+    Public Property Amount04() As Double
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posAmount04))
+        End Get
+        Set(ByVal Value As Double)
+            RecordStore.bez(CInt(recordIndex), posAmount04, Value)
+        End Set
+    End Property
+    Public Property Date06() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate06))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate06, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' One byte (464, with Number15 at 465, in versions 19 to 25) that holds 1 or 0. Only the exact
+    ''' value 1 reads as True; any other byte, including 255, reads as False.
+    ''' </summary>
+    Public Property Flag04() As Boolean
+        Get
+            Dim nRet As Byte = RecordStore.dhh(CInt(recordIndex), posFlag04)
+            If nRet = 1 Then
+                Return (True)
+            Else
+                Return (False)
+            End If
+        End Get
+        Set(ByVal Value As Boolean)
+            If Value Then
+                RecordStore.bez(CInt(recordIndex), CInt(posFlag04), CByte(1))
+            Else
+                RecordStore.bez(CInt(recordIndex), CInt(posFlag04), CByte(0))
+            End If
+        End Set
+    End Property
+    Public Property Number02() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber02))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber02, Value)
+        End Set
+    End Property
+    Public Property Number03() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber03))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber03, Value)
+        End Set
+    End Property
+    Public Property Text26() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText26, 11S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText26, Value, 11S)
+        End Set
+    End Property
+    Public Property Flag05() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag05))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag05, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Present from version 11; below that its offset is -1.
+    ''' </summary>
+    Public Property Byte01() As Byte
+        Get
+            Return (RecordStore.dhh(CInt(recordIndex), posByte01))
+        End Get
+        Set(ByVal Value As Byte)
+            RecordStore.bez(CInt(recordIndex), CInt(posByte01), Value)
+        End Set
+    End Property
+    Public Property Date07() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate07))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate07, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Read through dhj without a width. The slot is 16 bytes (21 up to Number10 at 37 from version
+    ''' 11). In version 10 it sits at 5642, between Date11 at 5638 and Text40 at 5658. Below version
+    ''' 10 it is -1.
+    ''' </summary>
+    Public Property Text27() As String
+        Get
+            Return (RecordStore.dhj(CInt(recordIndex), posText27))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText27, Value)
+        End Set
+    End Property
+    Public Property Flag06() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag06))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag06, Value)
+        End Set
+    End Property
+    Public Property Number04() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber04))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber04, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 2001 bytes. In versions 19 to 25 it runs from 3631 to 5632, where Text51 starts. It has no
+    ''' slot below version 9.
+    ''' </summary>
+    Public Property Text28() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText28, 2001S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText28, Value, 2001S)
+        End Set
+    End Property
+    Public Property Flag07() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag07))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag07, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' A single byte that holds one character. The getter turns the byte back into a character with
+    ''' Chr. The setter stores Asc of the first character only, so longer strings are cut to one
+    ''' character. Asc throws ArgumentException on an empty or Nothing string, and CByte throws
+    ''' OverflowException when Asc returns a code outside 0 to 255.
+    ''' </summary>
+    Public Property Text29() As String
+        Get
+            Return (Chr(RecordStore.dhh(CInt(recordIndex), posText29)).ToString)
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), CInt(posText29), CByte(Asc(Value)))
+        End Set
+    End Property
+    ''' <summary>
+    ''' Present only from version 18. It occupies bytes 10 to 11, which is why every offset from
+    ''' Text29 on is 2 higher in version 18 than in version 13 (Text29 is 12 instead of 10, Amount01
+    ''' is 72 instead of 70).
+    ''' </summary>
+    Public Property Short02() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort02))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort02, Value)
+        End Set
+    End Property
+    Public Property Short03() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort03))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort03, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Fixed captions from StringTable for indices 0 to 12; any other index returns an empty
+    ''' string. Each number is a StringTable key tied to its index.
+    ''' </summary>
+    Public ReadOnly Property Caption1(ByVal lIndex As Short) As String
+        Get
+            Select Case lIndex
+                Case 0
+                    Return (StringTable.uj(1208449263))
+                Case 1
+                    Return (StringTable.uj(1208449241))
+                Case 2
+                    Return (StringTable.uj(1208449213))
+                Case 3
+                    Return (StringTable.uj(1208449180))
+                Case 4
+                    Return (StringTable.uj(1208449160))
+                Case 5
+                    Return (StringTable.uj(1208449137))
+                Case 6
+                    Return (StringTable.uj(1208449115))
+                Case 7
+                    Return (StringTable.uj(1208449095))
+                Case 8
+                    Return (StringTable.uj(1208449060))
+                Case 9
+                    Return (StringTable.uj(1208449026))
+                Case 10
+                    Return (StringTable.uj(1208450033))
+                Case 11
+                    Return (StringTable.uj(1208450004))
+                Case 12
+                    Return (StringTable.uj(1208449978))
+                Case Else
+                    Return (String.Empty)
+            End Select
+        End Get
+    End Property
+    ''' <summary>
+    ''' Same index range as Caption1, 0 to 12, with its own StringTable keys. Any other index
+    ''' returns an empty string.
+    ''' </summary>
+    Public ReadOnly Property Caption2(ByVal lIndex As Short) As String
+        Get
+            Select Case lIndex
+                Case 0
+                    Return (StringTable.uj(1208449958))
+                Case 1
+                    Return (StringTable.uj(1208444097))
+                Case 2
+                    Return (StringTable.uj(1208444087))
+                Case 3
+                    Return (StringTable.uj(1208444077))
+                Case 4
+                    Return (StringTable.uj(1208444068))
+                Case 5
+                    Return (StringTable.uj(1208449947))
+                Case 6
+                    Return (StringTable.uj(1208449937))
+                Case 7
+                    Return (StringTable.uj(1208449926))
+                Case 8
+                    Return (StringTable.uj(1208449915))
+                Case 9
+                    Return (StringTable.uj(1208449904))
+                Case 10
+                    Return (StringTable.uj(1208444028))
+                Case 11
+                    Return (StringTable.uj(1208444018))
+                Case 12
+                    Return (StringTable.uj(1208444008))
+                Case Else
+                    Return (String.Empty)
+            End Select
+        End Get
+    End Property
+    Public Property Number05() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber05))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber05, Value)
+        End Set
+    End Property
+    Public Property Number06() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber06))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber06, Value)
+        End Set
+    End Property
+    Public Property Number07() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber07))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber07, Value)
+        End Set
+    End Property
+    Public Property Text30() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText30, 31S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText30, Value, 31S)
+        End Set
+    End Property
+    Public Property Text31() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText31, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText31, Value, 21S)
+        End Set
+    End Property
+    Public Property Number08() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber08))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber08, Value)
+        End Set
+    End Property
+    Public Property Number09() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber09))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber09, Value)
+        End Set
+    End Property
+    Public Property Text32() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText32, 40S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText32, Value, 40S)
+        End Set
+    End Property
+    Public Property Text33() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText33, 2001S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText33, Value, 2001S)
+        End Set
+    End Property
+    Public Property Flag08() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag08))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag08, Value)
+        End Set
+    End Property
+    Public Property Number10() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber10))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber10, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Depends only on fileVersion, not on the record. The bands follow the InitOffsets thresholds
+    ''' below version 13; from 13 on, a single value is returned. Before a successful
+    ''' TrySelectRecord, fileVersion is 0 and this returns 3211.
+    ''' </summary>
+    Public ReadOnly Property RecordLength() As Long
+        Get
+            Dim length As Long
+            If fileVersion < 9.0 Then
+                length = 3211
+            ElseIf fileVersion < 10.0 Then
+                length = 5279
+            ElseIf fileVersion < 11.0 Then
+                length = 5975
+            ElseIf fileVersion < 12.0 Then
+                length = 5954
+            ElseIf fileVersion < 13.0 Then
+                length = 5994
+            Else
+                length = 6197
+            End If
+            Return length
+        End Get
+    End Property
+    Public Property Short04() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort04))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort04, Value)
+        End Set
+    End Property
+    Public Property Text34() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText34, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText34, Value, 21S)
+        End Set
+    End Property
+    Public Property Number11() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber11))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber11, Value)
+        End Set
+    End Property
+    Public Property Flag09() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag09))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag09, Value)
+        End Set
+    End Property
+    Public Property Amount05() As Double
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posAmount05))
+        End Get
+        Set(ByVal Value As Double)
+            RecordStore.bez(CInt(recordIndex), posAmount05, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Rate lIndex. The index is passed through RecordStore.bez with the bounds 1 and 20 and used
+    ''' 1-based. The 20 rates fill the space up to Text33: 854 + 20 * 20 = 1254 in versions 19 to
+    ''' 25, 826 + 20 * 12 = 1066 in version 18, and 741 + 20 * 8 = 901 in versions 11 and 12.
+    ''' </summary>
+    Public Property RateAtIndex(ByVal lIndex As Short) As Double
+        Get
+            Dim lLineIndex As Short = RecordStore.bez(1S, 20S, lIndex)
+            Return (RecordStore.bez(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride))
+        End Get
+        Set(ByVal Value As Double)
+            Dim lLineIndex As Short = RecordStore.bez(1S, 20S, lIndex)
+            RecordStore.bez(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride, Value)
+        End Set
+    End Property
+    Public Property Date08() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate08))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate08, Value)
+        End Set
+    End Property
+    Public Property Text35() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText35, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText35, Value, 21S)
+        End Set
+    End Property
+    Public Property Short05() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort05))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort05, Value)
+        End Set
+    End Property
+    Public Property Number12() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber12))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber12, Value)
+        End Set
+    End Property
+    Public Property Date09() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate09))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate09, Value)
+        End Set
+    End Property
+    Public Property Short06() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort06))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort06, Value)
+        End Set
+    End Property
+    Public Property Flag10() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag10))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag10, Value)
+        End Set
+    End Property
+    Public Property Flag11() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag11))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag11, Value)
+        End Set
+    End Property
+    Public Property Flag12() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag12))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag12, Value)
+        End Set
+    End Property
+    Public Property Flag13() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag13))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag13, Value)
+        End Set
+    End Property
+    Public Property Flag14() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag14))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag14, Value)
+        End Set
+    End Property
+    Public Property Text36() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText36, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText36, Value, 21S)
+        End Set
+    End Property
+    Public Property Text37() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText37, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText37, Value, 21S)
+        End Set
+    End Property
+    Public Property Date10() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate10))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate10, Value)
+        End Set
+    End Property
+    Public Property Text38() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText38, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText38, Value, 21S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Raw byte at an absolute offset inside the record, independent of the version layout. CShort
+    ''' throws OverflowException when lIndex is outside -32768 to 32767.
+    ''' </summary>
+    Public ReadOnly Property ByteAt(ByVal lIndex As Integer) As Byte
+        Get
+            Return (RecordStore.dhh(CInt(recordIndex), CShort(lIndex)))
+        End Get
+    End Property
+    Public Property Number13() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber13))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber13, Value)
+        End Set
+    End Property
+    Public Property Short07() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort07))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort07, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Indices 1 to 8 only. Index 0 and any other value return an empty string, unlike Caption1 and
+    ''' Caption2, which start at 0.
+    ''' </summary>
+    Public ReadOnly Property Caption3(ByVal lIndex As Short) As String
+        Get
+            Select Case lIndex
+                Case 1
+                    Return (StringTable.uj(1208419475))
+                Case 2
+                    Return (StringTable.uj(1208419462))
+                Case 3
+                    Return (StringTable.uj(1208419427))
+                Case 4
+                    Return (StringTable.uj(1208449894))
+                Case 5
+                    Return (StringTable.uj(1208449877))
+                Case 6
+                    Return (StringTable.uj(1208449861))
+                Case 7
+                    Return (StringTable.uj(1208449848))
+                Case 8
+                    Return (StringTable.uj(1208449825))
+                Case Else
+                    Return (String.Empty)
+            End Select
+        End Get
+    End Property
+    Public Property Text39() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText39, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText39, Value, 21S)
+        End Set
+    End Property
+    Public Property Text40() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText40, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText40, Value, 21S)
+        End Set
+    End Property
+    Public Property Flag15() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag15))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag15, Value)
+        End Set
+    End Property
+    Public Property Number14() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber14))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber14, Value)
+        End Set
+    End Property
+    Public Property Text41() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText41, 9S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText41, Value, 9S)
+        End Set
+    End Property
+    Public Property Date11() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate11))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate11, Value)
+        End Set
+    End Property
+    Public Property Date12() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate12))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate12, Value)
+        End Set
+    End Property
+    Public Property Number15() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber15))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber15, Value)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 31 bytes before version 26 and 51 from 26. Text43 follows at 509 + 31 = 540, or at 561 + 51
+    ''' = 612 in version 26.
+    ''' </summary>
+    Public Property Text42() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText42, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText42, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText42, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText42, Value, 51S)
+            End If
+        End Set
+    End Property
+    ''' <summary>
+    ''' Same 31/51 switch. Text44 follows at 540 + 31 = 571, or at 612 + 51 = 663 in version 26.
+    ''' </summary>
+    Public Property Text43() As String
+        Get
+            If fileVersion < 26.0 Then
+                Return (RecordStore.bez(CInt(recordIndex), posText43, 31S))
+            Else
+                Return (RecordStore.bez(CInt(recordIndex), posText43, 51S))
+            End If
+        End Get
+        Set(ByVal Value As String)
+            If fileVersion < 26.0 Then
+                RecordStore.bez(CInt(recordIndex), posText43, Value, 31S)
+            Else
+                RecordStore.bez(CInt(recordIndex), posText43, Value, 51S)
+            End If
+        End Set
+    End Property
+    Public Property Text44() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText44, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText44, Value, 21S)
+        End Set
+    End Property
+    Public Property Text45() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText45, 16S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText45, Value, 16S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 40 bytes. Text42 follows at 469 + 40 = 509 in versions 19 to 25.
+    ''' </summary>
+    Public Property Text46() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText46, 40S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText46, Value, 40S)
+        End Set
+    End Property
+    Public Property Text47() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText47, 3S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText47, Value, 3S)
+        End Set
+    End Property
+    Public Property Text48() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText48, 13S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText48, Value, 13S)
+        End Set
+    End Property
+    Public Property Text49() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText49, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText49, Value, 21S)
+        End Set
+    End Property
+    Public Property Text50() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText50, 3S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText50, Value, 3S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' 161 bytes. Flag12 follows at 5632 + 161 = 5793 in versions 19 to 25. Below version 10 it has
+    ''' no slot.
+    ''' </summary>
+    Public Property Text51() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText51, 161S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText51, Value, 161S)
+        End Set
+    End Property
+    Public Property Byte02() As Byte
+        Get
+            Return (RecordStore.dhh(CInt(recordIndex), posByte02))
+        End Get
+        Set(ByVal Value As Byte)
+            RecordStore.bez(CInt(recordIndex), CInt(posByte02), Value)
+        End Set
+    End Property
+    Public Property Byte03() As Byte
+        Get
+            Return (RecordStore.dhh(CInt(recordIndex), posByte03))
+        End Get
+        Set(ByVal Value As Byte)
+            RecordStore.bez(CInt(recordIndex), CInt(posByte03), Value)
+        End Set
+    End Property
+    Public Property Number16() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber16))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber16, Value)
+        End Set
+    End Property
+    Public Property Text52() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText52, 31S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText52, Value, 31S)
+        End Set
+    End Property
+    Public Property Text53() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText53, 10S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText53, Value, 10S)
+        End Set
+    End Property
+    Public Property Text54() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText54, 22S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText54, Value, 22S)
+        End Set
+    End Property
+    Public Property Number17() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber17))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber17, Value)
+        End Set
+    End Property
+    Public Property Text55() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText55, 34S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText55, Value, 34S)
+        End Set
+    End Property
+    Public Property Text56() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText56, 3S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText56, Value, 3S)
+        End Set
+    End Property
+    Public Property Text57() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText57, 65S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText57, Value, 65S)
+        End Set
+    End Property
+    Public Property Text58() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText58, 21S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText58, Value, 21S)
+        End Set
+    End Property
+    Public Property Text59() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText59, 40S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText59, Value, 40S)
+        End Set
+    End Property
+    ''' <summary>
+    ''' The slot holds a Long of 8 bytes (6283 up to Flag07 at 6291 in versions 19 to 25), not
+    ''' characters. The getter reads the Long with dhn and hands it to RecordStore.bez to get the
+    ''' string. The setter passes Value and l to RecordStore.bez and then writes l. The field is
+    ''' present from version 17.
+    ''' </summary>
+    Public Property Text60() As String
+        Get
+            Return (RecordStore.bez(RecordStore.dhn(CInt(recordIndex), posText60)))
+        End Get
+        Set(ByVal Value As String)
+            Dim l As Long
+            RecordStore.bez(Value, l)
+            RecordStore.bez(CInt(recordIndex), posText60, l)
+        End Set
+    End Property
+    Public Property Date13() As Date
+        Get
+            Return (RecordStore.dhg(CInt(recordIndex), posDate13))
+        End Get
+        Set(ByVal Value As Date)
+            RecordStore.bez(CInt(recordIndex), posDate13, Value)
+        End Set
+    End Property
+    Public Property Short08() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort08))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort08, Value)
+        End Set
+    End Property
+    Public Property Number18() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber18))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber18, Value)
+        End Set
+    End Property
+    Public Property Number19() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber19))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber19, Value)
+        End Set
+    End Property
+    Public Property Number20() As Integer
+        Get
+            Return (RecordStore.dhm(CInt(recordIndex), posNumber20))
+        End Get
+        Set(ByVal Value As Integer)
+            RecordStore.bez(CInt(recordIndex), posNumber20, Value)
+        End Set
+    End Property
+    Public Property Flag16() As Boolean
+        Get
+            Return (RecordStore.dhi(CInt(recordIndex), posFlag16))
+        End Get
+        Set(ByVal Value As Boolean)
+            RecordStore.bez(CInt(recordIndex), posFlag16, Value)
+        End Set
+    End Property
+    Public Property Short09() As Short
+        Get
+            Return (RecordStore.dhk(CInt(recordIndex), posShort09))
+        End Get
+        Set(ByVal Value As Short)
+            RecordStore.dhv(CInt(recordIndex), posShort09, Value)
+        End Set
+    End Property
+    Public Property Text61() As String
+        Get
+            Return (RecordStore.bez(CInt(recordIndex), posText61, 13S))
+        End Get
+        Set(ByVal Value As String)
+            RecordStore.bez(CInt(recordIndex), posText61, Value, 13S)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Sets the pos* offsets, the per-line offsets and rateStride from fileVersion. The main bands
+    ''' are: 19 and up (split again at 26), 18, 13 to 17, 11 to 12.x, 10, 9, and below 9. Later
+    ''' versions insert or widen fields, so most offsets shift between bands.
+    ''' </summary>
+    Private Sub InitOffsets()
+        ' From version 19, Date02 has no slot and amounts are 20 bytes wide. That is why Text39
+        ' moves from 84 in version 18 to 92 here.
+        If fileVersion >= 19.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 5
+            posShort03 = 7
+            posByte03 = 9
+            posShort02 = 10
+            posText29 = 12
+            posNumber04 = 13
+            posDate13 = 17
+            posText27 = 21
+            posNumber10 = 37
+            posText23 = 41
+            posAmount01 = 72
+            posText39 = 92
+            posFlag10 = 113
+            posFlag11 = 114
+            posFlag13 = 115
+            posFlag01 = 116
+            posDate02 = -1
+            posText41 = 117
+            posNumber13 = 126
+            posShort07 = 130
+            posNumber14 = 132
+            posFlag06 = 136
+            posShort08 = 137
+            posFlag15 = 139
+            posText30 = 140
+            posText22 = 171
+            ' Version 26 widens several texts, so every offset from Date05 on differs between
+            ' these two branches. For example, Text22 grows from 9 to 21 bytes, which moves Date05
+            ' from 180 to 192.
+            If fileVersion < 26.0 Then
+                posDate05 = 180
+                posNumber07 = 184
+                posText32 = 188
+                posText02 = 228
+                posText03 = 259
+                posText17 = 290
+                posText50 = 311
+                posText61 = 314
+                posText18 = 327
+                posText35 = 343
+                posFlag09 = 364
+                posNumber11 = 366
+                posText36 = 370
+                posDate03 = 391
+                posDate06 = 395
+                posAmount04 = 399
+                posText59 = 419
+                posDate07 = 459
+                posFlag08 = 463
+                posFlag04 = 464
+                posNumber15 = 465
+                posText46 = 469
+                posText42 = 509
+                posText43 = 540
+                posText44 = 571
+                posText47 = 592
+                posText48 = 595
+                posText45 = 608
+                posText38 = 624
+                posText49 = 645
+                posText37 = 666
+                posDate12 = 687
+                posText31 = 691
+                posNumber09 = 712
+                posNumber08 = 716
+                posText34 = 720
+                posFlag16 = 741
+                posText20 = 742
+                posDate08 = 763
+                posFlag02 = 767
+                posFlag05 = 768
+                posDate04 = 769
+                posText26 = 773
+                posText01 = 784
+                posShort04 = 806
+                posAmount05 = 808
+                posAmount02 = 828
+                posDate09 = 848
+                posShort09 = 852
+                ' 20 rates of 20 bytes: 854 + 400 = 1254, where Text33 starts.
+                posRateBase = 854
+                ' Text33 is 2001 bytes: 1254 + 2001 = 3255, where Number19 starts.
+                posText33 = 1254
+                posNumber19 = 3255
+                posNumber05 = 3259
+                posText13 = 3263
+                posText06 = 3303
+                posText07 = 3334
+                posText09 = 3365
+                posText14 = 3386
+                posText16 = 3389
+                posText11 = 3402
+                posReserved = -1
+                posText15 = 3418
+                posText19 = 3434
+                posDate01 = 3465
+                posText08 = 3469
+                posShort01 = 3476
+                posText10 = 3478
+                posDate10 = 3607
+                posAmount03 = 3611
+                posText28 = 3631
+                posText51 = 5632
+                posFlag12 = 5793
+                posNumber03 = 5794
+                posNumber02 = -1
+                posText56 = -1
+                posText55 = -1
+                posNumber17 = -1
+                posText53 = -1
+                posText52 = -1
+                posText54 = -1
+                posText57 = -1
+                posText58 = -1
+                posDate11 = 5798
+                posText40 = 5802
+                posFlag03 = 5823
+                posText24 = 5827
+                posText25 = 5845
+                ' Starts right after Text25: 5845 + 10 = 5855.
+                posLineBase = 5855
+                posNumber06 = 6231
+                posByte01 = 6235
+                posNumber16 = 6236
+                posText21 = 6240
+                posText04 = 6261
+                posNumber20 = 6276
+                posFlag14 = 6280
+                posShort05 = 6281
+                posText60 = 6283
+                ' Fields added within the 19 to 25 range. Each is -1 in the versions before it
+                ' appeared; from 26 on, all of them are present.
+                If fileVersion >= 20.0 Then
+                    posFlag07 = 6291
+                Else
+                    posFlag07 = -1
+                End If
+                If fileVersion >= 21.0 Then
+                    posNumber12 = 6292
+                Else
+                    posNumber12 = -1
+                End If
+                If fileVersion >= 23.0 Then
+                    posNumber01 = 6296
+                    posText05 = 6300
+                Else
+                    posNumber01 = -1
+                    posText05 = -1
+                End If
+            Else
+                posDate05 = 192
+                posNumber07 = 196
+                posText32 = 200
+                posText02 = 240
+                posText03 = 291
+                posText17 = 342
+                posText50 = 363
+                posText61 = 366
+                posText18 = 379
+                posText35 = 395
+                posFlag09 = 416
+                posNumber11 = 418
+                posText36 = 422
+                posDate03 = 443
+                posDate06 = 447
+                posAmount04 = 451
+                posText59 = 471
+                posDate07 = 511
+                posFlag08 = 515
+                posFlag04 = 516
+                posNumber15 = 517
+                posText46 = 521
+                posText42 = 561
+                posText43 = 612
+                posText44 = 663
+                posText47 = 684
+                posText48 = 687
+                posText45 = 700
+                posText38 = 716
+                posText49 = 737
+                posText37 = 758
+                posDate12 = 779
+                posText31 = 783
+                posNumber09 = 804
+                posNumber08 = 808
+                posText34 = 812
+                posFlag16 = 833
+                posText20 = 834
+                posDate08 = 855
+                posFlag02 = 859
+                posFlag05 = 860
+                posDate04 = 861
+                posText26 = 865
+                posText01 = 876
+                posShort04 = 898
+                posAmount05 = 900
+                posAmount02 = 920
+                posDate09 = 940
+                posShort09 = 944
+                posRateBase = 946
+                posText33 = 1346
+                posNumber19 = 3347
+                posNumber05 = 3351
+                posText13 = 3355
+                posText06 = 3395
+                posText07 = 3446
+                posText09 = 3497
+                posText14 = 3518
+                posText16 = 3521
+                posText11 = 3534
+                posText15 = 3550
+                posText19 = 3566
+                posDate01 = 3597
+                posText08 = 3601
+                posShort01 = 3608
+                posText10 = 3610
+                posDate10 = 3739
+                posAmount03 = 3743
+                posText28 = 3763
+                posText51 = 5764
+                posFlag12 = 5925
+                posNumber03 = 5926
+                posDate11 = 5930
+                posText40 = 5934
+                posFlag03 = 5955
+                posText24 = 5959
+                posText25 = 6008
+                posLineBase = 6033
+                posNumber06 = 6593
+                posByte01 = 6597
+                posNumber16 = 6598
+                posText21 = 6602
+                posText04 = 6623
+                posFlag14 = 6638
+                posShort05 = 6639
+                posText60 = 6641
+                posFlag07 = 6649
+                posNumber12 = 6650
+                posNumber01 = 6654
+                posText05 = 6658
+                posReserved = -1
+                posNumber02 = -1
+                posText56 = -1
+                posText55 = -1
+                posNumber17 = -1
+                posText53 = -1
+                posText52 = -1
+                posText54 = -1
+                posText57 = -1
+                posText58 = -1
+                posNumber20 = -1
+            End If
+        ElseIf fileVersion >= 18.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 5
+            posShort03 = 7
+            posByte03 = 9
+            posShort02 = 10
+            posText29 = 12
+            posNumber04 = 13
+            posDate13 = 17
+            posText27 = 21
+            posNumber10 = 37
+            posText23 = 41
+            posAmount01 = 72
+            posText39 = 84
+            posFlag10 = 105
+            posFlag11 = 106
+            posFlag13 = 107
+            posFlag01 = 108
+            posDate02 = 109
+            posText41 = 113
+            posNumber13 = 122
+            posShort07 = 126
+            posNumber14 = 128
+            posFlag06 = 132
+            posShort08 = 133
+            posFlag15 = 135
+            posText30 = 136
+            posText22 = 167
+            posDate05 = 176
+            posNumber07 = 180
+            posText32 = 184
+            posText02 = 224
+            posText03 = 255
+            posText17 = 286
+            posText50 = 307
+            posText61 = 310
+            posText18 = 323
+            posText35 = 339
+            posFlag09 = 360
+            posNumber11 = 362
+            posText36 = 366
+            posDate03 = 387
+            posDate06 = 391
+            posAmount04 = 395
+            posText59 = 407
+            posDate07 = 447
+            posFlag08 = 451
+            posFlag04 = 452
+            posNumber15 = 453
+            posText46 = 457
+            posText42 = 497
+            posText43 = 528
+            posText44 = 559
+            posText47 = 580
+            posText48 = 583
+            posText45 = 596
+            posText38 = 612
+            posText49 = 633
+            posText37 = 654
+            posDate12 = 675
+            posText31 = 679
+            posNumber09 = 700
+            posNumber08 = 704
+            posText34 = 708
+            posFlag16 = 729
+            posText20 = 730
+            posDate08 = 751
+            posFlag02 = 755
+            posFlag05 = 756
+            posDate04 = 757
+            posText26 = 761
+            posText01 = 772
+            posShort04 = 794
+            posAmount05 = 796
+            posAmount02 = 808
+            posDate09 = 820
+            posShort09 = 824
+            posRateBase = 826
+            posText33 = 1066
+            posNumber19 = 3067
+            posNumber05 = 3071
+            posText13 = 3075
+            posText06 = 3115
+            posText07 = 3146
+            posText09 = 3177
+            posText14 = 3198
+            posText16 = 3201
+            posText11 = 3214
+            posReserved = -1
+            posText15 = 3230
+            posText19 = 3246
+            posDate01 = 3277
+            posText08 = 3281
+            posShort01 = 3288
+            posText10 = 3290
+            posDate10 = 3419
+            posAmount03 = 3423
+            posText28 = 3435
+            posText51 = 5436
+            posFlag12 = 5597
+            posNumber03 = 5598
+            posNumber02 = 5602
+            posText56 = 5606
+            posText55 = 5609
+            posNumber17 = 5643
+            posText53 = 5647
+            posText52 = 5657
+            posText54 = 5688
+            posText57 = 5710
+            posText58 = 5775
+            posDate11 = 5796
+            posText40 = 5800
+            posFlag03 = 5821
+            posText24 = 5825
+            posText25 = 5843
+            posLineBase = 5853
+            posNumber06 = 6165
+            posByte01 = 6169
+            posNumber16 = 6170
+            posText21 = 6174
+            posText04 = 6195
+            posNumber20 = 6210
+            posFlag14 = 6214
+            posShort05 = 6215
+            posText60 = 6217
+        ElseIf fileVersion >= 13.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 5
+            posShort03 = 7
+            posByte03 = 9
+            posShort02 = -1
+            posText29 = 10
+            posNumber04 = 11
+            posDate13 = 15
+            posText27 = 19
+            posNumber10 = 35
+            posText23 = 39
+            posAmount01 = 70
+            posText39 = 82
+            posFlag10 = 103
+            posFlag11 = 104
+            posFlag13 = 105
+            posFlag01 = 106
+            posDate02 = 107
+            posText41 = 111
+            posNumber13 = 120
+            posShort07 = 124
+            posNumber14 = 126
+            posFlag06 = 130
+            posShort08 = 131
+            posFlag15 = 133
+            posText30 = 134
+            posText22 = 165
+            posDate05 = 174
+            posNumber07 = 178
+            posText32 = 182
+            posText02 = 222
+            posText03 = 253
+            posText17 = 284
+            posText50 = 305
+            posText61 = 308
+            posText18 = 321
+            posText35 = 337
+            posFlag09 = 358
+            posNumber11 = 360
+            posText36 = 364
+            posDate03 = 385
+            posDate06 = 389
+            posAmount04 = 393
+            posText59 = 405
+            posDate07 = 445
+            posFlag08 = 449
+            posFlag04 = 450
+            posNumber15 = 451
+            posText46 = 455
+            posText42 = 495
+            posText43 = 526
+            posText44 = 557
+            posText47 = 578
+            posText48 = 581
+            posText45 = 594
+            posText38 = 610
+            posText49 = 631
+            posText37 = 652
+            posDate12 = 673
+            posText31 = 677
+            posNumber09 = 698
+            posNumber08 = 702
+            posText34 = 706
+            posFlag16 = 727
+            posText20 = 728
+            posDate08 = 749
+            posFlag02 = 753
+            posFlag05 = 754
+            posDate04 = 755
+            posText26 = 759
+            posText01 = 770
+            posShort04 = 792
+            posAmount05 = 794
+            posAmount02 = 806
+            posDate09 = 818
+            posShort09 = 822
+            posRateBase = 824
+            posText33 = 1064
+            posNumber19 = 3065
+            posNumber05 = 3069
+            posText13 = 3073
+            posText06 = 3113
+            posText07 = 3144
+            posText09 = 3175
+            posText14 = 3196
+            posText16 = 3199
+            posText11 = 3212
+            posReserved = 3228
+            posText15 = -1
+            posText19 = -1
+            posDate01 = 3259
+            posText08 = 3263
+            posShort01 = 3270
+            posText10 = 3272
+            posDate10 = 3401
+            posAmount03 = 3405
+            posText28 = 3417
+            posText51 = 5418
+            posFlag12 = 5579
+            posNumber03 = 5580
+            posNumber02 = 5584
+            posText56 = 5588
+            posText55 = 5591
+            posNumber17 = 5625
+            posText53 = 5629
+            posText52 = 5639
+            posText54 = 5670
+            posText57 = 5692
+            posText58 = 5757
+            posDate11 = 5778
+            posText40 = 5782
+            posFlag03 = 5803
+            posText24 = 5807
+            posText25 = 5825
+            posLineBase = 5835
+            posNumber06 = 6147
+            posByte01 = 6151
+            posNumber16 = 6152
+            posText21 = 6156
+            posText04 = 6177
+            posNumber20 = 6192
+            posFlag14 = 6196
+            ' Short05 appears at version 16 and Text60 at 17; both are -1 earlier.
+            If fileVersion >= 16.0 Then
+                posShort05 = 6197
+            Else
+                posShort05 = -1
+            End If
+            If fileVersion >= 17.0 Then
+                posText60 = 6199
+            Else
+                posText60 = -1
+            End If
+        ElseIf fileVersion >= 11.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 5
+            posShort03 = 7
+            posByte03 = 9
+            posShort02 = -1
+            posText29 = 10
+            posNumber04 = 11
+            posDate13 = 15
+            posText27 = 19
+            posNumber10 = 35
+            posText23 = 39
+            posAmount01 = 70
+            posText39 = 78
+            posFlag10 = 99
+            posFlag11 = 100
+            posFlag13 = 101
+            posFlag01 = 102
+            posDate02 = 103
+            posText41 = 107
+            posNumber13 = 116
+            posShort07 = 120
+            posNumber14 = 122
+            posFlag06 = 126
+            posShort08 = 127
+            posFlag15 = 129
+            posText30 = 130
+            posText22 = 161
+            posDate05 = 170
+            posNumber07 = 174
+            posText32 = 178
+            posText02 = 218
+            posText03 = 249
+            posText17 = 280
+            posText50 = 301
+            posText61 = 304
+            posText18 = 317
+            posText35 = 333
+            posFlag09 = 354
+            posNumber11 = 356
+            posText36 = 360
+            posDate03 = 381
+            posDate06 = 385
+            posAmount04 = 389
+            posText59 = 397
+            posDate07 = 437
+            posFlag08 = 441
+            posFlag04 = 442
+            posNumber15 = 443
+            posText46 = 447
+            posText42 = 487
+            posText43 = 518
+            posText44 = 549
+            posText47 = 570
+            posText48 = 573
+            posText45 = 586
+            posText38 = 602
+            posText49 = 623
+            posText37 = 644
+            posDate12 = 665
+            posText31 = -1
+            posNumber09 = -1
+            posNumber08 = -1
+            posText34 = 706
+            posFlag16 = 690
+            posText20 = 691
+            posDate08 = 712
+            posFlag02 = 716
+            posFlag05 = -1
+            posDate04 = -1
+            posText26 = -1
+            posText01 = -1
+            posShort04 = 717
+            posAmount05 = 719
+            posAmount02 = 727
+            posDate09 = 735
+            posShort09 = 739
+            posRateBase = 741
+            posText33 = 901
+            posNumber19 = 2902
+            posNumber05 = 2906
+            posText13 = 2910
+            posText06 = 2950
+            posText07 = 2981
+            posText09 = 3012
+            posText14 = 3033
+            posText16 = 3036
+            posText11 = 3049
+            posReserved = 3065
+            posText15 = -1
+            posText19 = -1
+            posDate01 = 3096
+            posText08 = 3100
+            posShort01 = 3107
+            posText10 = 3109
+            posDate10 = 3238
+            posAmount03 = 3242
+            posText28 = 3250
+            posText51 = 5251
+            posFlag12 = 5412
+            posNumber03 = -1
+            posNumber02 = -1
+            posText56 = -1
+            posText55 = -1
+            posNumber17 = -1
+            posText53 = -1
+            posText52 = -1
+            posText54 = -1
+            posText57 = -1
+            posText58 = -1
+            posDate11 = 5608
+            posText40 = 5612
+            posFlag03 = 5633
+            posText24 = 5637
+            posText25 = 5655
+            posLineBase = 5665
+            posNumber06 = 5945
+            posByte01 = 5949
+            ' Number16 is present from 11.5. Text21, Text04 and Number20 are present from 12.
+            If fileVersion >= 11.5 Then
+                posNumber16 = 5950
+            Else
+                posNumber16 = -1
+            End If
+            If fileVersion >= 12.0 Then
+                posText21 = 5954
+                posText04 = 5975
+                posNumber20 = 5990
+            Else
+                posText21 = -1
+                posText04 = -1
+                posNumber20 = -1
+            End If
+            posShort05 = -1
+            posText60 = -1
+        ElseIf fileVersion >= 10.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 5
+            posShort03 = 7
+            posByte03 = 9
+            posShort02 = -1
+            posText29 = 10
+            posNumber04 = 11
+            posDate13 = 32
+            posText27 = 5642
+            posNumber10 = 36
+            posText23 = 40
+            posAmount01 = 71
+            posText39 = 79
+            posFlag10 = 100
+            posFlag11 = 101
+            posFlag13 = 102
+            posFlag01 = 103
+            posDate02 = 104
+            posText41 = 108
+            posNumber13 = 117
+            posShort07 = 121
+            posNumber14 = -1
+            posFlag06 = 144
+            posShort08 = 145
+            posFlag15 = 147
+            posText30 = 148
+            posText22 = 179
+            posDate05 = 188
+            posNumber07 = -1
+            posText32 = 208
+            posText02 = 248
+            posText03 = 279
+            posText17 = 310
+            posText50 = 331
+            posText61 = 334
+            posText18 = 347
+            posText35 = 363
+            posFlag09 = 384
+            posNumber11 = 386
+            posText36 = 390
+            posDate03 = 411
+            posDate06 = 415
+            posAmount04 = 419
+            posText59 = 427
+            posDate07 = 467
+            posFlag08 = 471
+            posFlag04 = 472
+            posNumber15 = 473
+            posText46 = 477
+            posText42 = 517
+            posText43 = 548
+            posText44 = 579
+            posText47 = 600
+            posText48 = 603
+            posText45 = 616
+            posText38 = 632
+            posText49 = 653
+            posText37 = 674
+            posDate12 = 695
+            posText31 = -1
+            posNumber09 = -1
+            posNumber08 = -1
+            posText34 = 699
+            posFlag16 = 720
+            posText20 = 721
+            posDate08 = 742
+            posFlag02 = 746
+            posFlag05 = -1
+            posDate04 = -1
+            posText26 = -1
+            posText01 = -1
+            posShort04 = 747
+            posAmount05 = 749
+            posAmount02 = 757
+            posDate09 = 765
+            posShort09 = 769
+            posRateBase = 771
+            posText33 = 931
+            posNumber19 = 2932
+            posNumber05 = 2936
+            posText13 = 2940
+            posText06 = 2980
+            posText07 = 3011
+            posText09 = 3042
+            posText14 = 3063
+            posText16 = 3066
+            posText11 = 3079
+            posReserved = 3095
+            posText15 = -1
+            posText19 = -1
+            posDate01 = 3126
+            posText08 = 3130
+            posShort01 = 3137
+            posText10 = 3139
+            posDate10 = 3268
+            posAmount03 = 3272
+            posText28 = 3280
+            posText51 = 5281
+            posFlag12 = 5442
+            posNumber03 = -1
+            posNumber02 = -1
+            posText56 = -1
+            posText55 = -1
+            posNumber17 = -1
+            posText53 = -1
+            posText52 = -1
+            posText54 = -1
+            posText57 = -1
+            posText58 = -1
+            posDate11 = 5638
+            posText40 = 5658
+            posFlag03 = -1
+            posText24 = -1
+            posText25 = -1
+            ' -10000 rather than -1. Line offsets add (line - 1) * lineStride and a sub-offset of
+            ' up to 74 to this base, so a base of -1 would land on real positions such as 73.
+            ' -10000 keeps the sum negative as long as three line steps plus 74 stay under 10000.
+            posLineBase = -10000
+            posNumber06 = -1
+            posByte01 = -1
+            posNumber16 = -1
+            posText21 = -1
+            posText04 = -1
+            posNumber20 = -1
+            posShort05 = -1
+            posText60 = -1
+        ElseIf fileVersion >= 9.0 Then
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 3
+            posShort03 = 5
+            posByte03 = 7
+            posShort02 = -1
+            posText29 = 8
+            posNumber04 = 13
+            posDate13 = 30
+            posText27 = -1
+            posNumber10 = 34
+            posText23 = 38
+            posAmount01 = 69
+            posText39 = 77
+            posFlag10 = 98
+            posFlag11 = 99
+            posFlag13 = 100
+            posFlag01 = 101
+            posDate02 = 102
+            posText41 = 106
+            posNumber13 = 115
+            posShort07 = 119
+            posNumber14 = -1
+            posFlag06 = 142
+            posShort08 = 143
+            posFlag15 = 145
+            posText30 = 146
+            posText22 = 177
+            posDate05 = 186
+            posNumber07 = -1
+            posText32 = 206
+            posText02 = 246
+            posText03 = 277
+            posText17 = 308
+            posText50 = 329
+            posText61 = 332
+            posText18 = 345
+            posText35 = 361
+            posFlag09 = 382
+            posNumber11 = 384
+            posText36 = 388
+            posDate03 = 409
+            posDate06 = 413
+            posAmount04 = 417
+            posText59 = 425
+            posDate07 = 465
+            posFlag08 = 469
+            posFlag04 = 470
+            posNumber15 = 471
+            posText46 = 475
+            posText42 = 515
+            posText43 = 546
+            posText44 = 577
+            posText47 = 598
+            posText48 = 601
+            posText45 = 614
+            posText38 = 630
+            posText49 = 651
+            posText37 = 672
+            posDate12 = 693
+            posText31 = -1
+            posNumber09 = -1
+            posNumber08 = -1
+            posText34 = 697
+            posFlag16 = 718
+            posText20 = 719
+            posDate08 = 740
+            posFlag02 = 744
+            posFlag05 = -1
+            posDate04 = -1
+            posText26 = -1
+            posText01 = -1
+            posShort04 = 745
+            posAmount05 = 747
+            posAmount02 = 755
+            posDate09 = 763
+            posShort09 = 767
+            posRateBase = 769
+            posText33 = 929
+            posNumber19 = 2930
+            posNumber05 = 2934
+            posText13 = 2938
+            posText06 = 2980
+            posText07 = 3009
+            posText09 = 3040
+            posText14 = 3061
+            posText16 = 3064
+            posText11 = 3077
+            posReserved = 3093
+            posText15 = -1
+            posText19 = -1
+            posDate01 = 3124
+            posText08 = 3128
+            posShort01 = 3135
+            posText10 = 3137
+            posDate10 = 3266
+            posAmount03 = 3270
+            posText28 = 3278
+            posText51 = -1
+            posFlag12 = -1
+            posNumber03 = -1
+            posNumber02 = -1
+            posText56 = -1
+            posText55 = -1
+            posNumber17 = -1
+            posText53 = -1
+            posText52 = -1
+            posText54 = -1
+            posText57 = -1
+            posText58 = -1
+            posDate11 = 5638
+            posText40 = 5658
+            posFlag03 = -1
+            posText24 = -1
+            posText25 = -1
+            ' Same far-negative line base as version 10, for the same reason.
+            posLineBase = -10000
+            posNumber06 = -1
+            posByte01 = -1
+            posNumber16 = -1
+            posText21 = -1
+            posText04 = -1
+            posNumber20 = -1
+            posShort05 = -1
+            posText60 = -1
+        Else
+            posByte02 = 0
+            posNumber18 = 1
+            posShort06 = 3
+            posShort03 = 5
+            posByte03 = 7
+            posShort02 = -1
+            posText29 = 8
+            posNumber04 = 13
+            posDate13 = 30
+            posText27 = -1
+            posNumber10 = 34
+            posText23 = 38
+            posAmount01 = 69
+            posText39 = 77
+            posFlag10 = 98
+            posFlag11 = 99
+            posFlag13 = 100
+            posFlag01 = 101
+            posDate02 = 102
+            posText41 = 106
+            posNumber13 = 115
+            posShort07 = 119
+            posNumber14 = -1
+            posFlag06 = 142
+            posShort08 = 143
+            posFlag15 = 145
+            posText30 = 146
+            posText22 = 177
+            posDate05 = -1
+            posNumber07 = -1
+            posText32 = 186
+            posText02 = 217
+            posText03 = 248
+            posText17 = 279
+            posText50 = 300
+            posText61 = 303
+            posText18 = 316
+            posText35 = 332
+            posFlag09 = 353
+            posNumber11 = 355
+            posText36 = 359
+            posDate03 = 380
+            posDate06 = 384
+            posAmount04 = 388
+            posText59 = 396
+            posDate07 = 436
+            posFlag08 = 440
+            posFlag04 = 441
+            posNumber15 = 442
+            posText46 = 446
+            posText42 = 477
+            posText43 = 508
+            posText44 = 539
+            posText47 = 560
+            posText48 = 563
+            posText45 = 576
+            posText38 = -1
+            posText49 = 592
+            posText37 = 613
+            posDate12 = 634
+            posText31 = -1
+            posNumber09 = -1
+            posNumber08 = -1
+            posText34 = 638
+            posFlag16 = 659
+            posText20 = 660
+            posDate08 = 681
+            posFlag02 = 685
+            posFlag05 = -1
+            posDate04 = -1
+            posText26 = -1
+            posText01 = -1
+            posShort04 = 686
+            posAmount05 = 688
+            posAmount02 = 696
+            posDate09 = 704
+            posShort09 = 708
+            posRateBase = 710
+            posText33 = 870
+            posNumber19 = 2871
+            posNumber05 = 2875
+            ' The group from Text13 to Date10 exists only from 8.02; below that, every field in it
+            ' is -1.
+            If fileVersion >= 8.02 Then
+                posText13 = 2879
+                posText06 = 2919
+                posText07 = 2950
+                posText09 = 2981
+                posText14 = 3004
+                posText16 = 3007
+                posText11 = 3020
+                posReserved = 3036
+                posText15 = -1
+                posText19 = -1
+                posDate01 = 3067
+                posText08 = 3071
+                posShort01 = 3078
+                posText10 = 3080
+                posDate10 = 3209
+            Else
+                posText13 = -1
+                posText06 = -1
+                posText07 = -1
+                posText09 = -1
+                posText14 = -1
+                posText16 = -1
+                posText11 = -1
+                posReserved = -1
+                posText15 = -1
+                posText19 = -1
+                posDate01 = -1
+                posText08 = -1
+                posShort01 = -1
+                posText10 = -1
+                posDate10 = -1
+            End If
+            posAmount03 = -1
+            posText28 = -1
+            posText51 = -1
+            posFlag12 = -1
+            posNumber03 = -1
+            posNumber02 = -1
+            posText56 = -1
+            posText55 = -1
+            posNumber17 = -1
+            posText53 = -1
+            posText52 = -1
+            posText54 = -1
+            posText57 = -1
+            posText58 = -1
+            posDate11 = 5638
+            posText40 = 5658
+            posFlag03 = -1
+            posText24 = -1
+            posText25 = -1
+            posLineBase = -10000
+            posNumber06 = -1
+            posByte01 = -1
+            posNumber16 = -1
+            posText21 = -1
+            posText04 = -1
+            posNumber20 = -1
+            posShort05 = -1
+            posText60 = -1
+        End If
+        ' Inside a line, the flag takes 4 bytes at 0, the short 2 bytes at 4, and the name starts
+        ' at 6. From version 26, the name is 49 bytes and the label 25 (6 + 49 = 55, 55 + 25 =
+        ' 80). Before that they are 18 and 10 bytes (6 + 18 = 24, 24 + 10 = 34). The text is 16
+        ' bytes in both layouts (80 to 96, 34 to 50).
+        If fileVersion >= 26.0 Then
+            posLineFlag = 0
+            posLineShort = 4
+            posLineName = 6
+            posLineLabel = 55
+            posLineText = 80
+            posLineAmount = 96
+            ' From version 26, the line's amount and double are 20 bytes each (96 to 116 to 136),
+            ' matching the 20-byte amounts of versions 19 and up.
+            posLineDouble = 116
+            posLineInt = 136
+        ElseIf fileVersion >= 13.0 Then
+            posLineFlag = 0
+            posLineShort = 4
+            posLineName = 6
+            posLineLabel = 24
+            posLineText = 34
+            posLineAmount = 50
+            ' Here the amount and double are 12 bytes each (50 to 62 to 74).
+            posLineDouble = 62
+            posLineInt = 74
+        Else
+            posLineFlag = 0
+            posLineShort = 4
+            posLineName = 6
+            posLineLabel = 24
+            posLineText = 34
+            posLineAmount = 50
+            posLineDouble = 62
+            posLineInt = 74
+        End If
+        ' rateStride equals the amount width of the band: 20 bytes from version 19, 12 from 13,
+        ' and 8 below 13.
+        If fileVersion >= 19.0 Then
+            rateStride = 20
+        ElseIf fileVersion >= 13.0 Then
+            rateStride = 12
+        Else
+            rateStride = 8
+        End If
+    End Sub
+
+End Class

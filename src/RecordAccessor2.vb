@@ -1,0 +1,727 @@
+''' <summary>
+''' The three GUIDs are the class, interface and event identifiers that COM clients use to find this
+''' class. Changing any of them breaks clients built against the old ones.
+''' </summary>
+<ComClass("5E798DB5-E851-4437-A45D-CA23513AFC6F", "2AC9EE46-6573-48ef-89C4-E4F512950259", "D369960B-014E-4d1c-A195-B9797AD851B1")>
+Public NotInheritable Class RecordAccessor2
+    'Wrapper for the peek and put functions of one record buffer.
+
+    Private recordIndex As Short
+    Private fileVersion As Double
+    Private lineBaseOffset As Short
+    Private extraOffset As Short
+    Private sequenceOffset As Short
+    Private shortArrayOffset As Short
+    Private flagArrayOffset As Short
+    Private counterOffset As Short
+    Private statusOffset As Short
+    Private serialOffset As Short
+    Private activeOffset As Short
+    Private categoryOffset As Short
+    Private createdOffset As Short
+    Private nameOffset As Short
+    Private pathOffset As Short
+    Private optionFlagArrayOffset As Short
+    Private headerOffset As Short
+    Private textItemArrayOffset As Short
+    Private enabledOffset As Short
+    Private lengthOffset As Short
+    Private indexOffset As Short
+    Private countOffset As Short
+    Private totalOffset As Short
+    Private limitOffset As Short
+    Private typeOffset As Short
+    Private startedOffset As Short
+    Private updatedOffset As Short
+    Private expiresOffset As Short
+    Private dateColumnOffset As Short
+    Private priorityOffset As Short
+    Private levelOffset As Short
+    Private totalCountOffset As Short
+    Private lockedOffset As Short
+    Private stageOffset As Short
+    Private checkedOffset As Short
+    Private selectedOffset As Short
+    Private codeOffset As Short
+    Private visibleOffset As Short
+    Private readOnlyOffset As Short
+    Private hiddenOffset As Short
+    Private deletedOffset As Short
+    Private lineIntOffset As Short
+    Private lineLabelOffset As Short
+    Private lineTextOffset As Short
+    Private lineSize As Short
+
+    ''' <summary>
+    ''' COM creation needs a public parameterless constructor, so keep this one.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    ''' <summary>
+    ''' This must succeed before any property is used, because until then every offset is 0. A
+    ''' negative handle returns False and leaves the version and offsets as they were.
+    ''' </summary>
+    Public Function TrySelectRecord(ByVal handle As Short) As Boolean
+        recordIndex = handle
+        If recordIndex < 0 Then
+            Return False
+        End If
+        ' The version is read only here. After choosing another record, or after the record's
+        ' version changes, call this again.
+        fileVersion = RecordStore.Records(recordIndex).Version
+        SetOffsets()
+        Return True
+    End Function
+
+    Public Function Clear() As Short
+        RecordStore.ClearRecord(recordIndex)
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' There are five line slots, numbered 1 to 5, of 17 bytes each. For slot 3 in a version 16
+    ''' file, the 11-character label starts at 578 + 2 * 17 + 4 = 616. Files before version 11 have
+    ''' no line slots: the getter returns an empty string and the setter does nothing.
+    ''' </summary>
+    Public Property SetLabel(ByVal index As Short) As String
+        Get
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                Return RecordStore.PeekString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, 11)
+            End If
+            Return String.Empty
+        End Get
+        Set(ByVal value As String)
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                RecordStore.PokeString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, value, 11)
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' This uses the same slot layout as SetLabel, with the Integer at the start of the slot. Slot
+    ''' 2 in a version 16 file is at 578 + 17 = 595. Before version 11 this reads 0.
+    ''' </summary>
+    Public Property SetIntValue(ByVal index As Short) As Integer
+        Get
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                Return RecordStore.PeekInteger(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset)
+            End If
+            Return 0
+        End Get
+        Set(ByVal value As Integer)
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                RecordStore.Poke(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset, value)
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The 2-character text is the last part of a slot, at 15 and 16.
+    ''' </summary>
+    Public Property SetText(ByVal index As Short) As String
+        Get
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                Return RecordStore.PeekString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, 2)
+            End If
+            Return String.Empty
+        End Get
+        Set(ByVal value As String)
+            Dim slot As Short = RecordStore.Clamp(1, 5, index)
+            If fileVersion >= 11 Then
+                RecordStore.PokeString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, value, 2)
+            End If
+        End Set
+    End Property
+
+    Public Property SetSequence() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, sequenceOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, sequenceOffset, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There are fifteen Short values, numbered 0 to 14, two bytes each. In a version 16 file they
+    ''' fill 38 to 67, just before deletedOffset at 68.
+    ''' </summary>
+    Public Property SetShortValue(ByVal index As Short) As Short
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            Return RecordStore.PeekShort(recordIndex, shortArrayOffset + slot * 2S)
+        End Get
+        Set(ByVal value As Short)
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            RecordStore.PokeShort(recordIndex, shortArrayOffset + slot * 2S, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There are fifteen one-byte flags, numbered 0 to 14. In a version 16 file they fill 80 to 94,
+    ''' ending where enabledOffset begins at 95.
+    ''' </summary>
+    Public Property SetFlagValue(ByVal index As Short) As Boolean
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            Return RecordStore.PeekBoolean(recordIndex, flagArrayOffset + slot)
+        End Get
+        Set(ByVal value As Boolean)
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            RecordStore.Poke(recordIndex, flagArrayOffset + slot, value)
+        End Set
+    End Property
+
+    Public Property SetCounter() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, counterOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, counterOffset, value)
+        End Set
+    End Property
+
+    Public Property SetStatus() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, statusOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, statusOffset, value)
+        End Set
+    End Property
+
+    Public Property SetSerial() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, serialOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, serialOffset, value)
+        End Set
+    End Property
+
+    Public Property SetActive() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, activeOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, activeOffset, value)
+        End Set
+    End Property
+
+    Public Property SetCategory() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, categoryOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, categoryOffset, value)
+        End Set
+    End Property
+
+    Public Property SetCreated() As Date
+        Get
+            Return RecordStore.PeekDate(recordIndex, createdOffset)
+        End Get
+        Set(ByVal value As Date)
+            RecordStore.Poke(recordIndex, createdOffset, value)
+        End Set
+    End Property
+
+    Public Property SetName() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, nameOffset, 6)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, nameOffset, value, 6)
+        End Set
+    End Property
+
+    Public Property SetPath() As String
+        Get
+            Return RecordStore.PeekText(recordIndex, pathOffset)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.Poke(recordIndex, pathOffset, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There are fifteen one-byte flags, at 663 to 677 in a version 16 file. They come directly
+    ''' after the five line slots (578 + 5 * 17 = 663) and before extraOffset at 678.
+    ''' </summary>
+    Public Property SetOptionFlag(ByVal index As Short) As Boolean
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            Return RecordStore.PeekBoolean(recordIndex, optionFlagArrayOffset + slot)
+        End Get
+        Set(ByVal value As Boolean)
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            RecordStore.Poke(recordIndex, optionFlagArrayOffset + slot, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There are fifteen 6-character items, numbered 0 to 14. In a version 16 file they run from
+    ''' 432 to 432 + 15 * 6 = 522, where nameOffset starts.
+    ''' </summary>
+    Public Property SetTextItem(ByVal index As Short) As String
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            Return RecordStore.PeekString(recordIndex, textItemArrayOffset + slot * 6S, 6)
+        End Get
+        Set(ByVal value As String)
+            Dim slot As Short = RecordStore.Clamp(0, 14, index)
+            RecordStore.PokeString(recordIndex, textItemArrayOffset + slot * 6S, value, 6)
+        End Set
+    End Property
+
+    Public Property SetEnabled() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, enabledOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, enabledOffset, value)
+        End Set
+    End Property
+
+    Public Property SetLength() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, lengthOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, lengthOffset, value)
+        End Set
+    End Property
+
+    Public Property SetIndex() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, indexOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, indexOffset, value)
+        End Set
+    End Property
+
+    Public Property SetCount() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, countOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, countOffset, value)
+        End Set
+    End Property
+
+    Public Property SetTotal() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, totalOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, totalOffset, value)
+        End Set
+    End Property
+
+    Public Property SetLimit() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, limitOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, limitOffset, value)
+        End Set
+    End Property
+
+    Public Property SetType() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, typeOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, typeOffset, value)
+        End Set
+    End Property
+
+    Public Property SetStarted() As Date
+        Get
+            Return RecordStore.PeekDate(recordIndex, startedOffset)
+        End Get
+        Set(ByVal value As Date)
+            RecordStore.Poke(recordIndex, startedOffset, value)
+        End Set
+    End Property
+
+    Public Property SetUpdated() As Date
+        Get
+            Return RecordStore.PeekDate(recordIndex, updatedOffset)
+        End Get
+        Set(ByVal value As Date)
+            RecordStore.Poke(recordIndex, updatedOffset, value)
+        End Set
+    End Property
+
+    Public Property SetExpires() As Date
+        Get
+            Return RecordStore.PeekDate(recordIndex, expiresOffset)
+        End Get
+        Set(ByVal value As Date)
+            RecordStore.Poke(recordIndex, expiresOffset, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' There are forty-two columns, numbered 0 to 41, of 8 bytes each: the time part is at +0
+    ''' (SetTimeColumn) and the date part at +4. In a version 16 file the last column ends at 96 +
+    ''' 42 * 8 = 432, the start of the text items.
+    ''' </summary>
+    Public Property SetDateColumn(ByVal index As Short) As Date
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 41, index)
+            Return RecordStore.PeekDate(recordIndex, dateColumnOffset + slot * 8S + 4S)
+        End Get
+        Set(ByVal value As Date)
+            Dim slot As Short = RecordStore.Clamp(0, 41, index)
+            RecordStore.Poke(recordIndex, dateColumnOffset + slot * 8S + 4S, value)
+        End Set
+    End Property
+
+    Public Property SetTimeColumn(ByVal index As Short) As Date
+        Get
+            Dim slot As Short = RecordStore.Clamp(0, 41, index)
+            Return RecordStore.PeekDate(recordIndex, dateColumnOffset + slot * 8S)
+        End Get
+        Set(ByVal value As Date)
+            Dim slot As Short = RecordStore.Clamp(0, 41, index)
+            RecordStore.Poke(recordIndex, dateColumnOffset + slot * 8S, value)
+        End Set
+    End Property
+
+    Public Property SetPriority() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, priorityOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, priorityOffset, value)
+        End Set
+    End Property
+
+    Public Property SetLevel() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, levelOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, levelOffset, value)
+        End Set
+    End Property
+
+    Public Property SetTotalCount() As Integer
+        Get
+            Return RecordStore.PeekInteger(recordIndex, totalCountOffset)
+        End Get
+        Set(ByVal value As Integer)
+            RecordStore.Poke(recordIndex, totalCountOffset, value)
+        End Set
+    End Property
+
+    Public Property SetLocked() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, lockedOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, lockedOffset, value)
+        End Set
+    End Property
+
+    Public Property SetStage() As Short
+        Get
+            Return RecordStore.PeekShort(recordIndex, stageOffset)
+        End Get
+        Set(ByVal value As Short)
+            RecordStore.PokeShort(recordIndex, stageOffset, value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Any non-zero stored value reads as True. True is written as 1 for files below version 14 and
+    ''' as -1 from version 14 on, so the written value must follow fileVersion.
+    ''' </summary>
+    Public Property SetChecked() As Boolean
+        Get
+            Dim stored As Short = RecordStore.PeekShort(recordIndex, checkedOffset)
+            If stored = 0 Then
+                Return False
+            End If
+            Return True
+        End Get
+        Set(ByVal value As Boolean)
+            If value Then
+                If fileVersion < 14 Then
+                    RecordStore.PokeShort(recordIndex, checkedOffset, 1)
+                Else
+                    RecordStore.PokeShort(recordIndex, checkedOffset, -1)
+                End If
+            Else
+                RecordStore.PokeShort(recordIndex, checkedOffset, 0)
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' This follows the same storage rule as SetChecked: non-zero reads True, and True writes 1
+    ''' before version 14 and -1 from 14 on.
+    ''' </summary>
+    Public Property SetSelected() As Boolean
+        Get
+            Dim stored As Short = RecordStore.PeekShort(recordIndex, selectedOffset)
+            If stored = 0 Then
+                Return False
+            End If
+            Return True
+        End Get
+        Set(ByVal value As Boolean)
+            If value Then
+                If fileVersion < 14 Then
+                    RecordStore.PokeShort(recordIndex, selectedOffset, 1)
+                Else
+                    RecordStore.PokeShort(recordIndex, selectedOffset, -1)
+                End If
+            Else
+                RecordStore.PokeShort(recordIndex, selectedOffset, 0)
+            End If
+        End Set
+    End Property
+
+    Public Property SetCode() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, codeOffset, 8)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, codeOffset, value, 8)
+        End Set
+    End Property
+
+    Public Property SetVisible() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, visibleOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, visibleOffset, value)
+        End Set
+    End Property
+
+    Public Property SetReadOnly() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, readOnlyOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, readOnlyOffset, value)
+        End Set
+    End Property
+
+    Public Property SetHidden() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, hiddenOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, hiddenOffset, value)
+        End Set
+    End Property
+
+    Public Property SetDeleted() As Boolean
+        Get
+            Return RecordStore.PeekBoolean(recordIndex, deletedOffset)
+        End Get
+        Set(ByVal value As Boolean)
+            RecordStore.Poke(recordIndex, deletedOffset, value)
+        End Set
+    End Property
+
+    'Sets the field offsets for the version of the data file.
+    Private Sub SetOffsets()
+        ' There are four layouts: version 16 and up, 14 up to 16, 11 up to 14, and everything
+        ' older. Each branch assigns every offset, so selecting a record of another version leaves
+        ' nothing from the previous layout. A new field must be set in all four branches.
+        If fileVersion >= 16 Then
+            headerOffset = 0
+            pathOffset = 2
+            countOffset = 18
+            codeOffset = 22
+            categoryOffset = 30
+            typeOffset = 32
+            indexOffset = 34
+            shortArrayOffset = 38
+            deletedOffset = 68
+            hiddenOffset = 69
+            priorityOffset = 70
+            statusOffset = 72
+            readOnlyOffset = 74
+            visibleOffset = 75
+            selectedOffset = 76
+            checkedOffset = 77
+            flagArrayOffset = 80
+            enabledOffset = 95
+            dateColumnOffset = 96
+            textItemArrayOffset = 432
+            nameOffset = 522
+            ' The spacing here gives four bytes per Integer and per Date field and one byte per
+            ' Boolean. For example, totalCount is at 528, limit at 532, and locked at 552 with
+            ' sequence at 553.
+            totalCountOffset = 528
+            limitOffset = 532
+            expiresOffset = 536
+            updatedOffset = 540
+            startedOffset = 544
+            totalOffset = 548
+            lockedOffset = 552
+            sequenceOffset = 553
+            activeOffset = 557
+            createdOffset = 558
+            counterOffset = 562
+            serialOffset = 566
+            levelOffset = 570
+            stageOffset = 572
+            lengthOffset = 574
+            ' The line slots start here and take 5 * 17 = 85 bytes, up to 663.
+            lineBaseOffset = 578
+            optionFlagArrayOffset = 663
+            extraOffset = 678
+        ElseIf fileVersion >= 14 Then
+            headerOffset = 0
+            pathOffset = 2
+            countOffset = 18
+            codeOffset = 22
+            categoryOffset = 28
+            typeOffset = 150
+            indexOffset = 352
+            shortArrayOffset = 356
+            deletedOffset = 386
+            hiddenOffset = 387
+            priorityOffset = 420
+            statusOffset = 422
+            readOnlyOffset = 424
+            visibleOffset = 425
+            selectedOffset = 426
+            checkedOffset = 428
+            flagArrayOffset = 430
+            enabledOffset = 445
+            dateColumnOffset = 446
+            textItemArrayOffset = 782
+            nameOffset = 872
+            totalCountOffset = 878
+            limitOffset = 882
+            expiresOffset = 886
+            updatedOffset = 890
+            startedOffset = 894
+            totalOffset = 898
+            lockedOffset = 902
+            sequenceOffset = 903
+            activeOffset = 907
+            createdOffset = 908
+            counterOffset = 912
+            serialOffset = 916
+            levelOffset = 920
+            stageOffset = 922
+            lengthOffset = 924
+            lineBaseOffset = 928
+            optionFlagArrayOffset = -10000
+            extraOffset = -1
+        ElseIf fileVersion >= 11 Then
+            headerOffset = 0
+            pathOffset = -1
+            countOffset = -1
+            codeOffset = 2
+            categoryOffset = 8
+            typeOffset = 130
+            indexOffset = 332
+            shortArrayOffset = 336
+            deletedOffset = 366
+            hiddenOffset = 367
+            priorityOffset = 400
+            statusOffset = 402
+            readOnlyOffset = 404
+            visibleOffset = 405
+            selectedOffset = 406
+            checkedOffset = 408
+            flagArrayOffset = 410
+            enabledOffset = 425
+            dateColumnOffset = 426
+            textItemArrayOffset = 762
+            nameOffset = 852
+            totalCountOffset = 858
+            limitOffset = 862
+            expiresOffset = 866
+            updatedOffset = 870
+            startedOffset = 874
+            totalOffset = 878
+            lockedOffset = 882
+            sequenceOffset = 883
+            activeOffset = 887
+            createdOffset = 888
+            counterOffset = 892
+            serialOffset = 896
+            levelOffset = 900
+            stageOffset = 902
+            lengthOffset = 904
+            lineBaseOffset = 908
+            optionFlagArrayOffset = -10000
+            extraOffset = -1
+        Else
+            headerOffset = 0
+            pathOffset = -1
+            countOffset = -1
+            codeOffset = 2
+            categoryOffset = 8
+            typeOffset = 130
+            indexOffset = -1
+            shortArrayOffset = 348
+            deletedOffset = 378
+            hiddenOffset = 379
+            priorityOffset = 412
+            statusOffset = 414
+            readOnlyOffset = 416
+            visibleOffset = 417
+            selectedOffset = 418
+            checkedOffset = 420
+            flagArrayOffset = 422
+            enabledOffset = 437
+            dateColumnOffset = 438
+            textItemArrayOffset = 774
+            nameOffset = 864
+            totalCountOffset = -1
+            limitOffset = 886
+            expiresOffset = 890
+            updatedOffset = 894
+            startedOffset = 898
+            totalOffset = 902
+            lockedOffset = 906
+            sequenceOffset = 907
+            activeOffset = 923
+            createdOffset = 924
+            counterOffset = -1
+            serialOffset = -1
+            levelOffset = -1
+            stageOffset = -1
+            lengthOffset = -1
+            lineBaseOffset = -10000
+            optionFlagArrayOffset = -10000
+            extraOffset = -1
+        End If
+
+        ' Each line slot holds an Integer at 0 to 3, an 11-character label at 4 to 14 and a
+        ' 2-character text at 15 and 16, giving 17 bytes. Older files get -1 and a size of 0, and
+        ' the line properties skip them by checking the version.
+        If fileVersion >= 11 Then
+            lineIntOffset = 0
+            lineLabelOffset = 4
+            lineTextOffset = 15
+            lineSize = 17
+        Else
+            lineIntOffset = -1
+            lineLabelOffset = -1
+            lineTextOffset = -1
+            lineSize = 0
+        End If
+    End Sub
+End Class
