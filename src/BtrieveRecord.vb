@@ -85,7 +85,7 @@ Public NotInheritable Class BtrieveRecord
         If FileNumber < 0 Then
             Return False
         End If
-        Major = da.Files(FileNumber).Version
+        Major = RecordStore.Files(FileNumber).Version
         SetOffsets()
         Return True
     End Function
@@ -95,13 +95,13 @@ Public NotInheritable Class BtrieveRecord
     ''' </summary>
     Public Function Reset() As Short
         'Initialize any variables here before the data is used.
-        da.ClearRecord(FileNumber)
+        RecordStore.ClearRecord(FileNumber)
 
-        da.PutField(FileNumber, nPrimaryAmount, 0.0)
-        da.PutField(FileNumber, nSecondaryAmount, 0.0)
-        da.PutField(FileNumber, nBalance, 0.0)
-        da.PutField(FileNumber, nTotal, 0.0)
-        da.PutField(FileNumber, nRate, 0.0)
+        RecordStore.SetDouble(FileNumber, nPrimaryAmount, 0.0)
+        RecordStore.SetDouble(FileNumber, nSecondaryAmount, 0.0)
+        RecordStore.SetDouble(FileNumber, nBalance, 0.0)
+        RecordStore.SetDouble(FileNumber, nTotal, 0.0)
+        RecordStore.SetDouble(FileNumber, nRate, 0.0)
 
         Dim slotIndex As Short
         ' Slots 0 to 41, 42 in all, the same range SetSlotAmount and SetSlotTotal accept. For
@@ -109,8 +109,8 @@ Public NotInheritable Class BtrieveRecord
         For slotIndex = 0 To 41
             ' The offsets are Short, so the sum is converted back to Short. The largest, 1890,
             ' fits.
-            da.PutField(FileNumber, CType(nSlotAmount + (slotIndex * nSlotSize), Short), 0.0)
-            da.PutField(FileNumber, CType(nSlotTotal + (slotIndex * nSlotSize), Short), 0.0)
+            RecordStore.SetDouble(FileNumber, CType(nSlotAmount + (slotIndex * nSlotSize), Short), 0.0)
+            RecordStore.SetDouble(FileNumber, CType(nSlotTotal + (slotIndex * nSlotSize), Short), 0.0)
         Next
 
         Return 0
@@ -119,46 +119,46 @@ Public NotInheritable Class BtrieveRecord
         Get
             ' This is a fixed 26-byte field. At version 21 it runs from 2264 to 2290, where Number
             ' starts.
-            Return da.GetString(FileNumber, nRecordName, 26)
+            Return RecordStore.GetString(FileNumber, nRecordName, 26)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nRecordName, Value, 26)
+            RecordStore.SetString(FileNumber, nRecordName, Value, 26)
         End Set
     End Property
 
     Public Property IsActive() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsActive)
+            Return RecordStore.GetBoolean(FileNumber, nIsActive)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsActive, Value)
+            RecordStore.SetBoolean(FileNumber, nIsActive, Value)
         End Set
     End Property
 
     Public Property Code() As String
         Get
-            Return da.GetString(FileNumber, nCode, 21)
+            Return RecordStore.GetString(FileNumber, nCode, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nCode, Value, 21)
+            RecordStore.SetString(FileNumber, nCode, Value, 21)
         End Set
     End Property
 
     Public Property PrimaryAmount() As Double
         Get
-            Return da.GetDouble(FileNumber, nPrimaryAmount)
+            Return RecordStore.GetDouble(FileNumber, nPrimaryAmount)
         End Get
         Set(ByVal Value As Double)
-            da.PutField(FileNumber, nPrimaryAmount, Value)
+            RecordStore.SetDouble(FileNumber, nPrimaryAmount, Value)
         End Set
     End Property
 
     Public Property SecondaryAmount() As Double
         Get
-            Return da.GetDouble(FileNumber, nSecondaryAmount)
+            Return RecordStore.GetDouble(FileNumber, nSecondaryAmount)
         End Get
         Set(ByVal Value As Double)
-            da.PutField(FileNumber, nSecondaryAmount, Value)
+            RecordStore.SetDouble(FileNumber, nSecondaryAmount, Value)
         End Set
     End Property
 
@@ -170,122 +170,122 @@ Public NotInheritable Class BtrieveRecord
             ' The value from CheckIndex is used as a 1-based index, and each entry is 41 bytes. At
             ' version 21, index 3 starts at 2017 + 2 * 41 = 2099, and the five entries end at
             ' 2222, where Subtitle begins.
-            position = da.CheckIndex(1, 5, e) - 1
-            Return da.GetString(FileNumber, nIndexedText + CShort(position * 41), 41)
+            position = RecordStore.Clamp(1, 5, e) - 1
+            Return RecordStore.GetString(FileNumber, nIndexedText + CShort(position * 41), 41)
 
         End Get
         Set(ByVal Value As String)
             Dim position As Short
 
-            position = da.CheckIndex(1, 5, e) - 1
-            da.PutField(FileNumber, nIndexedText + CShort(position * 41), Value, 41)
+            position = RecordStore.Clamp(1, 5, e) - 1
+            RecordStore.SetString(FileNumber, nIndexedText + CShort(position * 41), Value, 41)
 
 
         End Set
     End Property
     Public Property KeyOne() As Integer
         Get
-            Return da.GetInteger(FileNumber, nKeyOne)
+            Return RecordStore.GetInteger(FileNumber, nKeyOne)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nKeyOne, Value)
+            RecordStore.SetInteger(FileNumber, nKeyOne, Value)
         End Set
     End Property
 
     Public Property KeyTwo() As Integer
         Get
-            Return da.GetInteger(FileNumber, nKeyTwo)
+            Return RecordStore.GetInteger(FileNumber, nKeyTwo)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nKeyTwo, Value)
+            RecordStore.SetInteger(FileNumber, nKeyTwo, Value)
         End Set
     End Property
 
 
     Public Property ShortValue() As Short
         Get
-            Return da.GetShort(FileNumber, nShortValue)
+            Return RecordStore.GetShort(FileNumber, nShortValue)
         End Get
         Set(ByVal Value As Short)
-            da.PutShort(FileNumber, nShortValue, Value)
+            RecordStore.PutShort(FileNumber, nShortValue, Value)
         End Set
     End Property
 
     Public Property Balance() As Double
         Get
-            Return da.GetDouble(FileNumber, nBalance)
+            Return RecordStore.GetDouble(FileNumber, nBalance)
         End Get
         Set(ByVal Value As Double)
-            da.PutField(FileNumber, nBalance, Value)
+            RecordStore.SetDouble(FileNumber, nBalance, Value)
         End Set
     End Property
 
 
     Public Property IsLocked() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsLocked)
+            Return RecordStore.GetBoolean(FileNumber, nIsLocked)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsLocked, Value)
+            RecordStore.SetBoolean(FileNumber, nIsLocked, Value)
         End Set
     End Property
 
     Public Property IsClosed() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsClosed)
+            Return RecordStore.GetBoolean(FileNumber, nIsClosed)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsClosed, Value)
+            RecordStore.SetBoolean(FileNumber, nIsClosed, Value)
         End Set
     End Property
 
 
     Public Property Description() As String
         Get
-            Return da.GetString(FileNumber, nDescription, 65)
+            Return RecordStore.GetString(FileNumber, nDescription, 65)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nDescription, Value, 65)
+            RecordStore.SetString(FileNumber, nDescription, Value, 65)
         End Set
     End Property
 
 
     Public Property FirstCount() As Integer
         Get
-            Return da.GetInteger(FileNumber, nFirstCount)
+            Return RecordStore.GetInteger(FileNumber, nFirstCount)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nFirstCount, Value)
+            RecordStore.SetInteger(FileNumber, nFirstCount, Value)
         End Set
     End Property
 
 
     Public Property Reference() As String
         Get
-            Return da.GetString(FileNumber, nReference, 21)
+            Return RecordStore.GetString(FileNumber, nReference, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nReference, Value, 21)
+            RecordStore.SetString(FileNumber, nReference, Value, 21)
         End Set
     End Property
 
     Public Property SecondCount() As Integer
         Get
-            Return da.GetInteger(FileNumber, nSecondCount)
+            Return RecordStore.GetInteger(FileNumber, nSecondCount)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nSecondCount, Value)
+            RecordStore.SetInteger(FileNumber, nSecondCount, Value)
         End Set
     End Property
 
 
     Public Property ThirdCount() As Integer
         Get
-            Return da.GetInteger(FileNumber, nThirdCount)
+            Return RecordStore.GetInteger(FileNumber, nThirdCount)
         End Get
 
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nThirdCount, Value)
+            RecordStore.SetInteger(FileNumber, nThirdCount, Value)
 
         End Set
     End Property
@@ -293,96 +293,96 @@ Public NotInheritable Class BtrieveRecord
         Get
             ' Memo is read with GetText and no length. Its offset differs by version, and it has
             ' none before version 9.
-            Return da.GetText(FileNumber, nMemo)
+            Return RecordStore.GetText(FileNumber, nMemo)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nMemo, Value)
+            RecordStore.SetString(FileNumber, nMemo, Value)
         End Set
     End Property
     Public Property IsPosted() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsPosted)
+            Return RecordStore.GetBoolean(FileNumber, nIsPosted)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsPosted, Value)
+            RecordStore.SetBoolean(FileNumber, nIsPosted, Value)
         End Set
     End Property
 
     Public Property Total() As Double
         Get
-            Return da.GetDouble(FileNumber, nTotal)
+            Return RecordStore.GetDouble(FileNumber, nTotal)
         End Get
         Set(ByVal Value As Double)
-            da.PutField(FileNumber, nTotal, Value)
+            RecordStore.SetDouble(FileNumber, nTotal, Value)
         End Set
     End Property
     Public Property CreatedDate() As DateTime
         Get
-            Return da.GetDate(FileNumber, nCreatedDate)
+            Return RecordStore.GetDate(FileNumber, nCreatedDate)
         End Get
         Set(ByVal Value As DateTime)
-            da.PutField(FileNumber, nCreatedDate, Value)
+            RecordStore.PutDate(FileNumber, nCreatedDate, Value)
         End Set
     End Property
 
     Public Property Rate() As Double
         Get
-            Return da.GetDouble(FileNumber, nRate)
+            Return RecordStore.GetDouble(FileNumber, nRate)
         End Get
         Set(ByVal Value As Double)
-            da.PutField(FileNumber, nRate, Value)
+            RecordStore.SetDouble(FileNumber, nRate, Value)
         End Set
     End Property
     Public Property ModifiedDate() As DateTime
         Get
-            Return da.GetDate(FileNumber, nModifiedDate)
+            Return RecordStore.GetDate(FileNumber, nModifiedDate)
         End Get
         Set(ByVal Value As DateTime)
-            da.PutField(FileNumber, nModifiedDate, Value)
+            RecordStore.PutDate(FileNumber, nModifiedDate, Value)
         End Set
     End Property
 
 
     Public Property Sequence() As Integer
         Get
-            Return da.GetInteger(FileNumber, nSequence)
+            Return RecordStore.GetInteger(FileNumber, nSequence)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nSequence, Value)
+            RecordStore.SetInteger(FileNumber, nSequence, Value)
         End Set
     End Property
     Public Property Identifier() As String
         Get
             ' Identifier is stored as a Long and converted to and from text. Only layouts from
             ' version 24.2 give it an offset; earlier ones assign -1.
-            Return da.LongToText(da.GetLong(FileNumber, nIdentifier))
+            Return RecordStore.LongToText(RecordStore.GetValue(FileNumber, nIdentifier))
         End Get
         Set(ByVal Value As String)
 
             Dim packed As Long
 
             ' TextToLong fills packed by reference, and that value is what gets written.
-            Call da.TextToLong(Value, packed)
-            da.PutField(FileNumber, nIdentifier, packed)
+            Call RecordStore.TextToLong(Value, packed)
+            RecordStore.PutValue(FileNumber, nIdentifier, packed)
 
         End Set
     End Property
 
     Public Property FlagsValue() As Short
         Get
-            Return da.GetShort(FileNumber, nFlagsValue)
+            Return RecordStore.GetShort(FileNumber, nFlagsValue)
         End Get
         Set(ByVal Value As Short)
-            da.PutShort(FileNumber, nFlagsValue, Value)
+            RecordStore.PutShort(FileNumber, nFlagsValue, Value)
 
         End Set
     End Property
     Public Property Notes() As String
         Get
-            Return da.GetString(FileNumber, nNotes, 256)
+            Return RecordStore.GetString(FileNumber, nNotes, 256)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nNotes, Value, 256)
+            RecordStore.SetString(FileNumber, nNotes, Value, 256)
         End Set
     End Property
     ''' <summary>
@@ -393,55 +393,55 @@ Public NotInheritable Class BtrieveRecord
         Get
             Dim position As Short
 
-            position = da.CheckIndex(0, 41, e)
+            position = RecordStore.Clamp(0, 41, e)
 
-            Return da.GetDouble(FileNumber, nSlotAmount + (position * nSlotSize))
+            Return RecordStore.GetDouble(FileNumber, nSlotAmount + (position * nSlotSize))
         End Get
         Set(ByVal Value As Double)
             Dim position As Short
 
-            position = da.CheckIndex(0, 41, e)
-            da.PutField(FileNumber, nSlotAmount + (position * nSlotSize), Value)
+            position = RecordStore.Clamp(0, 41, e)
+            RecordStore.SetDouble(FileNumber, nSlotAmount + (position * nSlotSize), Value)
         End Set
     End Property
     Public Property Ordinal() As Integer
         Get
-            Return da.GetInteger(FileNumber, nOrdinal)
+            Return RecordStore.GetInteger(FileNumber, nOrdinal)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nOrdinal, Value)
+            RecordStore.SetInteger(FileNumber, nOrdinal, Value)
         End Set
     End Property
     Public Property Level() As Integer
         Get
-            Return da.GetInteger(FileNumber, nLevel)
+            Return RecordStore.GetInteger(FileNumber, nLevel)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nLevel, Value)
+            RecordStore.SetInteger(FileNumber, nLevel, Value)
         End Set
     End Property
     Public Property IsPending() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsPending)
+            Return RecordStore.GetBoolean(FileNumber, nIsPending)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsPending, Value)
+            RecordStore.SetBoolean(FileNumber, nIsPending, Value)
         End Set
     End Property
     Public Property Prefix() As String
         Get
-            Return da.GetString(FileNumber, nPrefix, 16)
+            Return RecordStore.GetString(FileNumber, nPrefix, 16)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nPrefix, Value, 16)
+            RecordStore.SetString(FileNumber, nPrefix, Value, 16)
         End Set
     End Property
     Public Property Slot() As Integer
         Get
-            Return da.GetInteger(FileNumber, nSlot)
+            Return RecordStore.GetInteger(FileNumber, nSlot)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nSlot, Value)
+            RecordStore.SetInteger(FileNumber, nSlot, Value)
 
         End Set
     End Property
@@ -455,76 +455,76 @@ Public NotInheritable Class BtrieveRecord
         Get
             Dim position As Short
 
-            position = da.CheckIndex(0, 41, e)
+            position = RecordStore.Clamp(0, 41, e)
 
-            Return da.GetDouble(FileNumber, nSlotTotal + (position * nSlotSize))
+            Return RecordStore.GetDouble(FileNumber, nSlotTotal + (position * nSlotSize))
         End Get
         Set(ByVal Value As Double)
             Dim position As Short
 
-            position = da.CheckIndex(0, 41, e)
-            da.PutField(FileNumber, nSlotTotal + (position * nSlotSize), Value)
+            position = RecordStore.Clamp(0, 41, e)
+            RecordStore.SetDouble(FileNumber, nSlotTotal + (position * nSlotSize), Value)
         End Set
     End Property
 
     Public Property Index() As Integer
         Get
-            Return da.GetInteger(FileNumber, nIndex)
+            Return RecordStore.GetInteger(FileNumber, nIndex)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nIndex, Value)
+            RecordStore.SetInteger(FileNumber, nIndex, Value)
         End Set
     End Property
     Public Property Label() As String
         Get
-            Return da.GetString(FileNumber, nLabel, 21)
+            Return RecordStore.GetString(FileNumber, nLabel, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nLabel, Value, 21)
+            RecordStore.SetString(FileNumber, nLabel, Value, 21)
         End Set
     End Property
     Public Property ShortCode() As Short
         Get
-            Return da.GetShort(FileNumber, nShortCode)
+            Return RecordStore.GetShort(FileNumber, nShortCode)
         End Get
         Set(ByVal Value As Short)
-            da.PutShort(FileNumber, nShortCode, Value)
+            RecordStore.PutShort(FileNumber, nShortCode, Value)
         End Set
     End Property
 
     Public Property Tag() As String
         Get
-            Return da.GetString(FileNumber, nTag, 21)
+            Return RecordStore.GetString(FileNumber, nTag, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nTag, Value, 21)
+            RecordStore.SetString(FileNumber, nTag, Value, 21)
         End Set
     End Property
     Public Property Title() As String
         Get
-            Return da.GetString(FileNumber, nTitle, 21)
+            Return RecordStore.GetString(FileNumber, nTitle, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nTitle, Value, 21)
+            RecordStore.SetString(FileNumber, nTitle, Value, 21)
         End Set
     End Property
 
     Public Property Subtitle() As String
         Get
-            Return da.GetString(FileNumber, nSubtitle, 21)
+            Return RecordStore.GetString(FileNumber, nSubtitle, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nSubtitle, Value, 21)
+            RecordStore.SetString(FileNumber, nSubtitle, Value, 21)
         End Set
     End Property
 
 
     Public Property StatusCode() As Short
         Get
-            Return da.GetShort(FileNumber, nStatusCode)
+            Return RecordStore.GetShort(FileNumber, nStatusCode)
         End Get
         Set(ByVal Value As Short)
-            da.PutShort(FileNumber, nStatusCode, Value)
+            RecordStore.PutShort(FileNumber, nStatusCode, Value)
         End Set
     End Property
     ''' <summary>
@@ -567,76 +567,76 @@ Public NotInheritable Class BtrieveRecord
     End Property
     Public Property RunningCounter() As Integer
         Get
-            Return da.GetInteger(FileNumber, nRunningCounter)
+            Return RecordStore.GetInteger(FileNumber, nRunningCounter)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nRunningCounter, Value)
+            RecordStore.SetInteger(FileNumber, nRunningCounter, Value)
         End Set
     End Property
 
     Public Property IsEnabled() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsEnabled)
+            Return RecordStore.GetBoolean(FileNumber, nIsEnabled)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsEnabled, Value)
+            RecordStore.SetBoolean(FileNumber, nIsEnabled, Value)
         End Set
     End Property
     Public Property IsReadOnly() As Boolean
         Get
-            Return da.GetBoolean(FileNumber, nIsReadOnly)
+            Return RecordStore.GetBoolean(FileNumber, nIsReadOnly)
         End Get
         Set(ByVal Value As Boolean)
-            da.PutField(FileNumber, nIsReadOnly, Value)
+            RecordStore.SetBoolean(FileNumber, nIsReadOnly, Value)
         End Set
     End Property
     Public Property Category() As String
         Get
-            Return da.GetString(FileNumber, nCategory, 21)
+            Return RecordStore.GetString(FileNumber, nCategory, 21)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nCategory, Value, 21)
+            RecordStore.SetString(FileNumber, nCategory, Value, 21)
         End Set
     End Property
     Public Property Number() As Integer
         Get
-            Return da.GetInteger(FileNumber, nNumber)
+            Return RecordStore.GetInteger(FileNumber, nNumber)
         End Get
         Set(ByVal Value As Integer)
-            da.PutField(FileNumber, nNumber, Value)
+            RecordStore.SetInteger(FileNumber, nNumber, Value)
         End Set
     End Property
     Public Property Comment() As String
         Get
             ' The length comes from nCommentLength, so it varies with the file version.
-            Return da.GetString(FileNumber, nComment, nCommentLength)
+            Return RecordStore.GetString(FileNumber, nComment, nCommentLength)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nComment, Value, nCommentLength)
+            RecordStore.SetString(FileNumber, nComment, Value, nCommentLength)
         End Set
     End Property
     Public Property Timestamp() As DateTime
         Get
-            Return da.GetDate(FileNumber, nTimestamp)
+            Return RecordStore.GetDate(FileNumber, nTimestamp)
         End Get
         Set(ByVal Value As DateTime)
-            da.PutField(FileNumber, nTimestamp, Value)
+            RecordStore.PutDate(FileNumber, nTimestamp, Value)
         End Set
     End Property
     Public Property Owner() As String
         Get
-            Return da.GetString(FileNumber, nOwner, 9)
+            Return RecordStore.GetString(FileNumber, nOwner, 9)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nOwner, Value, 9)
+            RecordStore.SetString(FileNumber, nOwner, Value, 9)
         End Set
     End Property
     Public Property Extra() As String
         Get
-            Return da.GetString(FileNumber, nExtra, 256)
+            Return RecordStore.GetString(FileNumber, nExtra, 256)
         End Get
         Set(ByVal Value As String)
-            da.PutField(FileNumber, nExtra, Value, 256)
+            RecordStore.SetString(FileNumber, nExtra, Value, 256)
         End Set
     End Property
 

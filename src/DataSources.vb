@@ -31,10 +31,10 @@ Friend Module RecordImporter
         InfoFilePath = String.Empty
         Dim lastID As String = String.Empty
 
-        res = recordCollection.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.id(), 0)
+        res = recordCollection.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.QueueFileName(), 0)
         ' Statuses are compared with values from keyReference rather than literal numbers.
-        If (res <> keyReference.ec()) Then
-            Dim message As String = StringTable.uj(1208419858) & fileNames.id() & StringTable.uj(1208424956) & CStr(res)
+        If (res <> keyReference.StatusOk()) Then
+            Dim message As String = StringTable.GetString(1208419858) & fileNames.QueueFileName() & StringTable.GetString(1208424956) & CStr(res)
             ' References are cleared and collected before throwing, so nothing created above stays
             ' referenced once the exception leaves.
             recordCollection = Nothing
@@ -43,9 +43,9 @@ Friend Module RecordImporter
             GC.Collect()
             Throw New ApplicationException(message)
         End If
-        res = recordCopy.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.ik(), -2)
-        If (res <> keyReference.ec()) Then
-            Dim message As String = StringTable.uj(1208419858) & fileNames.ik() & StringTable.uj(1208424956) & CStr(res)
+        res = recordCopy.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.CodeFileName(), -2)
+        If (res <> keyReference.StatusOk()) Then
+            Dim message As String = StringTable.GetString(1208419858) & fileNames.CodeFileName() & StringTable.GetString(1208424956) & CStr(res)
             recordCopy = Nothing
             recordCollection = Nothing
             fileNames = Nothing
@@ -53,55 +53,55 @@ Friend Module RecordImporter
             GC.Collect()
             Throw New ApplicationException(message)
         End If
-        queue.ec(recordCollection.fd())
-        accessor.ec(recordCopy.fd())
+        queue.ec(recordCollection.FileHandle())
+        accessor.ec(recordCopy.FileHandle())
 
         If Options.up Then
-            infoFile = New ReportWriter(StringTable.uj(1208424938), StringTable.uj(1208424896))
+            infoFile = New ReportWriter(StringTable.GetString(1208424938), StringTable.GetString(1208424896))
             InfoFilePath = infoFile.GetFilePath()
             infoFile.WriteHeader()
             infoFile.WriteLine(String.Empty)
             If applyChanges Then
-                infoFile.WriteLine(StringTable.uj(1208424847))
+                infoFile.WriteLine(StringTable.GetString(1208424847))
             Else
-                infoFile.WriteLine(StringTable.uj(1208424765))
+                infoFile.WriteLine(StringTable.GetString(1208424765))
             End If
             infoFile.WriteLine(String.Empty)
         End If
 
-        res = recordCollection.ew(0, 0)
+        res = recordCollection.GetFirst(0, 0)
 
         ' Iteration ends only at the status equal to keyReference.fc(). Any other status that is
         ' not keyReference.ec() is counted as a failure, and the scan moves on.
-        Do Until (res = keyReference.fc())
-            If (res <> keyReference.ec()) Then
+        Do Until (res = keyReference.StatusEndOfFile())
+            If (res <> keyReference.StatusOk()) Then
                 failures = failures + 1
             Else
-                recordCopy.ec(queue.ec(), 0)
-                res = recordCopy.ee(5, 0)
-                If (res = keyReference.ex()) Then
+                recordCopy.SetKey(queue.ec(), 0)
+                res = recordCopy.GetEqual(5, 0)
+                If (res = keyReference.KeyNotFound()) Then
                     ' The report gets one line per run of consecutive entries with the same
                     ' queue.ec() value, but Result counts every matching entry. Result can
                     ' therefore exceed the number of reported lines.
                     If Options.up AndAlso queue.ec() <> lastID Then
-                        infoFile.WriteLine(StringTable.uj(1208424715) & queue.ec())
+                        infoFile.WriteLine(StringTable.GetString(1208424715) & queue.ec())
                         lastID = queue.ec()
                     End If
 
                     If applyChanges Then
-                        res = recordCollection.ew()
-                        If (res <> keyReference.ec()) Then
+                        res = recordCollection.Delete()
+                        If (res <> keyReference.StatusOk()) Then
                             failures = failures + 1
                         End If
                     End If
                     Result = Result + 1
                 End If
             End If
-            res = recordCollection.fc(0, 0)
+            res = recordCollection.GetNext(0, 0)
         Loop
 
-        recordCopy.ee()
-        recordCollection.ee()
+        recordCopy.Close()
+        recordCollection.Close()
         recordCopy = Nothing
         recordCollection = Nothing
         accessor = Nothing
@@ -112,7 +112,7 @@ Friend Module RecordImporter
 
         If Options.up Then
             infoFile.WriteLine(String.Empty)
-            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()
             infoFile = Nothing
             ' The report is opened only when something was counted and the file exists.
@@ -124,7 +124,7 @@ Friend Module RecordImporter
         ' Failures are raised only after the report is closed and opened, so the report is kept.
         ' Result is not returned in that case.
         If failures <> 0 Then
-            Throw New ApplicationException(CStr(failures) & StringTable.uj(1208419893))
+            Throw New ApplicationException(CStr(failures) & StringTable.GetString(1208419893))
         End If
 
         Return Result
@@ -149,53 +149,53 @@ Friend Module MarkedLineCleaner
         infoFile = Nothing
         Dim InfoFilePath As String = String.Empty
 
-        res = recordCollection.ec(RecordStore.bbn & StringTable.uj(1208422469), 0)
+        res = recordCollection.Open(RecordStore.DataPath & StringTable.GetString(1208422469), 0)
         If (res = 0) Then
-            lineReader.ec(recordCollection.fd())
+            lineReader.ec(recordCollection.FileHandle())
 
             If Options.up Then
-                infoFile = New ReportWriter(StringTable.uj(1208422449), StringTable.uj(1208422418))
+                infoFile = New ReportWriter(StringTable.GetString(1208422449), StringTable.GetString(1208422418))
                 InfoFilePath = infoFile.GetFilePath()
                 infoFile.WriteHeader()
                 infoFile.WriteLine(String.Empty)
                 If applyChanges Then
-                    infoFile.WriteLine(StringTable.uj(1208423396))
+                    infoFile.WriteLine(StringTable.GetString(1208423396))
                 Else
-                    infoFile.WriteLine(StringTable.uj(1208423311))
+                    infoFile.WriteLine(StringTable.GetString(1208423311))
                 End If
                 infoFile.WriteLine(String.Empty)
             End If
 
-            res = recordCollection.ew(0)
+            res = recordCollection.GetFirst(0)
 
             ' Any nonzero status ends the scan.
             Do While (res = 0)
                 Dim lineText As String = lineReader.ez()
                 ' Or evaluates both sides, and either a leading or a trailing marker is enough.
-                If lineText.StartsWith(StringTable.uj(1208420069)) Or lineText.EndsWith(StringTable.uj(1208420069)) Then
+                If lineText.StartsWith(StringTable.GetString(1208420069)) Or lineText.EndsWith(StringTable.GetString(1208420069)) Then
                     Result = Result + 1
                     If Options.up Then
-                        infoFile.WriteLine(StringTable.uj(1208423257) & lineReader.ez() & StringTable.uj(1208422477))
+                        infoFile.WriteLine(StringTable.GetString(1208423257) & lineReader.ez() & StringTable.GetString(1208422477))
                     End If
                     If applyChanges Then
                         lineReader.ey(lineText.Trim())
-                        res = recordCollection.hx(0, 0)
+                        res = recordCollection.Update(0, 0)
                     End If
                 End If
-                res = recordCollection.ey(0)
+                res = recordCollection.GetNext(0)
             Loop
-            recordCollection.ee()
+            recordCollection.Close()
             lineReader = Nothing
         Else
             ' When the open fails, nothing is scanned, no report is created and 0 is returned.
             ' infoFile stays Nothing, which the check after this block relies on.
-            MsgBox(StringTable.uj(1208423229) & CStr(res))
+            MsgBox(StringTable.GetString(1208423229) & CStr(res))
         End If
         recordCollection = Nothing
 
         If Options.up AndAlso infoFile IsNot Nothing Then
             infoFile.WriteLine(String.Empty)
-            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()
             infoFile = Nothing
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
@@ -239,19 +239,19 @@ Friend Module TableSyncer
         ' value, then the latest type 2 date text and its ec() value.
         summaryTable = New DataTable
         With summaryTable.Columns
-            .Add(StringTable.uj(1208446168), GetType(Integer))
-            .Add(StringTable.uj(1208446150), GetType(String))
-            .Add(StringTable.uj(1208446133), GetType(DateTime))
-            .Add(StringTable.uj(1208423636), GetType(String))
-            .Add(StringTable.uj(1208423614), GetType(Double))
-            .Add(StringTable.uj(1208423590), GetType(String))
-            .Add(StringTable.uj(1208423568), GetType(Double))
+            .Add(StringTable.GetString(1208446168), GetType(Integer))
+            .Add(StringTable.GetString(1208446150), GetType(String))
+            .Add(StringTable.GetString(1208446133), GetType(DateTime))
+            .Add(StringTable.GetString(1208423636), GetType(String))
+            .Add(StringTable.GetString(1208423614), GetType(Double))
+            .Add(StringTable.GetString(1208423590), GetType(String))
+            .Add(StringTable.GetString(1208423568), GetType(Double))
         End With
 
-        res = sourceFile.ec(RecordStore.bbn & StringTable.uj(1208422750), -2)
+        res = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), -2)
         If res = 0 Then
-            sourceRecord.ec(sourceFile.fd())
-            res = sourceFile.ew(1, 0)
+            sourceRecord.ec(sourceFile.FileHandle())
+            res = sourceFile.GetFirst(1, 0)
             Do While res = 0
                 recordType = sourceRecord.ex()
                 ' Only record types 2, 4 and 10 feed the summary. Type 10 contributes key, il()
@@ -262,36 +262,36 @@ Friend Module TableSyncer
                         For rowIndex = 0 To summaryTable.Rows.Count - 1
                             Dim firstDateText As String
                             Dim secondDateText As String
-                            If CInt(summaryTable.Rows(rowIndex)(StringTable.uj(1208446168))) = sourceRecord.ex() Then
+                            If CInt(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446168))) = sourceRecord.ex() Then
                                 found = True
                                 ' The third column keeps the earliest hz() of any type 2, 4 or 10
                                 ' record with this key. The type 4 and type 2 columns keep the
                                 ' value from the latest record of that type. For example, type 4
                                 ' records on day 3 and day 9 leave day 9's ee() value.
-                                If sourceRecord.hz() < CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208446133))) Then
-                                    summaryTable.Rows(rowIndex)(StringTable.uj(1208446133)) = sourceRecord.hz()
+                                If sourceRecord.hz() < CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133))) Then
+                                    summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133)) = sourceRecord.hz()
                                 End If
                                 If recordType = 4 Then
-                                    firstDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)))
+                                    firstDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)))
                                     ' The date columns are String so that an empty string can mean
                                     ' no record of this type has been seen yet. Once set, the text
                                     ' is read back with CDate for comparison.
                                     If firstDateText = String.Empty Then
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423614)) = sourceRecord.ee()
-                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208423636))) Then
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423636)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423614)) = sourceRecord.ee()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.ee()
+                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.ee()
                                     End If
                                 End If
                                 If recordType = 2 Then
-                                    secondDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)))
+                                    secondDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)))
                                     If secondDateText = String.Empty Then
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423568)) = sourceRecord.ec()
-                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.uj(1208423590))) Then
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423590)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.uj(1208423568)) = sourceRecord.ec()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.ec()
+                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.hz()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.ec()
                                     End If
                                 End If
                                 Exit For
@@ -313,14 +313,14 @@ Friend Module TableSyncer
                         End If
                     End If
                 End If
-                res = sourceFile.fc(1, 0)
+                res = sourceFile.GetNext(1, 0)
             Loop
-            sourceFile.ee()
+            sourceFile.Close()
             sourceRecord = Nothing
             sourceFile = Nothing
         Else
             sourceFile = Nothing
-            MsgBox(StringTable.uj(1208424465) & CStr(res))
+            MsgBox(StringTable.GetString(1208424465) & CStr(res))
             Return 0
         End If
 
@@ -335,59 +335,59 @@ Friend Module TableSyncer
         templateFile = New CacheLookup
         templateRecord = New VersionedRecord
 
-        res = targetFile.ec(RecordStore.bbn & StringTable.uj(1208446107), 0)
+        res = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208446107), 0)
         If res = 0 Then
-            res = templateFile.ec(RecordStore.bbn & StringTable.uj(1208424404), -2)
+            res = templateFile.Open(RecordStore.DataPath & StringTable.GetString(1208424404), -2)
             If res <> 0 Then
-                MsgBox(StringTable.uj(1208418448) & CStr(res))
+                MsgBox(StringTable.GetString(1208418448) & CStr(res))
                 templateFile = Nothing
                 targetFile = Nothing
                 Return 0
             End If
-            targetRecord.ec(targetFile.fd())
-            templateRecord.ec(templateFile.fd())
+            targetRecord.ec(targetFile.FileHandle())
+            templateRecord.ec(templateFile.FileHandle())
 
             If Options.up Then
-                infoFile = New ReportWriter(StringTable.uj(1208446089), StringTable.uj(1208446068))
+                infoFile = New ReportWriter(StringTable.GetString(1208446089), StringTable.GetString(1208446068))
                 InfoFilePath = infoFile.GetFilePath()
                 infoFile.WriteHeader()
                 infoFile.WriteLine(String.Empty)
                 If applyChanges Then
-                    infoFile.WriteLine(StringTable.uj(1208446046))
+                    infoFile.WriteLine(StringTable.GetString(1208446046))
                 Else
-                    infoFile.WriteLine(StringTable.uj(1208446973))
+                    infoFile.WriteLine(StringTable.GetString(1208446973))
                 End If
                 infoFile.WriteLine(String.Empty)
             End If
 
-            templateFile.ec(2, 0)
-            res = templateFile.ee(0, 0)
+            templateFile.SetKey(2, 0)
+            res = templateFile.GetEqual(0, 0)
 
             For i = 0 To summaryTable.Rows.Count - 1
-                targetFile.ec(CInt(summaryTable.Rows(i)(StringTable.uj(1208446168))), 0)
-                res = targetFile.ee(5, 0)
+                targetFile.SetKey(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168))), 0)
+                res = targetFile.GetEqual(5, 0)
                 ' A nonzero status means no target record exists for this key. Only those rows are
                 ' reported and counted.
                 If res <> 0 Then
                     If Options.up Then
-                        infoFile.WriteLine(StringTable.uj(1208424348) & CStr(targetRecord.hy()) & StringTable.uj(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.uj(1208446168)))) & StringTable.uj(1208446873) & CStr(summaryTable.Rows(i)(StringTable.uj(1208446150))))
+                        infoFile.WriteLine(StringTable.GetString(1208424348) & CStr(targetRecord.hy()) & StringTable.GetString(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168)))) & StringTable.GetString(1208446873) & CStr(summaryTable.Rows(i)(StringTable.GetString(1208446150))))
                     End If
                     If applyChanges Then
                         targetRecord.ec()
                         row = summaryTable.Rows(i)
-                        targetRecord.Number(CInt(row(StringTable.uj(1208446168))))
-                        targetRecord.Category(StringTable.uj(1208424348) & CStr(targetRecord.hy()))
-                        targetRecord.Comment(CStr(row(StringTable.uj(1208446150))))
-                        targetRecord.Timestamp(CDate(row(StringTable.uj(1208446133))))
+                        targetRecord.Number(CInt(row(StringTable.GetString(1208446168))))
+                        targetRecord.Category(StringTable.GetString(1208424348) & CStr(targetRecord.hy()))
+                        targetRecord.Comment(CStr(row(StringTable.GetString(1208446150))))
+                        targetRecord.Timestamp(CDate(row(StringTable.GetString(1208446133))))
                         ' An empty date text leaves that date unset on the new record.
-                        If CStr(row(StringTable.uj(1208423636))) <> String.Empty Then
-                            targetRecord.CreatedDate(CDate(row(StringTable.uj(1208423636))))
+                        If CStr(row(StringTable.GetString(1208423636))) <> String.Empty Then
+                            targetRecord.CreatedDate(CDate(row(StringTable.GetString(1208423636))))
                         End If
-                        targetRecord.Total(CDbl(row(StringTable.uj(1208423614))))
-                        If CStr(row(StringTable.uj(1208423590))) <> String.Empty Then
-                            targetRecord.ModifiedDate(CDate(row(StringTable.uj(1208423590))))
+                        targetRecord.Total(CDbl(row(StringTable.GetString(1208423614))))
+                        If CStr(row(StringTable.GetString(1208423590))) <> String.Empty Then
+                            targetRecord.ModifiedDate(CDate(row(StringTable.GetString(1208423590))))
                         End If
-                        targetRecord.Rate(CDbl(row(StringTable.uj(1208423568))))
+                        targetRecord.Rate(CDbl(row(StringTable.GetString(1208423568))))
                         targetRecord.IsEnabled(True)
                         targetRecord.fc(templateRecord.ez())
                         targetRecord.ee(templateRecord.ex())
@@ -400,8 +400,8 @@ Friend Module TableSyncer
                         targetRecord.ee(templateRecord.ew())
                         targetRecord.IsPosted(False)
                         targetRecord.Label(String.Empty)
-                        targetRecord.ey(targetFile.ec())
-                        res = targetFile.ee(5)
+                        targetRecord.ey(targetFile.GetStamp())
+                        res = targetFile.Insert(5)
                         If res = 0 Then
                             Result = Result + 1
                         End If
@@ -414,28 +414,28 @@ Friend Module TableSyncer
                 End If
             Next
             targetRecord = Nothing
-            targetFile.ee()
+            targetFile.Close()
             targetFile = Nothing
         Else
             targetFile = Nothing
-            MsgBox(StringTable.uj(1208420205) & CStr(res))
+            MsgBox(StringTable.GetString(1208420205) & CStr(res))
             Return 0
         End If
 
         If Options.up Then
             infoFile.WriteLine(String.Empty)
-            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             ' The trailing lines are written only when at least one row was counted.
             If Result > 0 Then
                 infoFile.WriteLine(String.Empty)
-                infoFile.WriteLine(StringTable.uj(1208424332))
-                infoFile.WriteLine(StringTable.uj(1208424257))
-                infoFile.WriteLine(StringTable.uj(1208424185))
-                infoFile.WriteLine(StringTable.uj(1208424112))
-                infoFile.WriteLine(StringTable.uj(1208424045))
-                infoFile.WriteLine(StringTable.uj(1208423975))
-                infoFile.WriteLine(StringTable.uj(1208445409))
-                infoFile.WriteLine(StringTable.uj(1208445339))
+                infoFile.WriteLine(StringTable.GetString(1208424332))
+                infoFile.WriteLine(StringTable.GetString(1208424257))
+                infoFile.WriteLine(StringTable.GetString(1208424185))
+                infoFile.WriteLine(StringTable.GetString(1208424112))
+                infoFile.WriteLine(StringTable.GetString(1208424045))
+                infoFile.WriteLine(StringTable.GetString(1208423975))
+                infoFile.WriteLine(StringTable.GetString(1208445409))
+                infoFile.WriteLine(StringTable.GetString(1208445339))
             End If
             infoFile.Close()
             infoFile = Nothing
@@ -478,72 +478,72 @@ Friend Module PairImporter
         infoFile = Nothing
         Dim InfoFilePath As String = String.Empty
 
-        res = sourceFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abk(), -2)
-        If (res <> keyReference.ec()) Then
+        res = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), -2)
+        If (res <> keyReference.StatusOk()) Then
             sourceFile = Nothing
-            Throw New ApplicationException(StringTable.uj(1208424465) & CStr(res))
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(res))
         End If
-        res = linkFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abl(), -2)
-        If (res <> keyReference.ec()) Then
+        res = linkFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SecondaryFileSuffix(), -2)
+        If (res <> keyReference.StatusOk()) Then
             linkFile = Nothing
-            sourceFile.ee()
+            sourceFile.Close()
             sourceFile = Nothing
-            Throw New ApplicationException(StringTable.uj(1208425895) & CStr(res))
+            Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(res))
         End If
         ' sourceFile and targetFile name the same file, opened with -2 and 0. Lookups and rewrites
         ' go through targetFile and its record, so sourceFile only drives the scan.
-        res = targetFile.ec(RecordStore.bbn & StringTable.uj(1208429051) & fileNames.abk(), 0)
-        sourceRecord.ec(sourceFile.fd())
-        linkRecord.ec(linkFile.fd())
-        targetRecord.ec(targetFile.fd())
+        res = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), 0)
+        sourceRecord.ec(sourceFile.FileHandle())
+        linkRecord.ec(linkFile.FileHandle())
+        targetRecord.ec(targetFile.FileHandle())
 
         If Options.up Then
-            infoFile = New ReportWriter(StringTable.uj(1208443460), StringTable.uj(1208443432))
+            infoFile = New ReportWriter(StringTable.GetString(1208443460), StringTable.GetString(1208443432))
             InfoFilePath = infoFile.GetFilePath()
             infoFile.WriteHeader()
             infoFile.WriteLine(String.Empty)
             If applyChanges Then
-                infoFile.WriteLine(StringTable.uj(1208443402))
+                infoFile.WriteLine(StringTable.GetString(1208443402))
             Else
-                infoFile.WriteLine(StringTable.uj(1208444347))
+                infoFile.WriteLine(StringTable.GetString(1208444347))
             End If
             infoFile.WriteLine(String.Empty)
         End If
 
-        res = sourceFile.ew(1, 0)
+        res = sourceFile.GetFirst(1, 0)
 
         ' Only the status equal to keyReference.fc() ends the scan. Other statuses that are not
         ' keyReference.ec() add a failure and the scan continues.
-        Do Until (res = keyReference.fc())
-            If (res <> keyReference.ec()) Then
+        Do Until (res = keyReference.StatusEndOfFile())
+            If (res <> keyReference.StatusOk()) Then
                 failures = failures + 1
             ElseIf sourceRecord.pv().Length > 0 Then
-                linkFile.ec(sourceRecord.fd(), 0)
-                linkFile.ec(1, 4)
-                res = linkFile.ee(1, 0)
+                linkFile.SetKey(sourceRecord.fd(), 0)
+                linkFile.SetKey(1, 4)
+                res = linkFile.GetEqual(1, 0)
                 ' Steps through the run of link entries until one has a nonzero hy(), the status
                 ' stops matching keyReference.ec(), or hx() no longer equals the source key. Only
                 ' the first entry with a nonzero hy() is used.
-                Do Until linkRecord.hy() <> 0 Or res <> keyReference.ec() Or linkRecord.hx() <> sourceRecord.fd()
-                    res = linkFile.fc(1, 0)
+                Do Until linkRecord.hy() <> 0 Or res <> keyReference.StatusOk() Or linkRecord.hx() <> sourceRecord.fd()
+                    res = linkFile.GetNext(1, 0)
                 Loop
                 ' All three conditions are tested again because the loop also ends when the run is
                 ' exhausted or a read returns another status. In those cases the source entry is
                 ' skipped without counting a failure.
-                If linkRecord.hy() <> 0 And res = keyReference.ec() And linkRecord.hx() = sourceRecord.fd() Then
-                    targetFile.ec(linkRecord.hy(), 0)
-                    res = targetFile.ee(1, 0)
-                    If (res = keyReference.ec()) Then
+                If linkRecord.hy() <> 0 And res = keyReference.StatusOk() And linkRecord.hx() = sourceRecord.fd() Then
+                    targetFile.SetKey(linkRecord.hy(), 0)
+                    res = targetFile.GetEqual(1, 0)
+                    If (res = keyReference.StatusOk()) Then
                         ' The target's qa() is replaced by the source's pv() whenever the two
                         ' differ. A dry run counts the difference without writing.
                         If sourceRecord.pv() <> targetRecord.qa() Then
                             If Options.up Then
-                                infoFile.WriteLine(StringTable.uj(1208425594) & CStr(targetRecord.fd()) & StringTable.uj(1208446694) & CStr(targetRecord.hz()) & StringTable.uj(1208444292) & targetRecord.qa() & StringTable.uj(1208444255) & sourceRecord.pv())
+                                infoFile.WriteLine(StringTable.GetString(1208425594) & CStr(targetRecord.fd()) & StringTable.GetString(1208446694) & CStr(targetRecord.hz()) & StringTable.GetString(1208444292) & targetRecord.qa() & StringTable.GetString(1208444255) & sourceRecord.pv())
                             End If
                             If applyChanges Then
                                 targetRecord.pz(sourceRecord.pv())
-                                res = targetFile.hx(1, 0)
-                                If (res = keyReference.ec()) Then
+                                res = targetFile.Update(1, 0)
+                                If (res = keyReference.StatusOk()) Then
                                     Result = Result + 1
                                 Else
                                     failures = failures + 1
@@ -557,16 +557,16 @@ Friend Module PairImporter
                     End If
                 End If
             End If
-            res = sourceFile.fc(1, 0)
+            res = sourceFile.GetNext(1, 0)
         Loop
 
-        targetFile.ee()
+        targetFile.Close()
         targetRecord = Nothing
         targetFile = Nothing
-        linkFile.ee()
+        linkFile.Close()
         linkRecord = Nothing
         linkFile = Nothing
-        sourceFile.ee()
+        sourceFile.Close()
         sourceRecord = Nothing
         sourceFile = Nothing
         fileNames = Nothing
@@ -574,7 +574,7 @@ Friend Module PairImporter
 
         If Options.up Then
             infoFile.WriteLine(String.Empty)
-            infoFile.WriteLine(StringTable.uj(1208419908) & CStr(Result))
+            infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()
             infoFile = Nothing
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
@@ -584,7 +584,7 @@ Friend Module PairImporter
 
         ' Raised after the report is closed and opened, so the report survives a failed run.
         If failures <> 0 Then
-            Throw New ApplicationException(CStr(failures) & StringTable.uj(1208419893))
+            Throw New ApplicationException(CStr(failures) & StringTable.GetString(1208419893))
         End If
 
         Return Result

@@ -17,7 +17,7 @@ Friend NotInheritable Class ErrorLogger
     ' This and errorPrefix are evaluated outside the Try, so exceptions from them reach the
     ' caller.
     logFolder = Options.us
-    Dim errorPrefix As String = StringTable.uj(1208434713) & Options.us & StringTable.uj(1208435710)
+    Dim errorPrefix As String = StringTable.GetString(1208434713) & Options.us & StringTable.GetString(1208435710)
 
     Try
       ' Create the folder first, because CreateText and AppendText throw if it is missing.
@@ -25,20 +25,20 @@ Friend NotInheritable Class ErrorLogger
         Directory.CreateDirectory(logFolder)
       End If
 
-      If Not File.Exists(logFolder & StringTable.uj(1208435699)) Then
-        writer = File.CreateText(logFolder & StringTable.uj(1208435699))
+      If Not File.Exists(logFolder & StringTable.GetString(1208435699)) Then
+        writer = File.CreateText(logFolder & StringTable.GetString(1208435699))
       Else
-        writer = File.AppendText(logFolder & StringTable.uj(1208435699))
+        writer = File.AppendText(logFolder & StringTable.GetString(1208435699))
       End If
 
       ' CStr formats the timestamp in the current culture, so entries from differently configured
       ' machines differ.
-      writer.WriteLine(StringTable.uj(1208435667) & CStr(timeStamp) & StringTable.uj(1208435643))
-      writer.WriteLine(StringTable.uj(1208435578) & Application.CompanyName)
-      writer.WriteLine(StringTable.uj(1208435562) & productName)
-      writer.WriteLine(StringTable.uj(1208435541) & source)
-      writer.WriteLine(StringTable.uj(1208435520) & location)
-      writer.WriteLine(StringTable.uj(1208435499) & details)
+      writer.WriteLine(StringTable.GetString(1208435667) & CStr(timeStamp) & StringTable.GetString(1208435643))
+      writer.WriteLine(StringTable.GetString(1208435578) & Application.CompanyName)
+      writer.WriteLine(StringTable.GetString(1208435562) & productName)
+      writer.WriteLine(StringTable.GetString(1208435541) & source)
+      writer.WriteLine(StringTable.GetString(1208435520) & location)
+      writer.WriteLine(StringTable.GetString(1208435499) & details)
       writer.Close()
 
       If showMessage Then
@@ -47,7 +47,7 @@ Friend NotInheritable Class ErrorLogger
     Catch ex As Exception
       ' Failures in the Try block are shown here whatever showMessage is, rather than thrown to
       ' the caller.
-      MessageBox.Show(StringTable.uj(1208435478) & source & StringTable.uj(1208418847) & ex.Message, productName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+      MessageBox.Show(StringTable.GetString(1208435478) & source & StringTable.GetString(1208418847) & ex.Message, productName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
     Finally
       GC.Collect()
     End Try

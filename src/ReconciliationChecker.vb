@@ -25,65 +25,65 @@ Module ReconciliationChecker
 
         ' A failed query throws ApplicationException instead of showing a message and returning 0,
         ' so callers must handle it.
-        status = lookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.abk(), 0)
-        If status <> server.ec() Then
+        status = lookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.PrimaryFileSuffix(), 0)
+        If status <> server.StatusOk() Then
             lookup = Nothing
             secondaryServer = Nothing
             server = Nothing
             Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
         End If
-        status = entryLookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.abl(), -2)
-        If status <> server.ec() Then
+        status = entryLookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.SecondaryFileSuffix(), -2)
+        If status <> server.StatusOk() Then
             ' The first lookup was opened successfully, so ee() is called on it before throwing.
-            lookup.ee()
+            lookup.Close()
             lookup = Nothing
             entryLookup = Nothing
             secondaryServer = Nothing
             server = Nothing
             Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
         End If
-        accessor.TrySelectRecord(lookup.fd())
-        reader.ec(entryLookup.fd())
+        accessor.TrySelectRecord(lookup.FileHandle())
+        reader.ec(entryLookup.FileHandle())
 
         If Options.up Then
-            writer = New ReportWriter(StringTable.uj(1208446517), StringTable.uj(1208446473))
+            writer = New ReportWriter(StringTable.GetString(1208446517), StringTable.GetString(1208446473))
             logFilePath = writer.GetFilePath()
             writer.WriteHeader()           ' write header to log file
             writer.WriteLine(String.Empty)
             If createMode = True Then
-                writer.WriteLine(StringTable.uj(1208443352))
+                writer.WriteLine(StringTable.GetString(1208443352))
             Else
-                writer.WriteLine(StringTable.uj(1208443276))
+                writer.WriteLine(StringTable.GetString(1208443276))
             End If
             writer.WriteLine(String.Empty)
         End If
 
         ' The same key number is used to read the entries and to save the record, so both depend
         ' on RecordStore.bbd.
-        If RecordStore.bbd >= 17 Then
+        If RecordStore.gGuid >= 17 Then
             keyNumber = 3
         Else
             keyNumber = 11
         End If
 
-        lookup.ec(4, 0)
-        lookup.ec(0, 2)
-        lookup.ec("cp_AnalyzeApPayments_MarkCheckReviewed", 1, 4)
+        lookup.SetKey(4, 0)
+        lookup.SetKey(0, 2)
+        lookup.SetKey("cp_AnalyzeApPayments_MarkCheckReviewed", 1, 4)
 
-        status = lookup.ey(7, 0)
+        status = lookup.GetGreaterOrEqual(7, 0)
         ' The loop stops at the first record whose ex() is not 4, and records with 4 after it are
         ' not visited.
-        While status = server.ec() And accessor.ex() = 4
+        While status = server.StatusOk() And accessor.ex() = 4
             ' Only records whose ey() is exactly 0.0 are checked.
             If accessor.ey() = 0.0 Then
                 adjustment = 0.0
                 ' Adds up the negated reader.ec() of every entry whose hy() matches accessor.fd(),
                 ' stopping at the first entry that doesn't. Entries of 40.25 and 59.75 give -100.
-                entryLookup.ec(accessor.fd(), 0)
-                status = entryLookup.ey(CShort(keyNumber), 0)
+                entryLookup.SetKey(accessor.fd(), 0)
+                status = entryLookup.GetGreaterOrEqual(CShort(keyNumber), 0)
                 While status = 0 And reader.hy() = accessor.fd()
                     adjustment = adjustment - reader.ec()
-                    status = entryLookup.fc(CShort(keyNumber), 0)
+                    status = entryLookup.GetNext(CShort(keyNumber), 0)
                 End While
                 ' Rounding to 5 places turns leftover floating-point residue such as 1E-17 into 0,
                 ' so entries that sum to zero produce no adjustment.
@@ -94,22 +94,22 @@ Module ReconciliationChecker
                                           " apPayD = " & CStr(accessor.hz()))
                     If createMode = True Then
                         accessor.ey(adjustment)
-                        status = lookup.hx(CShort(keyNumber), 0)
+                        status = lookup.Update(CShort(keyNumber), 0)
                         ' Only a successful save is counted in create mode, while report mode
                         ' counts every mismatch found.
-                        If status = server.ec() Then processedCount = processedCount + 1
+                        If status = server.StatusOk() Then processedCount = processedCount + 1
                     Else
                         processedCount = processedCount + 1
                     End If
                 End If
             End If
-            status = lookup.fc(7, 0)
+            status = lookup.GetNext(7, 0)
         End While
 
-        entryLookup.ee()
+        entryLookup.Close()
         reader = Nothing
         entryLookup = Nothing
-        lookup.ee()
+        lookup.Close()
         accessor = Nothing
         lookup = Nothing
         server = Nothing

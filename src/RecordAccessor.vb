@@ -197,7 +197,7 @@ Public NotInheritable Class RecordAccessor
         End If
         ' The version must be read before InitOffsets, because InitOffsets branches on it. With
         ' the two lines swapped, the new record would be read with the previous record's layout.
-        fileVersion = RecordStore.bey(recordIndex).bfs
+        fileVersion = RecordStore.Files(recordIndex).Version
         InitOffsets()
         Return True
     End Function
@@ -207,19 +207,19 @@ Public NotInheritable Class RecordAccessor
     ''' rates, and the amount and double of each of the four lines. It always returns 0.
     ''' </summary>
     Public Function Reset() As Short
-        RecordStore.bez(CInt(recordIndex))
-        RecordStore.bez(CInt(recordIndex), posAmount05, 0.0)
-        RecordStore.bez(CInt(recordIndex), posAmount04, 0.0)
-        RecordStore.bez(CInt(recordIndex), posAmount02, 0.0)
-        RecordStore.bez(CInt(recordIndex), posAmount03, 0.0)
+        RecordStore.ClearRecord(CInt(recordIndex))
+        RecordStore.SetDouble(CInt(recordIndex), posAmount05, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posAmount04, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posAmount02, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posAmount03, 0.0)
         ' Twenty rates, the same count RateAtIndex accepts (1 to 20). The loop index here is
         ' 0-based, so the first rate is at posRateBase itself.
         For i As Short = 0 To 19
-            RecordStore.bez(CInt(recordIndex), posRateBase + i * rateStride, 0.0)
+            RecordStore.SetDouble(CInt(recordIndex), posRateBase + i * rateStride, 0.0)
         Next
         For j As Short = 0 To 3
-            RecordStore.bez(CInt(recordIndex), posLineBase + j * lineStride + posLineAmount, 0.0)
-            RecordStore.bez(CInt(recordIndex), posLineBase + j * lineStride + posLineDouble, 0.0)
+            RecordStore.SetDouble(CInt(recordIndex), posLineBase + j * lineStride + posLineAmount, 0.0)
+            RecordStore.SetDouble(CInt(recordIndex), posLineBase + j * lineStride + posLineDouble, 0.0)
         Next
         Return 0
     End Function
@@ -230,15 +230,15 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Function DemoVersionDate() As String
         Dim d As Date = Date.Now
-        DemoVersionDate = Format(d.ToUniversalTime.AddDays(-1), StringTable.uj(1208449284))
+        DemoVersionDate = Format(d.ToUniversalTime.AddDays(-1), StringTable.GetString(1208449284))
     End Function
 
     Public Property Text01() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText01, 22S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText01, 22S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText01, Value, 22S)
+            RecordStore.SetString(CInt(recordIndex), posText01, Value, 22S)
         End Set
     End Property
     ''' <summary>
@@ -250,16 +250,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text02() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText02, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText02, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText02, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText02, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText02, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText02, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText02, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText02, Value, 51S)
             End If
         End Set
     End Property
@@ -270,16 +270,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text03() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText03, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText03, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText03, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText03, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText03, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText03, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText03, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText03, Value, 51S)
             End If
         End Set
     End Property
@@ -290,18 +290,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Amount01() As Double
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posAmount01))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount01))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.bez(CInt(recordIndex), posAmount01, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount01, Value)
         End Set
     End Property
     Public Property Amount02() As Double
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posAmount02))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount02))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.bez(CInt(recordIndex), posAmount02, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount02, Value)
         End Set
     End Property
     ''' <summary>
@@ -310,10 +310,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text04() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText04, 15S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText04, 15S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText04, Value, 15S)
+            RecordStore.SetString(CInt(recordIndex), posText04, Value, 15S)
         End Set
     End Property
     ''' <summary>
@@ -322,18 +322,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag01() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag01))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag01))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag01, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag01, Value)
         End Set
     End Property
     Public Property Text05() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText05, 17S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText05, 17S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText05, Value, 17S)
+            RecordStore.SetString(CInt(recordIndex), posText05, Value, 17S)
         End Set
     End Property
     ''' <summary>
@@ -343,16 +343,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text06() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText06, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText06, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText06, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText06, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText06, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText06, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText06, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText06, Value, 51S)
             End If
         End Set
     End Property
@@ -362,25 +362,25 @@ Public NotInheritable Class RecordAccessor
     Public Property Text07() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText07, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText07, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText07, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText07, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText07, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText07, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText07, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText07, Value, 51S)
             End If
         End Set
     End Property
     Public Property Amount03() As Double
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posAmount03))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount03))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.bez(CInt(recordIndex), posAmount03, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount03, Value)
         End Set
     End Property
     ''' <summary>
@@ -388,26 +388,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text08() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText08, 7S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText08, 7S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText08, Value, 7S)
+            RecordStore.SetString(CInt(recordIndex), posText08, Value, 7S)
         End Set
     End Property
     Public Property Short01() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort01))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort01))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort01, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort01, Value)
         End Set
     End Property
     Public Property Text09() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText09, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText09, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText09, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText09, Value, 21S)
         End Set
     End Property
     ''' <summary>
@@ -415,18 +415,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text10() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText10, 129S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText10, 129S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText10, Value, 129S)
+            RecordStore.SetString(CInt(recordIndex), posText10, Value, 129S)
         End Set
     End Property
     Public Property Text11() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText11, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText11, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText11, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText11, Value, 16S)
         End Set
     End Property
     Public Property Text12() As String
@@ -442,18 +442,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Date01() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate01))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate01))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate01, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate01, Value)
         End Set
     End Property
     Public Property Text13() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText13, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText13, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText13, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posText13, Value, 40S)
         End Set
     End Property
     ''' <summary>
@@ -462,10 +462,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Number01() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber01))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber01))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber01, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber01, Value)
         End Set
     End Property
     ''' <summary>
@@ -473,106 +473,106 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text14() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText14, 3S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText14, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText14, Value, 3S)
+            RecordStore.SetString(CInt(recordIndex), posText14, Value, 3S)
         End Set
     End Property
     Public Property Text15() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText15, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText15, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText15, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText15, Value, 16S)
         End Set
     End Property
     Public Property Text16() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText16, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText16, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText16, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText16, Value, 16S)
         End Set
     End Property
     Public Property Text17() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText17, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText17, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText17, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText17, Value, 21S)
         End Set
     End Property
     Public Property Flag02() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag02))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag02))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag02, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag02, Value)
         End Set
     End Property
     Public Property Text18() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText18, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText18, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText18, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText18, Value, 16S)
         End Set
     End Property
     Public Property Text19() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText19, 31S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText19, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText19, Value, 31S)
+            RecordStore.SetString(CInt(recordIndex), posText19, Value, 31S)
         End Set
     End Property
     Public Property Text20() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText20, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText20, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText20, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText20, Value, 21S)
         End Set
     End Property
     Public Property Text21() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText21, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText21, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText21, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText21, Value, 21S)
         End Set
     End Property
     Public Property Date02() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate02))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate02))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate02, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate02, Value)
         End Set
     End Property
     Public Property Date03() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate03))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate03))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate03, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate03, Value)
         End Set
     End Property
     Public Property Date04() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate04))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate04))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate04, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate04, Value)
         End Set
     End Property
     Public Property Date05() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate05))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate05))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate05, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate05, Value)
         End Set
     End Property
     ''' <summary>
@@ -582,25 +582,25 @@ Public NotInheritable Class RecordAccessor
     Public Property Text22() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText22, 9S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText22, 9S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText22, 21S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText22, 21S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText22, Value, 9S)
+                RecordStore.SetString(CInt(recordIndex), posText22, Value, 9S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText22, Value, 21S)
+                RecordStore.SetString(CInt(recordIndex), posText22, Value, 21S)
             End If
         End Set
     End Property
     Public Property Text23() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText23, 31S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText23, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText23, Value, 31S)
+            RecordStore.SetString(CInt(recordIndex), posText23, Value, 31S)
         End Set
     End Property
     ''' <summary>
@@ -611,19 +611,19 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property NameAtIndex(ByVal lIndex As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 18S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 18S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 49S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 49S))
             End If
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 18S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 18S)
             Else
-                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 49S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 49S)
             End If
         End Set
     End Property
@@ -632,12 +632,12 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property IntAtIndex(ByVal lIndex As Short) As Integer
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            Return (RecordStore.dhm(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt)))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Return (RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt)))
         End Get
         Set(ByVal Value As Integer)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt), Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt), Value)
         End Set
     End Property
     ''' <summary>
@@ -646,12 +646,12 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property DoubleAtIndex(ByVal lIndex As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble)))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble)))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble), Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble), Value)
         End Set
     End Property
     ''' <summary>
@@ -660,12 +660,12 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property AmountAtIndex(ByVal lIndex As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount)))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount)))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount), Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount), Value)
         End Set
     End Property
     ''' <summary>
@@ -675,32 +675,32 @@ Public NotInheritable Class RecordAccessor
     Public Property Text24() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText24, 18S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText24, 18S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText24, 49S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText24, 49S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText24, Value, 18S)
+                RecordStore.SetString(CInt(recordIndex), posText24, Value, 18S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText24, Value, 49S)
+                RecordStore.SetString(CInt(recordIndex), posText24, Value, 49S)
             End If
         End Set
     End Property
     Public Property Text25() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText25, 10S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText25, 10S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText25, 25S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText25, 25S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText25, Value, 10S)
+                RecordStore.SetString(CInt(recordIndex), posText25, Value, 10S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText25, Value, 25S)
+                RecordStore.SetString(CInt(recordIndex), posText25, Value, 25S)
             End If
         End Set
     End Property
@@ -710,12 +710,12 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property TextAtIndex(ByVal lIndex As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            Return (RecordStore.dhj(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText)))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText)))
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText), Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText), Value)
         End Set
     End Property
     ''' <summary>
@@ -726,8 +726,8 @@ Public NotInheritable Class RecordAccessor
     Public Property FlagAtIndex(ByVal lIndex As Short) As Boolean
         Get
             Dim nTemp As Long
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            nTemp = RecordStore.dhm(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            nTemp = RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag))
             If nTemp = 0 Then
                 Return (False)
             Else
@@ -736,7 +736,7 @@ Public NotInheritable Class RecordAccessor
         End Get
         Set(ByVal Value As Boolean)
             Dim nValue As Integer
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
             ' True is written as 1 in files before version 14 and as -1 from 14 on. False is
             ' always 0.
             If Value Then
@@ -748,7 +748,7 @@ Public NotInheritable Class RecordAccessor
             Else
                 nValue = 0
             End If
-            RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag), nValue)
+            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag), nValue)
         End Set
     End Property
     ''' <summary>
@@ -757,19 +757,19 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property LabelAtIndex(ByVal lIndex As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 10S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 10S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 25S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 25S))
             End If
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 10S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 10S)
             Else
-                RecordStore.bez(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 25S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 25S)
             End If
         End Set
     End Property
@@ -778,12 +778,12 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property ShortAtIndex(ByVal lIndex As Short) As Short
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            Return (RecordStore.dhk(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort)))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Return (RecordStore.GetShort(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort)))
         End Get
         Set(ByVal Value As Short)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 4S, lIndex)
-            RecordStore.dhv(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort), Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            RecordStore.SetShort(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort), Value)
         End Set
     End Property
     ''' <summary>
@@ -793,7 +793,7 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag03() As Boolean
         Get
-            Dim lValue As Integer = RecordStore.dhm(CInt(recordIndex), posFlag03)
+            Dim lValue As Integer = RecordStore.GetInteger(CInt(recordIndex), posFlag03)
             If lValue = 0 Then
                 Return (False)
             Else
@@ -812,23 +812,23 @@ Public NotInheritable Class RecordAccessor
             Else
                 nValue = 0
             End If
-            RecordStore.bez(CInt(recordIndex), posFlag03, nValue)
+            RecordStore.SetInteger(CInt(recordIndex), posFlag03, nValue)
         End Set
     End Property
     Public Property Amount04() As Double
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posAmount04))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount04))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.bez(CInt(recordIndex), posAmount04, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount04, Value)
         End Set
     End Property
     Public Property Date06() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate06))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate06))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate06, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate06, Value)
         End Set
     End Property
     ''' <summary>
@@ -837,7 +837,7 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag04() As Boolean
         Get
-            Dim nRet As Byte = RecordStore.dhh(CInt(recordIndex), posFlag04)
+            Dim nRet As Byte = RecordStore.GetByte(CInt(recordIndex), posFlag04)
             If nRet = 1 Then
                 Return (True)
             Else
@@ -846,42 +846,42 @@ Public NotInheritable Class RecordAccessor
         End Get
         Set(ByVal Value As Boolean)
             If Value Then
-                RecordStore.bez(CInt(recordIndex), CInt(posFlag04), CByte(1))
+                RecordStore.PutByte(CInt(recordIndex), CInt(posFlag04), CByte(1))
             Else
-                RecordStore.bez(CInt(recordIndex), CInt(posFlag04), CByte(0))
+                RecordStore.PutByte(CInt(recordIndex), CInt(posFlag04), CByte(0))
             End If
         End Set
     End Property
     Public Property Number02() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber02))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber02))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber02, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber02, Value)
         End Set
     End Property
     Public Property Number03() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber03))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber03))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber03, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber03, Value)
         End Set
     End Property
     Public Property Text26() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText26, 11S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText26, 11S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText26, Value, 11S)
+            RecordStore.SetString(CInt(recordIndex), posText26, Value, 11S)
         End Set
     End Property
     Public Property Flag05() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag05))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag05))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag05, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag05, Value)
         End Set
     End Property
     ''' <summary>
@@ -889,18 +889,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Byte01() As Byte
         Get
-            Return (RecordStore.dhh(CInt(recordIndex), posByte01))
+            Return (RecordStore.GetByte(CInt(recordIndex), posByte01))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.bez(CInt(recordIndex), CInt(posByte01), Value)
+            RecordStore.PutByte(CInt(recordIndex), CInt(posByte01), Value)
         End Set
     End Property
     Public Property Date07() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate07))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate07))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate07, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate07, Value)
         End Set
     End Property
     ''' <summary>
@@ -910,26 +910,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text27() As String
         Get
-            Return (RecordStore.dhj(CInt(recordIndex), posText27))
+            Return (RecordStore.GetString(CInt(recordIndex), posText27))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText27, Value)
+            RecordStore.SetString(CInt(recordIndex), posText27, Value)
         End Set
     End Property
     Public Property Flag06() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag06))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag06))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag06, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag06, Value)
         End Set
     End Property
     Public Property Number04() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber04))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber04))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber04, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber04, Value)
         End Set
     End Property
     ''' <summary>
@@ -938,18 +938,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text28() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText28, 2001S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText28, 2001S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText28, Value, 2001S)
+            RecordStore.SetString(CInt(recordIndex), posText28, Value, 2001S)
         End Set
     End Property
     Public Property Flag07() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag07))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag07))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag07, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag07, Value)
         End Set
     End Property
     ''' <summary>
@@ -960,10 +960,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text29() As String
         Get
-            Return (Chr(RecordStore.dhh(CInt(recordIndex), posText29)).ToString)
+            Return (Chr(RecordStore.GetByte(CInt(recordIndex), posText29)).ToString)
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), CInt(posText29), CByte(Asc(Value)))
+            RecordStore.PutByte(CInt(recordIndex), CInt(posText29), CByte(Asc(Value)))
         End Set
     End Property
     ''' <summary>
@@ -973,18 +973,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Short02() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort02))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort02))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort02, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort02, Value)
         End Set
     End Property
     Public Property Short03() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort03))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort03))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort03, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort03, Value)
         End Set
     End Property
     ''' <summary>
@@ -995,31 +995,31 @@ Public NotInheritable Class RecordAccessor
         Get
             Select Case lIndex
                 Case 0
-                    Return (StringTable.uj(1208449263))
+                    Return (StringTable.GetString(1208449263))
                 Case 1
-                    Return (StringTable.uj(1208449241))
+                    Return (StringTable.GetString(1208449241))
                 Case 2
-                    Return (StringTable.uj(1208449213))
+                    Return (StringTable.GetString(1208449213))
                 Case 3
-                    Return (StringTable.uj(1208449180))
+                    Return (StringTable.GetString(1208449180))
                 Case 4
-                    Return (StringTable.uj(1208449160))
+                    Return (StringTable.GetString(1208449160))
                 Case 5
-                    Return (StringTable.uj(1208449137))
+                    Return (StringTable.GetString(1208449137))
                 Case 6
-                    Return (StringTable.uj(1208449115))
+                    Return (StringTable.GetString(1208449115))
                 Case 7
-                    Return (StringTable.uj(1208449095))
+                    Return (StringTable.GetString(1208449095))
                 Case 8
-                    Return (StringTable.uj(1208449060))
+                    Return (StringTable.GetString(1208449060))
                 Case 9
-                    Return (StringTable.uj(1208449026))
+                    Return (StringTable.GetString(1208449026))
                 Case 10
-                    Return (StringTable.uj(1208450033))
+                    Return (StringTable.GetString(1208450033))
                 Case 11
-                    Return (StringTable.uj(1208450004))
+                    Return (StringTable.GetString(1208450004))
                 Case 12
-                    Return (StringTable.uj(1208449978))
+                    Return (StringTable.GetString(1208449978))
                 Case Else
                     Return (String.Empty)
             End Select
@@ -1033,31 +1033,31 @@ Public NotInheritable Class RecordAccessor
         Get
             Select Case lIndex
                 Case 0
-                    Return (StringTable.uj(1208449958))
+                    Return (StringTable.GetString(1208449958))
                 Case 1
-                    Return (StringTable.uj(1208444097))
+                    Return (StringTable.GetString(1208444097))
                 Case 2
-                    Return (StringTable.uj(1208444087))
+                    Return (StringTable.GetString(1208444087))
                 Case 3
-                    Return (StringTable.uj(1208444077))
+                    Return (StringTable.GetString(1208444077))
                 Case 4
-                    Return (StringTable.uj(1208444068))
+                    Return (StringTable.GetString(1208444068))
                 Case 5
-                    Return (StringTable.uj(1208449947))
+                    Return (StringTable.GetString(1208449947))
                 Case 6
-                    Return (StringTable.uj(1208449937))
+                    Return (StringTable.GetString(1208449937))
                 Case 7
-                    Return (StringTable.uj(1208449926))
+                    Return (StringTable.GetString(1208449926))
                 Case 8
-                    Return (StringTable.uj(1208449915))
+                    Return (StringTable.GetString(1208449915))
                 Case 9
-                    Return (StringTable.uj(1208449904))
+                    Return (StringTable.GetString(1208449904))
                 Case 10
-                    Return (StringTable.uj(1208444028))
+                    Return (StringTable.GetString(1208444028))
                 Case 11
-                    Return (StringTable.uj(1208444018))
+                    Return (StringTable.GetString(1208444018))
                 Case 12
-                    Return (StringTable.uj(1208444008))
+                    Return (StringTable.GetString(1208444008))
                 Case Else
                     Return (String.Empty)
             End Select
@@ -1065,90 +1065,90 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Number05() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber05))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber05))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber05, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber05, Value)
         End Set
     End Property
     Public Property Number06() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber06))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber06))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber06, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber06, Value)
         End Set
     End Property
     Public Property Number07() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber07))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber07))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber07, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber07, Value)
         End Set
     End Property
     Public Property Text30() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText30, 31S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText30, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText30, Value, 31S)
+            RecordStore.SetString(CInt(recordIndex), posText30, Value, 31S)
         End Set
     End Property
     Public Property Text31() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText31, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText31, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText31, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText31, Value, 21S)
         End Set
     End Property
     Public Property Number08() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber08))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber08))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber08, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber08, Value)
         End Set
     End Property
     Public Property Number09() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber09))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber09))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber09, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber09, Value)
         End Set
     End Property
     Public Property Text32() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText32, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText32, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText32, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posText32, Value, 40S)
         End Set
     End Property
     Public Property Text33() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText33, 2001S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText33, 2001S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText33, Value, 2001S)
+            RecordStore.SetString(CInt(recordIndex), posText33, Value, 2001S)
         End Set
     End Property
     Public Property Flag08() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag08))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag08))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag08, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag08, Value)
         End Set
     End Property
     Public Property Number10() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber10))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber10))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber10, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber10, Value)
         End Set
     End Property
     ''' <summary>
@@ -1177,42 +1177,42 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Short04() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort04))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort04))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort04, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort04, Value)
         End Set
     End Property
     Public Property Text34() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText34, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText34, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText34, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText34, Value, 21S)
         End Set
     End Property
     Public Property Number11() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber11))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber11))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber11, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber11, Value)
         End Set
     End Property
     Public Property Flag09() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag09))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag09))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag09, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag09, Value)
         End Set
     End Property
     Public Property Amount05() As Double
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posAmount05))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount05))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.bez(CInt(recordIndex), posAmount05, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount05, Value)
         End Set
     End Property
     ''' <summary>
@@ -1222,132 +1222,132 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property RateAtIndex(ByVal lIndex As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.bez(1S, 20S, lIndex)
-            Return (RecordStore.bez(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride))
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 20S, lIndex)
+            Return (RecordStore.GetDouble(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.bez(1S, 20S, lIndex)
-            RecordStore.bez(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride, Value)
+            Dim lLineIndex As Short = RecordStore.Clamp(1S, 20S, lIndex)
+            RecordStore.SetDouble(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride, Value)
         End Set
     End Property
     Public Property Date08() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate08))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate08))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate08, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate08, Value)
         End Set
     End Property
     Public Property Text35() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText35, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText35, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText35, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText35, Value, 21S)
         End Set
     End Property
     Public Property Short05() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort05))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort05))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort05, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort05, Value)
         End Set
     End Property
     Public Property Number12() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber12))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber12))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber12, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber12, Value)
         End Set
     End Property
     Public Property Date09() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate09))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate09))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate09, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate09, Value)
         End Set
     End Property
     Public Property Short06() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort06))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort06))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort06, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort06, Value)
         End Set
     End Property
     Public Property Flag10() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag10))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag10))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag10, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag10, Value)
         End Set
     End Property
     Public Property Flag11() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag11))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag11))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag11, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag11, Value)
         End Set
     End Property
     Public Property Flag12() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag12))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag12))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag12, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag12, Value)
         End Set
     End Property
     Public Property Flag13() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag13))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag13))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag13, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag13, Value)
         End Set
     End Property
     Public Property Flag14() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag14))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag14))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag14, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag14, Value)
         End Set
     End Property
     Public Property Text36() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText36, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText36, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText36, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText36, Value, 21S)
         End Set
     End Property
     Public Property Text37() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText37, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText37, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText37, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText37, Value, 21S)
         End Set
     End Property
     Public Property Date10() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate10))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate10))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate10, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate10, Value)
         End Set
     End Property
     Public Property Text38() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText38, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText38, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText38, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText38, Value, 21S)
         End Set
     End Property
     ''' <summary>
@@ -1356,23 +1356,23 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public ReadOnly Property ByteAt(ByVal lIndex As Integer) As Byte
         Get
-            Return (RecordStore.dhh(CInt(recordIndex), CShort(lIndex)))
+            Return (RecordStore.GetByte(CInt(recordIndex), CShort(lIndex)))
         End Get
     End Property
     Public Property Number13() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber13))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber13))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber13, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber13, Value)
         End Set
     End Property
     Public Property Short07() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort07))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort07))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort07, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort07, Value)
         End Set
     End Property
     ''' <summary>
@@ -1383,21 +1383,21 @@ Public NotInheritable Class RecordAccessor
         Get
             Select Case lIndex
                 Case 1
-                    Return (StringTable.uj(1208419475))
+                    Return (StringTable.GetString(1208419475))
                 Case 2
-                    Return (StringTable.uj(1208419462))
+                    Return (StringTable.GetString(1208419462))
                 Case 3
-                    Return (StringTable.uj(1208419427))
+                    Return (StringTable.GetString(1208419427))
                 Case 4
-                    Return (StringTable.uj(1208449894))
+                    Return (StringTable.GetString(1208449894))
                 Case 5
-                    Return (StringTable.uj(1208449877))
+                    Return (StringTable.GetString(1208449877))
                 Case 6
-                    Return (StringTable.uj(1208449861))
+                    Return (StringTable.GetString(1208449861))
                 Case 7
-                    Return (StringTable.uj(1208449848))
+                    Return (StringTable.GetString(1208449848))
                 Case 8
-                    Return (StringTable.uj(1208449825))
+                    Return (StringTable.GetString(1208449825))
                 Case Else
                     Return (String.Empty)
             End Select
@@ -1405,66 +1405,66 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Text39() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText39, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText39, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText39, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText39, Value, 21S)
         End Set
     End Property
     Public Property Text40() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText40, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText40, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText40, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText40, Value, 21S)
         End Set
     End Property
     Public Property Flag15() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag15))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag15))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag15, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag15, Value)
         End Set
     End Property
     Public Property Number14() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber14))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber14))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber14, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber14, Value)
         End Set
     End Property
     Public Property Text41() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText41, 9S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText41, 9S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText41, Value, 9S)
+            RecordStore.SetString(CInt(recordIndex), posText41, Value, 9S)
         End Set
     End Property
     Public Property Date11() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate11))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate11))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate11, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate11, Value)
         End Set
     End Property
     Public Property Date12() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate12))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate12))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate12, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate12, Value)
         End Set
     End Property
     Public Property Number15() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber15))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber15))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber15, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber15, Value)
         End Set
     End Property
     ''' <summary>
@@ -1474,16 +1474,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text42() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText42, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText42, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText42, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText42, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText42, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText42, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText42, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText42, Value, 51S)
             End If
         End Set
     End Property
@@ -1493,33 +1493,33 @@ Public NotInheritable Class RecordAccessor
     Public Property Text43() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.bez(CInt(recordIndex), posText43, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText43, 31S))
             Else
-                Return (RecordStore.bez(CInt(recordIndex), posText43, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posText43, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.bez(CInt(recordIndex), posText43, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posText43, Value, 31S)
             Else
-                RecordStore.bez(CInt(recordIndex), posText43, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posText43, Value, 51S)
             End If
         End Set
     End Property
     Public Property Text44() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText44, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText44, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText44, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText44, Value, 21S)
         End Set
     End Property
     Public Property Text45() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText45, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText45, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText45, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText45, Value, 16S)
         End Set
     End Property
     ''' <summary>
@@ -1527,42 +1527,42 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text46() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText46, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText46, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText46, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posText46, Value, 40S)
         End Set
     End Property
     Public Property Text47() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText47, 3S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText47, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText47, Value, 3S)
+            RecordStore.SetString(CInt(recordIndex), posText47, Value, 3S)
         End Set
     End Property
     Public Property Text48() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText48, 13S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText48, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText48, Value, 13S)
+            RecordStore.SetString(CInt(recordIndex), posText48, Value, 13S)
         End Set
     End Property
     Public Property Text49() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText49, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText49, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText49, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText49, Value, 21S)
         End Set
     End Property
     Public Property Text50() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText50, 3S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText50, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText50, Value, 3S)
+            RecordStore.SetString(CInt(recordIndex), posText50, Value, 3S)
         End Set
     End Property
     ''' <summary>
@@ -1571,106 +1571,106 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text51() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText51, 161S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText51, 161S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText51, Value, 161S)
+            RecordStore.SetString(CInt(recordIndex), posText51, Value, 161S)
         End Set
     End Property
     Public Property Byte02() As Byte
         Get
-            Return (RecordStore.dhh(CInt(recordIndex), posByte02))
+            Return (RecordStore.GetByte(CInt(recordIndex), posByte02))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.bez(CInt(recordIndex), CInt(posByte02), Value)
+            RecordStore.PutByte(CInt(recordIndex), CInt(posByte02), Value)
         End Set
     End Property
     Public Property Byte03() As Byte
         Get
-            Return (RecordStore.dhh(CInt(recordIndex), posByte03))
+            Return (RecordStore.GetByte(CInt(recordIndex), posByte03))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.bez(CInt(recordIndex), CInt(posByte03), Value)
+            RecordStore.PutByte(CInt(recordIndex), CInt(posByte03), Value)
         End Set
     End Property
     Public Property Number16() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber16))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber16))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber16, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber16, Value)
         End Set
     End Property
     Public Property Text52() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText52, 31S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText52, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText52, Value, 31S)
+            RecordStore.SetString(CInt(recordIndex), posText52, Value, 31S)
         End Set
     End Property
     Public Property Text53() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText53, 10S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText53, 10S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText53, Value, 10S)
+            RecordStore.SetString(CInt(recordIndex), posText53, Value, 10S)
         End Set
     End Property
     Public Property Text54() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText54, 22S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText54, 22S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText54, Value, 22S)
+            RecordStore.SetString(CInt(recordIndex), posText54, Value, 22S)
         End Set
     End Property
     Public Property Number17() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber17))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber17))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber17, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber17, Value)
         End Set
     End Property
     Public Property Text55() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText55, 34S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText55, 34S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText55, Value, 34S)
+            RecordStore.SetString(CInt(recordIndex), posText55, Value, 34S)
         End Set
     End Property
     Public Property Text56() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText56, 3S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText56, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText56, Value, 3S)
+            RecordStore.SetString(CInt(recordIndex), posText56, Value, 3S)
         End Set
     End Property
     Public Property Text57() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText57, 65S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText57, 65S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText57, Value, 65S)
+            RecordStore.SetString(CInt(recordIndex), posText57, Value, 65S)
         End Set
     End Property
     Public Property Text58() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText58, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText58, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText58, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posText58, Value, 21S)
         End Set
     End Property
     Public Property Text59() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText59, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText59, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText59, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posText59, Value, 40S)
         End Set
     End Property
     ''' <summary>
@@ -1681,76 +1681,76 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text60() As String
         Get
-            Return (RecordStore.bez(RecordStore.dhn(CInt(recordIndex), posText60)))
+            Return (RecordStore.LongToText(RecordStore.GetValue(CInt(recordIndex), posText60)))
         End Get
         Set(ByVal Value As String)
             Dim l As Long
-            RecordStore.bez(Value, l)
-            RecordStore.bez(CInt(recordIndex), posText60, l)
+            RecordStore.TextToLong(Value, l)
+            RecordStore.PutValue(CInt(recordIndex), posText60, l)
         End Set
     End Property
     Public Property Date13() As Date
         Get
-            Return (RecordStore.dhg(CInt(recordIndex), posDate13))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDate13))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.bez(CInt(recordIndex), posDate13, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDate13, Value)
         End Set
     End Property
     Public Property Short08() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort08))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort08))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort08, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort08, Value)
         End Set
     End Property
     Public Property Number18() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber18))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber18))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber18, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber18, Value)
         End Set
     End Property
     Public Property Number19() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber19))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber19))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber19, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber19, Value)
         End Set
     End Property
     Public Property Number20() As Integer
         Get
-            Return (RecordStore.dhm(CInt(recordIndex), posNumber20))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber20))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.bez(CInt(recordIndex), posNumber20, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posNumber20, Value)
         End Set
     End Property
     Public Property Flag16() As Boolean
         Get
-            Return (RecordStore.dhi(CInt(recordIndex), posFlag16))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag16))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.bez(CInt(recordIndex), posFlag16, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posFlag16, Value)
         End Set
     End Property
     Public Property Short09() As Short
         Get
-            Return (RecordStore.dhk(CInt(recordIndex), posShort09))
+            Return (RecordStore.GetShort(CInt(recordIndex), posShort09))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.dhv(CInt(recordIndex), posShort09, Value)
+            RecordStore.SetShort(CInt(recordIndex), posShort09, Value)
         End Set
     End Property
     Public Property Text61() As String
         Get
-            Return (RecordStore.bez(CInt(recordIndex), posText61, 13S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText61, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.bez(CInt(recordIndex), posText61, Value, 13S)
+            RecordStore.SetString(CInt(recordIndex), posText61, Value, 13S)
         End Set
     End Property
 

@@ -111,7 +111,7 @@ Module RecordExporter
                         ' The new record takes the file's current position as left by the failed
                         ' lookup.
                         FsoDataRow.SetPosition(StkCode_File.CurrentPosition())
-                        RStatus = StkCode_File.Update(SearchMode)
+                        RStatus = StkCode_File.Insert(SearchMode)
                         ' In write mode only successful updates are counted. A failed update is
                         ' still in the report but not in the total.
                         If RStatus = 0 Then

@@ -38,10 +38,10 @@ Module RecordImporter2
         ' writer exists only when Options.up is set here, so the later writer calls rely on
         ' Options.up not changing during the run.
         If Options.up Then
-            writer = New ReportWriter(StringTable.uj(1208423544), "36")
+            writer = New ReportWriter(StringTable.GetString(1208423544), "36")
             logFilePath = writer.GetFilePath()
             writer.WriteHeader()           ' write header to log file
-            writer.WriteLine(StringTable.uj(1208420069))
+            writer.WriteLine(StringTable.GetString(1208420069))
             If createMode = True Then
                 writer.WriteLine("Create appropriate adjustments in batches")
             Else
@@ -50,10 +50,10 @@ Module RecordImporter2
             writer.WriteLine(String.Empty)
         End If
 
-        status = lookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments", -2)
+        status = lookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments", -2)
         If status = 0 Then
-            accessor.TrySelectRecord(lookup.fd())
-            status = lookup.ew(1, 0)
+            accessor.TrySelectRecord(lookup.FileHandle())
+            status = lookup.GetFirst(1, 0)
             While status = 0
                 recordType = accessor.ex()
                 ' Records of any other type are read past without touching the table.
@@ -113,9 +113,9 @@ Module RecordImporter2
                         End If
                     End If
                 End If
-                status = lookup.fc(1, 0)
+                status = lookup.GetNext(1, 0)
             End While
-            lookup.ee()
+            lookup.Close()
             accessor = Nothing
             lookup = Nothing
         Else
@@ -135,9 +135,9 @@ Module RecordImporter2
         slot = New SlotRecord
         runLookup = New CacheLookup
         runView = New RecordView
-        status = postingLookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_CreateRevPosting", 0)
+        status = postingLookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_CreateRevPosting", 0)
         If status = 0 Then
-            status = runLookup.ec(RecordStore.bbn & "cp_AnalyzeApPayments_CheckRevRunNo", -2)
+            status = runLookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_CheckRevRunNo", -2)
             If status <> 0 Then
                 MsgBox("VIEW ERROR - cp_AnalyzeApPayments_CheckRevRunNo " & CStr(status))
                 runLookup = Nothing
@@ -145,16 +145,16 @@ Module RecordImporter2
                 Return 0
             End If
             ' The run values are read once here and reused for every adjustment created below.
-            slot.Rank(postingLookup.fd())
-            runView.Load(runLookup.fd())
-            runLookup.ec(1, 0)
-            status = runLookup.ee(0, 0)
+            slot.Rank(postingLookup.FileHandle())
+            runView.Load(runLookup.FileHandle())
+            runLookup.SetKey(1, 0)
+            status = runLookup.GetEqual(0, 0)
 
             For index = 0 To transactions.Rows.Count - 1
                 ' Only ids for which this lookup returns a nonzero status are reported and, in
                 ' create mode, saved. Ids that return 0 are skipped without a log line.
-                postingLookup.ec(CInt(transactions.Rows(index).Item("cId")), 0)
-                status = postingLookup.ee(4, 0)
+                postingLookup.SetKey(CInt(transactions.Rows(index).Item("cId")), 0)
+                status = postingLookup.GetEqual(4, 0)
                 If status <> 0 Then
                     ' Written before the save is attempted, so a failed save still appears in the
                     ' log.
@@ -186,8 +186,8 @@ Module RecordImporter2
                             slot.Code(runView.ey())
                             slot.IsFavorite(False)
                             slot.Hint(String.Empty)
-                            slot.Path(postingLookup.ec())
-                            status = postingLookup.ee(4)
+                            slot.Path(postingLookup.GetStamp())
+                            status = postingLookup.Insert(4)
                             ' In create mode only successful saves are counted, whereas report
                             ' mode counts every candidate, so the two counts can differ for the
                             ' same data.
@@ -199,7 +199,7 @@ Module RecordImporter2
                 End If
             Next
             slot = Nothing
-            postingLookup.ee()
+            postingLookup.Close()
             postingLookup = Nothing
         Else
             postingLookup = Nothing
@@ -214,14 +214,14 @@ Module RecordImporter2
             ' The extra text lines are written only when something was processed.
             If processedCount > 0 Then
                 writer.WriteLine(String.Empty)
-                writer.WriteLine(StringTable.uj(1208424332))
-                writer.WriteLine(StringTable.uj(1208424257))
-                writer.WriteLine(StringTable.uj(1208424185))
-                writer.WriteLine(StringTable.uj(1208424112))
-                writer.WriteLine(StringTable.uj(1208424045))
-                writer.WriteLine(StringTable.uj(1208423975))
-                writer.WriteLine(StringTable.uj(1208445409))
-                writer.WriteLine(StringTable.uj(1208445339))
+                writer.WriteLine(StringTable.GetString(1208424332))
+                writer.WriteLine(StringTable.GetString(1208424257))
+                writer.WriteLine(StringTable.GetString(1208424185))
+                writer.WriteLine(StringTable.GetString(1208424112))
+                writer.WriteLine(StringTable.GetString(1208424045))
+                writer.WriteLine(StringTable.GetString(1208423975))
+                writer.WriteLine(StringTable.GetString(1208445409))
+                writer.WriteLine(StringTable.GetString(1208445339))
             End If
             writer.Close()
             writer = Nothing

@@ -133,7 +133,7 @@ Friend NotInheritable Class ScanForm
         CurrentPathLabel.Text = String.Empty
         MinimizeBox = False
         ' Cleared on each load so that only CloseButton marks this showing as cancelled.
-        RecordStore.bdv = False
+        RecordStore.bCancel = False
         Call Me.EnableScanButton(False)
         Call Me.LoadKnownCompanies()
         Call Me.EnableScanButton(True)
@@ -276,9 +276,9 @@ Friend NotInheritable Class ScanForm
 
                                             ' A row is added only when ec returns 0 for the folder
                                             ' joined with comServer.il.
-                                            isMatch = x.ec((companyDir + "\" + comServer.il).ToString, 0)
+                                            isMatch = x.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
                                             If isMatch = 0 Then
-                                                row1.ec(x.fd)
+                                                row1.ec(x.FileHandle)
 
                                                 ' itemIndex counts only rows actually added, so it
                                                 ' stays equal to the new row's index in ResultsList;
@@ -289,7 +289,7 @@ Friend NotInheritable Class ScanForm
                                                 Dim stc As String
 
                                                 stc = subkey
-                                                isMatch = x.ew(0)
+                                                isMatch = x.GetFirst(0)
                                                 If stc.Substring(0, 9) = "Company F" Then
                                                     ' Substring(10) throws when the name is exactly nine
                                                     ' characters long. The outer Try then drops the rest
@@ -299,8 +299,8 @@ Friend NotInheritable Class ScanForm
 
                                                 'CLS check begin
                                                 dataFileName = String.Empty
-                                                FileInfoReader.aiz(companyDir, dataFileName, dataSize)
-                                                Dim FileTimeClsQB As New FileInfo(companyDir & "\" & comServer.px)
+                                                FileInfoReader.sGetFpCo(companyDir, dataFileName, dataSize)
+                                                Dim FileTimeClsQB As New FileInfo(companyDir & "\" & comServer.GetCompanyFileName)
 
                                                 lvi = New ListViewItem(row1.ez)
                                                 lvi.SubItems.Add(companyDir)
@@ -313,13 +313,13 @@ Friend NotInheritable Class ScanForm
                                                 ' duplicate wins. FileInfo reports a missing file as
                                                 ' 1 January 1601, which never beats the 1 January
                                                 ' 1900 starting value.
-                                                If RecordStore.bbn = String.Empty Then
+                                                If RecordStore.DataPath = String.Empty Then
                                                     If dt > lastFileDate Then
                                                         lastFileMatch = itemIndex
                                                         lastFileDate = dt
                                                     End If
                                                 Else
-                                                    If RecordStore.bbn.ToUpper = companyDir.ToUpper Then lastFileMatch = itemIndex
+                                                    If RecordStore.DataPath.ToUpper = companyDir.ToUpper Then lastFileMatch = itemIndex
                                                 End If
                                                 ' A write on 5 March 2021 is shown as
                                                 ' "March/05/2021".
@@ -330,7 +330,7 @@ Friend NotInheritable Class ScanForm
                                             End If
                                             ' ee runs for every lookup, matched or not, before the
                                             ' objects are released.
-                                            isMatch = x.ee
+                                            isMatch = x.Close
 
                                             x = Nothing
                                             row1 = Nothing
@@ -376,19 +376,19 @@ Friend NotInheritable Class ScanForm
 
                                                     End Try
 
-                                                    isMatch = x.ec((listedDir + "\" + comServer.il).ToString, 0)
+                                                    isMatch = x.Open((listedDir + "\" + comServer.GetPathFileName).ToString, 0)
                                                     If isMatch = 0 Then
-                                                        row1.ec(x.fd)
+                                                        row1.ec(x.FileHandle)
 
                                                         itemIndex = CShort(itemIndex + 1)
 
 
-                                                        isMatch = x.ew(0)
+                                                        isMatch = x.GetFirst(0)
 
 
                                                         dataFileName = String.Empty
-                                                        FileInfoReader.aiz(listedDir, dataFileName, listSize)
-                                                        Dim FileTimeClsQB As New FileInfo(listedDir & "\" & comServer.px)
+                                                        FileInfoReader.sGetFpCo(listedDir, dataFileName, listSize)
+                                                        Dim FileTimeClsQB As New FileInfo(listedDir & "\" & comServer.GetCompanyFileName)
 
                                                         lvi = New ListViewItem(row1.ez)
                                                         lvi.SubItems.Add(listedDir)
@@ -396,14 +396,14 @@ Friend NotInheritable Class ScanForm
                                                         dt = FileTimeClsQB.LastWriteTime
                                                         ' Same preselection rule as for the Company F
                                                         ' entries.
-                                                        If RecordStore.bbn = String.Empty Then
+                                                        If RecordStore.DataPath = String.Empty Then
                                                             If dt > lastFileDate Then
                                                                 lastFileMatch = itemIndex
                                                                 lastFileDate = dt
 
                                                             End If
                                                         Else
-                                                            If RecordStore.bbn.ToUpper = listedDir.ToUpper Then lastFileMatch = itemIndex
+                                                            If RecordStore.DataPath.ToUpper = listedDir.ToUpper Then lastFileMatch = itemIndex
 
                                                         End If
                                                         lvi.SubItems.Add(dt.ToString("MMMM/dd/yyyy"))
@@ -413,7 +413,7 @@ Friend NotInheritable Class ScanForm
                                                     End If
 
 
-                                                    isMatch = x.ee
+                                                    isMatch = x.Close
 
                                                     x = Nothing
                                                     row1 = Nothing
@@ -445,28 +445,28 @@ Friend NotInheritable Class ScanForm
                     If strPathData = String.Empty Then Exit For
                     Dim b As New CacheLookup
                     Dim row1 As New DetailRecord
-                    isMatch = b.ec(strPathData + "\" + comServer.il, 0)
+                    isMatch = b.Open(strPathData + "\" + comServer.GetPathFileName, 0)
                     If isMatch = 0 Then
-                        row1.ec(b.fd)
+                        row1.ec(b.FileHandle)
                         itemIndex = CShort(itemIndex + 1)
-                        isMatch = b.ew(0)
+                        isMatch = b.GetFirst(0)
 
                         dataFileName = String.Empty
-                        FileInfoReader.aiz(strPathData, dataFileName, iniSize)
+                        FileInfoReader.sGetFpCo(strPathData, dataFileName, iniSize)
                         lvi = New ListViewItem(row1.ez)
                         lvi.SubItems.Add(strPathData)
                         lvi.SubItems.Add(dataFileName)
-                        Dim FileTimeClsQB As New FileInfo(strPathData & "\" & comServer.px)
+                        Dim FileTimeClsQB As New FileInfo(strPathData & "\" & comServer.GetCompanyFileName)
                         dt = FileTimeClsQB.LastWriteTime
 
                         ' Same preselection rule as for the registry entries.
-                        If RecordStore.bbn = String.Empty Then
+                        If RecordStore.DataPath = String.Empty Then
                             If dt > lastFileDate Then
                                 lastFileMatch = itemIndex
                                 lastFileDate = dt
                             End If
                         Else
-                            If RecordStore.bbn.ToUpper = strPathData.ToUpper Then lastFileMatch = itemIndex
+                            If RecordStore.DataPath.ToUpper = strPathData.ToUpper Then lastFileMatch = itemIndex
                         End If
 
                         lvi.SubItems.Add(dt.ToString("MMMM/dd/yyyy"))
@@ -474,7 +474,7 @@ Friend NotInheritable Class ScanForm
                         'CLS check end
 
                     End If
-                    isMatch = b.ee
+                    isMatch = b.Close
                     b = Nothing
                     row1 = Nothing
                 Next
@@ -513,10 +513,10 @@ Friend NotInheritable Class ScanForm
         ' MultiSelect is off, so at most one row is selected. With none selected, the RecordStore
         ' values keep their previous contents.
         For Each lvi In lf
-            RecordStore.bbm = lvi.Text
-            RecordStore.bbn = lvi.SubItems(1).Text
-            RecordStore.bbo = lvi.SubItems(2).Text
-            RecordStore.bbd = RecordStore.dhs(RecordStore.bbn + "\" + comServer.il)
+            RecordStore.gdataDir = lvi.Text
+            RecordStore.DataPath = lvi.SubItems(1).Text
+            RecordStore.gDbName = lvi.SubItems(2).Text
+            RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.DataPath + "\" + comServer.GetPathFileName)
             Exit For
         Next lvi
 
@@ -620,14 +620,14 @@ Friend NotInheritable Class ScanForm
                 dataFileName = String.Empty
                 stn = New CacheLookup
                 row = New DetailRecord
-                j = stn.ec(s & "\" + comServer.il, 0)
+                j = stn.Open(s & "\" + comServer.GetPathFileName, 0)
 
                 If j = 0 Then
-                    row.ec(stn.fd)
-                    j = stn.ew(0)
-                    FileInfoReader.aiz(s, dataFileName, dataSize)
+                    row.ec(stn.FileHandle)
+                    j = stn.GetFirst(0)
+                    FileInfoReader.sGetFpCo(s, dataFileName, dataSize)
 
-                    fd = New FileInfo(s & "\" & comServer.px)
+                    fd = New FileInfo(s & "\" & comServer.GetCompanyFileName)
 
                     lvi = New ListViewItem(row.ez)
                     lvi.SubItems.Add(s)
@@ -656,7 +656,7 @@ Friend NotInheritable Class ScanForm
                     End If
                 End If
                 Application.DoEvents()
-                j = stn.ee
+                j = stn.Close
                 stn = Nothing
                 row = Nothing
 
@@ -676,7 +676,7 @@ Friend NotInheritable Class ScanForm
         ' Acts only when no scan is running. FormClosing still calls StoreSelection, so a selected
         ' row is recorded even when the dialog is cancelled.
         If ToggleButton.Text = "Cancel &Search" Then
-            RecordStore.bdv = True
+            RecordStore.bCancel = True
             DialogResult = DialogResult.Cancel
             Me.Close()
         End If
