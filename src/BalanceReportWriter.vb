@@ -40,7 +40,7 @@ Module BalanceReportWriter
             Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(RStatus))
         End If
         Account_Info.TrySelectRecord(Ledger_File.FileHandle())
-        Entry_Reader.Bind(Entry_File.FileHandle())
+        Entry_Reader.Attach(Entry_File.FileHandle())
 
         If Options.AuditTrail Then
             'Here we set up the Audit File
@@ -69,17 +69,17 @@ Module BalanceReportWriter
         RStatus = Ledger_File.GetGreaterOrEqual(7, 0)
         ' The scan ends at end of file or at the first record that is not type 3. Only the run of
         ' type-3 records reached from the start position under key 7 is visited.
-        Do Until RStatus <> ComServer.SuccessCode() Or Account_Info.RecordType() <> 3
+        Do Until RStatus <> ComServer.SuccessCode() Or Account_Info.JournalType() <> 3
             ' Only accounts showing a zero balance are recalculated. Non-zero balances are never
             ' touched.
             If Account_Info.Balance() = 0 Then
                 RunningTotal = 0
-                Entry_File.SetKey(Account_Info.RecordNumber(), 0)
+                Entry_File.SetKey(Account_Info.DocumentKey(), 0)
                 RStatus = Entry_File.GetGreaterOrEqual(CShort(SearchMode), 0)
                 ' Entries are read from the first key at or above the account number until another
                 ' account's entry appears. This needs one account's entries to sit together in
                 ' this order.
-                Do Until RStatus <> 0 Or Entry_Reader.AccountNumber() <> Account_Info.RecordNumber()
+                Do Until RStatus <> 0 Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
                     ' Amounts are subtracted, so entries of 100 and -25.5 give a balance of -74.5.
                     RunningTotal -= Entry_Reader.Amount()
                     RStatus = Entry_File.GetNext(CShort(SearchMode), 0)
@@ -89,13 +89,13 @@ Module BalanceReportWriter
                 RunningTotal = Math.Round(RunningTotal, 5)
                 If RunningTotal <> 0 Then
                     If Options.AuditTrail Then
-                        Audit_File.WriteLine(StringTable.GetString(1208425594) & CStr(Account_Info.RecordNumber()) &
+                        Audit_File.WriteLine(StringTable.GetString(1208425594) & CStr(Account_Info.DocumentKey()) &
                                              StringTable.GetString(1208443224) & Account_Info.AccountName() &
-                                             StringTable.GetString(1208446694) & CStr(Account_Info.Code()) &
+                                             StringTable.GetString(1208446694) & CStr(Account_Info.TransactionDate()) &
                                              StringTable.GetString(1208442996) & CStr(RunningTotal))
                     End If
                     If bIssueWriteLinesWOF Then
-                        Account_Info.Balance(RunningTotal)
+                        Account_Info.Balance = RunningTotal
                         RStatus = Ledger_File.WriteRecord(CShort(SearchMode), 0)
                         If RStatus = ComServer.SuccessCode() Then
                             HasData = HasData + 1

@@ -42,7 +42,7 @@ Public NotInheritable Class ComWindowHost
     End Function
     Public Property DocumentFile() As String
         Get
-            Return m_oForm.GetCaption
+            Return m_oForm.GetCompPathDir
         End Get
         Set(ByVal Value As String)
             Dim strCaption As String = Value
@@ -53,12 +53,12 @@ Public NotInheritable Class ComWindowHost
             Else
                 strCaption += StringTable.GetString(1208429051)
             End If
-            m_oForm.SetName(strCaption)
+            m_oForm.SetCompPath(strCaption)
         End Set
     End Property
     Public Property Title() As String
         Get
-            Return Me.m_oForm.GetFormName
+            Return Me.m_oForm.GetCompName
         End Get
         Set(ByVal Value As String)
             Me.m_oForm.SetFormName(Value)
@@ -67,7 +67,7 @@ Public NotInheritable Class ComWindowHost
 
     Public Property DocumentPath() As String
         Get
-            Return Me.m_oForm.GetLocation
+            Return Me.m_oForm.GetCompPath
         End Get
         Set(ByVal Value As String)
             Me.m_oForm.SetLocation(Value)
@@ -86,7 +86,7 @@ Public NotInheritable Class ComWindowHost
         ' offsets 10, 20 places the form at 110, 70.
         Dim intHorizontal As Integer = objPosition.Left + intHoriztontalOffset
         Dim intVertical As Integer = objPosition.Top + intVerticalOffset
-        Me.m_oForm.SetPosition(intHorizontal, intVertical)
+        Me.m_oForm.SetLeftTop(intHorizontal, intVertical)
     End Sub
 
 End Class

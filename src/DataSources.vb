@@ -53,10 +53,10 @@ Friend Module RecordImporter
             GC.Collect()
             Throw New ApplicationException(message)
         End If
-        queue.ec(recordCollection.FileHandle())
-        accessor.ec(recordCopy.FileHandle())
+        queue.SelectRow(recordCollection.FileHandle())
+        accessor.Attach(recordCopy.FileHandle())
 
-        If Options.up Then
+        If Options.WriteReport Then
             infoFile = New ReportWriter(StringTable.GetString(1208424938), StringTable.GetString(1208424896))
             InfoFilePath = infoFile.GetFilePath()
             infoFile.WriteHeader()
@@ -77,15 +77,15 @@ Friend Module RecordImporter
             If (res <> keyReference.StatusOk()) Then
                 failures = failures + 1
             Else
-                recordCopy.SetKey(queue.ec(), 0)
+                recordCopy.SetKey(queue.Note(), 0)
                 res = recordCopy.GetEqual(5, 0)
                 If (res = keyReference.KeyNotFound()) Then
                     ' The report gets one line per run of consecutive entries with the same
                     ' queue.ec() value, but Result counts every matching entry. Result can
                     ' therefore exceed the number of reported lines.
-                    If Options.up AndAlso queue.ec() <> lastID Then
-                        infoFile.WriteLine(StringTable.GetString(1208424715) & queue.ec())
-                        lastID = queue.ec()
+                    If Options.WriteReport AndAlso queue.Note() <> lastID Then
+                        infoFile.WriteLine(StringTable.GetString(1208424715) & queue.Note())
+                        lastID = queue.Note()
                     End If
 
                     If applyChanges Then
@@ -110,7 +110,7 @@ Friend Module RecordImporter
         keyReference = Nothing
         GC.Collect()
 
-        If Options.up Then
+        If Options.WriteReport Then
             infoFile.WriteLine(String.Empty)
             infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()
@@ -151,9 +151,9 @@ Friend Module MarkedLineCleaner
 
         res = recordCollection.Open(RecordStore.DataPath & StringTable.GetString(1208422469), 0)
         If (res = 0) Then
-            lineReader.ec(recordCollection.FileHandle())
+            lineReader.Attach(recordCollection.FileHandle())
 
-            If Options.up Then
+            If Options.WriteReport Then
                 infoFile = New ReportWriter(StringTable.GetString(1208422449), StringTable.GetString(1208422418))
                 InfoFilePath = infoFile.GetFilePath()
                 infoFile.WriteHeader()
@@ -170,15 +170,15 @@ Friend Module MarkedLineCleaner
 
             ' Any nonzero status ends the scan.
             Do While (res = 0)
-                Dim lineText As String = lineReader.ez()
+                Dim lineText As String = lineReader.LineText()
                 ' Or evaluates both sides, and either a leading or a trailing marker is enough.
                 If lineText.StartsWith(StringTable.GetString(1208420069)) Or lineText.EndsWith(StringTable.GetString(1208420069)) Then
                     Result = Result + 1
-                    If Options.up Then
-                        infoFile.WriteLine(StringTable.GetString(1208423257) & lineReader.ez() & StringTable.GetString(1208422477))
+                    If Options.WriteReport Then
+                        infoFile.WriteLine(StringTable.GetString(1208423257) & lineReader.LineText() & StringTable.GetString(1208422477))
                     End If
                     If applyChanges Then
-                        lineReader.ey(lineText.Trim())
+                        lineReader.LineText = lineText.Trim()
                         res = recordCollection.Update(0, 0)
                     End If
                 End If
@@ -193,7 +193,7 @@ Friend Module MarkedLineCleaner
         End If
         recordCollection = Nothing
 
-        If Options.up AndAlso infoFile IsNot Nothing Then
+        If Options.WriteReport AndAlso infoFile IsNot Nothing Then
             infoFile.WriteLine(String.Empty)
             infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()
@@ -235,8 +235,8 @@ Friend Module TableSyncer
         Dim templateFile As CacheLookup
         Dim InfoFilePath As String = Nothing
 
-        ' One row per key: key, il(), earliest date, then the latest type 4 date text and its ee()
-        ' value, then the latest type 2 date text and its ec() value.
+        ' One row per key: key, AccountName(), earliest date, then the latest type 4 date text and its Amount()
+        ' value, then the latest type 2 date text and its Amount() value.
         summaryTable = New DataTable
         With summaryTable.Columns
             .Add(StringTable.GetString(1208446168), GetType(Integer))
@@ -250,11 +250,11 @@ Friend Module TableSyncer
 
         res = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), -2)
         If res = 0 Then
-            sourceRecord.ec(sourceFile.FileHandle())
+            sourceRecord.TrySelectRecord(sourceFile.FileHandle())
             res = sourceFile.GetFirst(1, 0)
             Do While res = 0
-                recordType = sourceRecord.ex()
-                ' Only record types 2, 4 and 10 feed the summary. Type 10 contributes key, il()
+                recordType = sourceRecord.JournalType()
+                ' Only record types 2, 4 and 10 feed the summary. Type 10 contributes key, AccountName()
                 ' and date but no value.
                 If recordType = 2 Or recordType = 4 Or recordType = 10 Then
                     Dim found As Boolean = False
@@ -262,14 +262,14 @@ Friend Module TableSyncer
                         For rowIndex = 0 To summaryTable.Rows.Count - 1
                             Dim firstDateText As String
                             Dim secondDateText As String
-                            If CInt(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446168))) = sourceRecord.ex() Then
+                            If CInt(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446168))) = sourceRecord.DocumentKey() Then
                                 found = True
-                                ' The third column keeps the earliest hz() of any type 2, 4 or 10
+                                ' The third column keeps the earliest TransactionDate() of any type 2, 4 or 10
                                 ' record with this key. The type 4 and type 2 columns keep the
                                 ' value from the latest record of that type. For example, type 4
-                                ' records on day 3 and day 9 leave day 9's ee() value.
-                                If sourceRecord.hz() < CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133))) Then
-                                    summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133)) = sourceRecord.hz()
+                                ' records on day 3 and day 9 leave day 9's Amount() value.
+                                If sourceRecord.TransactionDate() < CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133))) Then
+                                    summaryTable.Rows(rowIndex)(StringTable.GetString(1208446133)) = sourceRecord.TransactionDate()
                                 End If
                                 If recordType = 4 Then
                                     firstDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)))
@@ -277,39 +277,39 @@ Friend Module TableSyncer
                                     ' no record of this type has been seen yet. Once set, the text
                                     ' is read back with CDate for comparison.
                                     If firstDateText = String.Empty Then
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.ee()
-                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636))) Then
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.ee()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.TransactionDate()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.Amount()
+                                    ElseIf sourceRecord.TransactionDate() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423636)) = sourceRecord.TransactionDate()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423614)) = sourceRecord.Amount()
                                     End If
                                 End If
                                 If recordType = 2 Then
                                     secondDateText = CStr(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)))
                                     If secondDateText = String.Empty Then
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.ec()
-                                    ElseIf sourceRecord.hz() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590))) Then
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.hz()
-                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.ec()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.TransactionDate()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.Amount()
+                                    ElseIf sourceRecord.TransactionDate() > CDate(summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590))) Then
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423590)) = sourceRecord.TransactionDate()
+                                        summaryTable.Rows(rowIndex)(StringTable.GetString(1208423568)) = sourceRecord.Amount()
                                     End If
                                 End If
                                 Exit For
                             End If
                         Next
                     End If
-                    ' Not binds looser than =, so this reads Not (ex() = 0). A key of 0 never gets
+                    ' Not binds looser than =, so this reads Not (DocumentKey() = 0). A key of 0 never gets
                     ' a summary row.
-                    If Not found And Not sourceRecord.ex() = 0 Then
+                    If Not found And Not sourceRecord.DocumentKey() = 0 Then
                         If recordType = 10 Then
-                            ' The row is created by the first record seen for a key, so il()
+                            ' The row is created by the first record seen for a key, so AccountName()
                             ' always comes from that record. Later records only update dates and
                             ' values.
-                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), String.Empty, 0D, String.Empty, 0D})
+                            summaryTable.Rows.Add(New Object() {sourceRecord.DocumentKey(), sourceRecord.AccountName(), sourceRecord.TransactionDate(), String.Empty, 0D, String.Empty, 0D})
                         ElseIf recordType = 4 Then
-                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), sourceRecord.hz().ToString(), sourceRecord.ee(), String.Empty, 0D})
+                            summaryTable.Rows.Add(New Object() {sourceRecord.DocumentKey(), sourceRecord.AccountName(), sourceRecord.TransactionDate(), sourceRecord.TransactionDate().ToString(), sourceRecord.Amount(), String.Empty, 0D})
                         Else
-                            summaryTable.Rows.Add(New Object() {sourceRecord.ex(), sourceRecord.il(), sourceRecord.hz(), String.Empty, 0D, sourceRecord.hz().ToString(), sourceRecord.ec()})
+                            summaryTable.Rows.Add(New Object() {sourceRecord.DocumentKey(), sourceRecord.AccountName(), sourceRecord.TransactionDate(), String.Empty, 0D, sourceRecord.TransactionDate().ToString(), sourceRecord.Amount()})
                         End If
                     End If
                 End If
@@ -344,10 +344,10 @@ Friend Module TableSyncer
                 targetFile = Nothing
                 Return 0
             End If
-            targetRecord.ec(targetFile.FileHandle())
-            templateRecord.ec(templateFile.FileHandle())
+            targetRecord.Initialize(targetFile.FileHandle())
+            templateRecord.TrySelectRecord(templateFile.FileHandle())
 
-            If Options.up Then
+            If Options.WriteReport Then
                 infoFile = New ReportWriter(StringTable.GetString(1208446089), StringTable.GetString(1208446068))
                 InfoFilePath = infoFile.GetFilePath()
                 infoFile.WriteHeader()
@@ -369,38 +369,38 @@ Friend Module TableSyncer
                 ' A nonzero status means no target record exists for this key. Only those rows are
                 ' reported and counted.
                 If res <> 0 Then
-                    If Options.up Then
-                        infoFile.WriteLine(StringTable.GetString(1208424348) & CStr(targetRecord.hy()) & StringTable.GetString(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168)))) & StringTable.GetString(1208446873) & CStr(summaryTable.Rows(i)(StringTable.GetString(1208446150))))
+                    If Options.WriteReport Then
+                        infoFile.WriteLine(StringTable.GetString(1208424348) & CStr(targetRecord.Number()) & StringTable.GetString(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168)))) & StringTable.GetString(1208446873) & CStr(summaryTable.Rows(i)(StringTable.GetString(1208446150))))
                     End If
                     If applyChanges Then
-                        targetRecord.ec()
+                        targetRecord.Reset()
                         row = summaryTable.Rows(i)
-                        targetRecord.Number(CInt(row(StringTable.GetString(1208446168))))
-                        targetRecord.Category(StringTable.GetString(1208424348) & CStr(targetRecord.hy()))
-                        targetRecord.Comment(CStr(row(StringTable.GetString(1208446150))))
-                        targetRecord.Timestamp(CDate(row(StringTable.GetString(1208446133))))
+                        targetRecord.Number = CInt(row(StringTable.GetString(1208446168)))
+                        targetRecord.Category = StringTable.GetString(1208424348) & CStr(targetRecord.Number())
+                        targetRecord.Comment = CStr(row(StringTable.GetString(1208446150)))
+                        targetRecord.Timestamp = CDate(row(StringTable.GetString(1208446133)))
                         ' An empty date text leaves that date unset on the new record.
                         If CStr(row(StringTable.GetString(1208423636))) <> String.Empty Then
-                            targetRecord.CreatedDate(CDate(row(StringTable.GetString(1208423636))))
+                            targetRecord.CreatedDate = CDate(row(StringTable.GetString(1208423636)))
                         End If
-                        targetRecord.Total(CDbl(row(StringTable.GetString(1208423614))))
+                        targetRecord.Total = CDbl(row(StringTable.GetString(1208423614)))
                         If CStr(row(StringTable.GetString(1208423590))) <> String.Empty Then
-                            targetRecord.ModifiedDate(CDate(row(StringTable.GetString(1208423590))))
+                            targetRecord.ModifiedDate = CDate(row(StringTable.GetString(1208423590)))
                         End If
-                        targetRecord.Rate(CDbl(row(StringTable.GetString(1208423568))))
-                        targetRecord.IsEnabled(True)
-                        targetRecord.fc(templateRecord.ez())
-                        targetRecord.ee(templateRecord.ex())
-                        targetRecord.ec(templateRecord.ee())
-                        targetRecord.ew(templateRecord.ee())
-                        targetRecord.ec(templateRecord.ec())
-                        targetRecord.ec(templateRecord.ee())
-                        targetRecord.ey(templateRecord.ey())
-                        targetRecord.ew(templateRecord.ex())
-                        targetRecord.ee(templateRecord.ew())
-                        targetRecord.IsPosted(False)
-                        targetRecord.Label(String.Empty)
-                        targetRecord.ey(targetFile.GetStamp())
+                        targetRecord.Rate = CDbl(row(StringTable.GetString(1208423568)))
+                        targetRecord.IsEnabled = True
+                        targetRecord.Slot = templateRecord.Header()
+                        targetRecord.Subtitle = templateRecord.Name()
+                        targetRecord.Title = templateRecord.Title()
+                        targetRecord.Owner = templateRecord.Description()
+                        targetRecord.Level = templateRecord.Count()
+                        targetRecord.Ordinal = templateRecord.Offset()
+                        targetRecord.Index = templateRecord.Index()
+                        targetRecord.Tag = templateRecord.Label()
+                        targetRecord.Code = templateRecord.Note()
+                        targetRecord.IsPosted = False
+                        targetRecord.Label = String.Empty
+                        targetRecord.Memo = targetFile.GetStamp()
                         res = targetFile.Insert(5)
                         If res = 0 Then
                             Result = Result + 1
@@ -422,7 +422,7 @@ Friend Module TableSyncer
             Return 0
         End If
 
-        If Options.up Then
+        If Options.WriteReport Then
             infoFile.WriteLine(String.Empty)
             infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             ' The trailing lines are written only when at least one row was counted.
@@ -452,8 +452,8 @@ End Module
 Friend Module PairImporter
 
     ''' <summary>
-    ''' For each source entry with a nonempty pv(), finds its first linked target and counts targets
-    ''' whose qa() differs. With applyChanges the source value is copied over. Throws when the
+    ''' For each source entry with a nonempty Text19(), finds its first linked target and counts targets
+    ''' whose Text19() differs. With applyChanges the source value is copied over. Throws when the
     ''' source or link open fails, or when any step failed.
     ''' </summary>
     Friend Function ImportPairs(ByVal applyChanges As Boolean) As Integer
@@ -493,11 +493,11 @@ Friend Module PairImporter
         ' sourceFile and targetFile name the same file, opened with -2 and 0. Lookups and rewrites
         ' go through targetFile and its record, so sourceFile only drives the scan.
         res = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), 0)
-        sourceRecord.ec(sourceFile.FileHandle())
-        linkRecord.ec(linkFile.FileHandle())
-        targetRecord.ec(targetFile.FileHandle())
+        sourceRecord.TrySelectRecord(sourceFile.FileHandle())
+        linkRecord.Attach(linkFile.FileHandle())
+        targetRecord.TrySelectRecord(targetFile.FileHandle())
 
-        If Options.up Then
+        If Options.WriteReport Then
             infoFile = New ReportWriter(StringTable.GetString(1208443460), StringTable.GetString(1208443432))
             InfoFilePath = infoFile.GetFilePath()
             infoFile.WriteHeader()
@@ -517,31 +517,31 @@ Friend Module PairImporter
         Do Until (res = keyReference.StatusEndOfFile())
             If (res <> keyReference.StatusOk()) Then
                 failures = failures + 1
-            ElseIf sourceRecord.pv().Length > 0 Then
-                linkFile.SetKey(sourceRecord.fd(), 0)
+            ElseIf sourceRecord.Text19().Length > 0 Then
+                linkFile.SetKey(sourceRecord.DocumentKey(), 0)
                 linkFile.SetKey(1, 4)
                 res = linkFile.GetEqual(1, 0)
                 ' Steps through the run of link entries until one has a nonzero hy(), the status
                 ' stops matching keyReference.ec(), or hx() no longer equals the source key. Only
                 ' the first entry with a nonzero hy() is used.
-                Do Until linkRecord.hy() <> 0 Or res <> keyReference.StatusOk() Or linkRecord.hx() <> sourceRecord.fd()
+                Do Until linkRecord.ReferenceKey() <> 0 Or res <> keyReference.StatusOk() Or linkRecord.DocumentKey() <> sourceRecord.DocumentKey()
                     res = linkFile.GetNext(1, 0)
                 Loop
                 ' All three conditions are tested again because the loop also ends when the run is
                 ' exhausted or a read returns another status. In those cases the source entry is
                 ' skipped without counting a failure.
-                If linkRecord.hy() <> 0 And res = keyReference.StatusOk() And linkRecord.hx() = sourceRecord.fd() Then
-                    targetFile.SetKey(linkRecord.hy(), 0)
+                If linkRecord.ReferenceKey() <> 0 And res = keyReference.StatusOk() And linkRecord.DocumentKey() = sourceRecord.DocumentKey() Then
+                    targetFile.SetKey(linkRecord.ReferenceKey(), 0)
                     res = targetFile.GetEqual(1, 0)
                     If (res = keyReference.StatusOk()) Then
-                        ' The target's qa() is replaced by the source's pv() whenever the two
+                        ' The target's Text19() is replaced by the source's Text19() whenever the two
                         ' differ. A dry run counts the difference without writing.
-                        If sourceRecord.pv() <> targetRecord.qa() Then
-                            If Options.up Then
-                                infoFile.WriteLine(StringTable.GetString(1208425594) & CStr(targetRecord.fd()) & StringTable.GetString(1208446694) & CStr(targetRecord.hz()) & StringTable.GetString(1208444292) & targetRecord.qa() & StringTable.GetString(1208444255) & sourceRecord.pv())
+                        If sourceRecord.Text19() <> targetRecord.Text19() Then
+                            If Options.WriteReport Then
+                                infoFile.WriteLine(StringTable.GetString(1208425594) & CStr(targetRecord.DocumentKey()) & StringTable.GetString(1208446694) & CStr(targetRecord.TransactionDate()) & StringTable.GetString(1208444292) & targetRecord.Text19() & StringTable.GetString(1208444255) & sourceRecord.Text19())
                             End If
                             If applyChanges Then
-                                targetRecord.pz(sourceRecord.pv())
+                                targetRecord.Text19 = sourceRecord.Text19()
                                 res = targetFile.Update(1, 0)
                                 If (res = keyReference.StatusOk()) Then
                                     Result = Result + 1
@@ -572,7 +572,7 @@ Friend Module PairImporter
         fileNames = Nothing
         keyReference = Nothing
 
-        If Options.up Then
+        If Options.WriteReport Then
             infoFile.WriteLine(String.Empty)
             infoFile.WriteLine(StringTable.GetString(1208419908) & CStr(Result))
             infoFile.Close()

@@ -16,8 +16,8 @@ Friend NotInheritable Class ErrorLogger
     Dim timeStamp As DateTime = DateTime.Now
     ' This and errorPrefix are evaluated outside the Try, so exceptions from them reach the
     ' caller.
-    logFolder = Options.us
-    Dim errorPrefix As String = StringTable.GetString(1208434713) & Options.us & StringTable.GetString(1208435710)
+    logFolder = Options.LogFolder
+    Dim errorPrefix As String = StringTable.GetString(1208434713) & Options.LogFolder & StringTable.GetString(1208435710)
 
     Try
       ' Create the folder first, because CreateText and AppendText throw if it is missing.

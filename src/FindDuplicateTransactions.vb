@@ -64,8 +64,8 @@ Module ConsistencyChecker
 
         ' These calls take the table handles, so they run only after all three opens have
         ' succeeded.
-        view.Rank(viewTable.Handle)
-        slot.Rank(slotTable.Handle)
+        view.Activate(viewTable.Handle)
+        slot.Open(slotTable.Handle)
         summary.Load(summaryTable.Handle)
 
         If Options.CreateReport Then
@@ -206,7 +206,7 @@ Module RecordReconciler
         End If
 
         summary.Load(summaryTable.Handle)
-        view.Rank(viewTable.Handle)
+        view.Activate(viewTable.Handle)
 
         If Options.CreateReport Then
             report = New ReportWriter(StringTable.GetString(1208423932), StringTable.GetString(1208423910))
@@ -244,7 +244,7 @@ Module RecordReconciler
                     If fix Then
                         ' The view buffer still holds the record read by GetLast or Find. Without
                         ' Clear, its other fields would be carried into the new record.
-                        view.Clear()
+                        view.OpenCheckIndex()
                         nextNumber = nextNumber + 1
                         view.Offset = nextNumber
                         view.Flags = summary.Start

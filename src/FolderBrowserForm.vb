@@ -53,6 +53,20 @@ Public Class FolderBrowserForm
         Return strDbName
     End Function
 
+    ''' <summary>
+    ''' Sets the company name that GetCompName returns, for clients that name the company.
+    ''' </summary>
+    Public Sub SetFormName(ByVal sDbName As String)
+        strDbName = sDbName
+    End Sub
+
+    ''' <summary>
+    ''' Sets the column 1 data-directory value that GetCompPath returns.
+    ''' </summary>
+    Public Sub SetLocation(ByVal sCoDir As String)
+        strCoName = sCoDir
+    End Sub
+
     Public Sub SetLeftTop(ByVal Left As Integer, ByVal Top As Integer)
         intLeft = Left
         intTop = Top
@@ -539,8 +553,8 @@ Public Class FolderBrowserForm
                     'open path file
                     RecordStore.gErrorCode = oDatasource.OpenDb(Directory.FullName & "\" & mSageData.GetPathFileName(), -2)
                     If RecordStore.gErrorCode = 0 Then
-                        oCurDate.CreatedOn = oDatasource.ReadCreatedDate()
-                        oDatasource.SetStatus(0)
+                        oCurDate.Load(oDatasource.FileHandle())
+                        oDatasource.GetFirst(0)
                         'add item to list box with company name and date
                         lvBitem = New ListViewItem(Directory.FullName)
 

@@ -81,7 +81,7 @@ Public NotInheritable Class MainForm
         Dim fBrowse As New ComWindowHost
 
         fBrowse.DocumentFile = RecordStore.Path
-        fBrowse.Browse()
+        fBrowse.Execute()
 
         'If no company returned and none displayed
         If fBrowse.Title = String.Empty And Me.CompanyNameLabel.Text = String.Empty Then
@@ -199,7 +199,7 @@ Public NotInheritable Class MainForm
             Me.ToggleButton.Enabled = True
             ' Cleared before each run so an earlier cancel does not stop the new report.
             Options.CancelRequested = False
-            DirectoryReport.GenerateReport()
+            ReportGenerator.GenerateReport()
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Me.BottomToolStrip.Visible = False
             Call UserButton(True)

@@ -59,11 +59,11 @@ Public NotInheritable Class MainForm2
         If RecordStore.LastStatus = okStatus.StatusOk() Then
             MsgBox(StringTable.GetText(1208463910), , Nothing)
         Else
-            record.Name(StringTable.GetText(1208464891))
-            record.Code(StringTable.GetText(1208463927))
-            record.Number(24S)
-            record.Count(0)
-            record.Text(lookup.GetStamp())
+            record.Name = StringTable.GetText(1208464891)
+            record.Code = StringTable.GetText(1208463927)
+            record.Number = 24S
+            record.Count = 0
+            record.Text = lookup.GetStamp()
 
             RecordStore.LastStatus = lookup.Insert(0S)
             If RecordStore.LastStatus = okStatus.StatusOk() Then
@@ -134,7 +134,7 @@ Public NotInheritable Class MainForm2
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), 0S)
 
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
 
         headerFile.SetKey(process, 0S)
@@ -336,7 +336,7 @@ Public NotInheritable Class MainForm2
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), 0S)
 
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
 
         headerFile.SetKey(process, 0S)
@@ -516,7 +516,7 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
@@ -628,7 +628,7 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), 0S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
@@ -805,9 +805,9 @@ Public NotInheritable Class MainForm2
         status = lineHeaderFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = lineFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), -2S)
 
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
-        lineHeader.Attach(lineHeaderFile.GetBuffer())
+        lineHeader.TrySelectRecord(lineHeaderFile.GetBuffer())
         lineEntry.Attach(lineFile.GetBuffer())
 
         headerFile.SetKey(journalType, 0S)
@@ -1380,7 +1380,7 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), 0S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
@@ -1430,7 +1430,7 @@ Public NotInheritable Class MainForm2
             transactionKind = 27
             ' Documents with DocumentKind 8 get kind 28 on both inserted lines; all other
             ' documents get 27.
-            If header.DocumentKind = 8 Then
+            If header.EntryKind = 8 Then
                 transactionKind = 28
             End If
             If allNumbered Then
@@ -1597,9 +1597,9 @@ Public NotInheritable Class MainForm2
         status = lineHeaderFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = lineFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), -2S)
 
-        header.Attach(headerFile.GetBuffer())
+        header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
-        lineHeader.Attach(lineHeaderFile.GetBuffer())
+        lineHeader.TrySelectRecord(lineHeaderFile.GetBuffer())
         lineEntry.Attach(lineFile.GetBuffer())
 
         headerFile.SetKey(journalType, 0S)
@@ -2168,7 +2168,7 @@ Public NotInheritable Class MainForm2
         record.Attach(lookup.GetBuffer())
         lookup.SetKey(StringTable.GetText(1208463945), CShort(Len(StringTable.GetText(1208463927)) + 1), 0S)
         status = lookup.SeekEqual(0S, 0S)
-        If status = 0 Then clo_date = record.ClearRecord()
+        If status = 0 Then clo_date = record.Count
         record = Nothing
         lookup.Close()
         lookup = Nothing

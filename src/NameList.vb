@@ -19,7 +19,7 @@ Module NameList
 
         ' The path is taken from the main form's data path text box rather than
         ' RecordStore.DataPath.
-        status = dataFile.OpenFile(My.Forms.MainForm.DataPathTextBox.Text & StringTable.GetString(1208444244), CShort(-2))
+        status = dataFile.OpenFile(My.Forms.MainForm.CompanyPathLabel.Text & StringTable.GetString(1208444244), CShort(-2))
 
         If status = 0 Then
 
@@ -96,7 +96,7 @@ Module NameList
     End Function
 
     ''' <summary>
-    ''' Returns the highest EntryIndex among detail records with this period and type. Returns 0
+    ''' Returns the highest Sequence among detail records with this period and type. Returns 0
     ''' when none exist and -1 when the file fails to open.
     ''' </summary>
     Public Function FindLatestIndex(ByVal period As Short, ByVal recordType As Short) As Integer
@@ -112,7 +112,7 @@ Module NameList
         typeKey = recordType
         status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), CShort(-2))
         If status = codes.StatusOk() Then
-            record.AttachBuffer(dataFile.BufferHandle())
+            record.TrySelectRecord(dataFile.BufferHandle())
             ' Seeks the first key-0 entry at or after this period and type. The walk stops at the
             ' first record with another period or type.
             dataFile.SetKey(CByte(0), CShort(0))
@@ -125,9 +125,9 @@ Module NameList
                 If status <> codes.StatusOk() Then
                     done = CBool(1)
                 Else
-                    If period = record.Period() And typeKey = record.RecordType() Then
-                        If record.EntryIndex() > latest Then
-                            latest = record.EntryIndex()
+                    If period = record.Period() And typeKey = record.JournalType() Then
+                        If record.Sequence() > latest Then
+                            latest = record.Sequence()
                         End If
                         status = dataFile.GetNext(CShort(0), CShort(0))
                     Else
@@ -173,7 +173,7 @@ Module NameList
         '###################################################
         'Check top 41 text fields
         '###################################################
-        record.AttachBuffer(dataFile.BufferHandle())
+        record.TrySelectRecord(dataFile.BufferHandle())
         dataFile.SetKey(CShort(4), CShort(0))
 
         status = dataFile.GetEqual(CShort(0), CShort(0))
@@ -185,7 +185,7 @@ Module NameList
             Return (-1)
         End If
 
-        usedCount = record.DateFieldCount()
+        usedCount = record.SetCount()
 
         found = False
         index = 0
@@ -194,8 +194,8 @@ Module NameList
             '###################################################
             'Check only the used date fields within the top 41
             '###################################################
-            If (index <= usedCount Or (index >= 15 And index <= 14 + usedCount) Or (index >= 29 And index <= 28 + usedCount)) AndAlso record.DateAt(index) > #1/1/1900# Then
-                Dim columnDate As Object = record.DateAt(index)
+            If (index <= usedCount Or (index >= 15 And index <= 14 + usedCount) Or (index >= 29 And index <= 28 + usedCount)) AndAlso record.SetDateColumn(index) > #1/1/1900# Then
+                Dim columnDate As Object = record.SetDateColumn(index)
                 ' A result of zero or more means the column date falls on or after fromDate.
                 If DateDiff(StringTable.GetString(1208443999), fromDate, columnDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) >= 0 Then
                     found = True

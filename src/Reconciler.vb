@@ -19,7 +19,7 @@ Module Reconciler
 
         status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208424694), CShort(0))
         If status = 0 Then
-            classRecord.AttachBuffer(dataFile.BufferHandle())
+            classRecord.Attach(dataFile.BufferHandle())
             If Options.WriteReport Then
                 ' Create a Version Check File
                 report = New ReportWriter(StringTable.GetString(1208424677), StringTable.GetString(1208424651))
@@ -41,12 +41,12 @@ Module Reconciler
                 Do
                     ' The tolerance keeps floating-point rounding from being reported: a sum that
                     ' is off by about 1e-14 passes, while one that is off by 0.01 is reported.
-                    If Math.Abs(classRecord.TotalValue(slot) + classRecord.PeriodValue(slot) - classRecord.Number(slot)) > 0.000001 Then
+                    If Math.Abs(classRecord.TotalValue(slot) + classRecord.PeriodValue(slot) - classRecord.PrimaryValue(slot)) > 0.000001 Then
                         '######################################################################
                         '!!!!!!!!! Negative Balance Information - If Exists 
                         '######################################################################
                         If Options.WriteReport = True Then
-                            report.WriteLine(classRecord.Code() & StringTable.GetString(1208424496) & CStr(classRecord.ClearRecord()) & StringTable.GetString(1208424481) & CStr(slot))
+                            report.WriteLine(classRecord.Code() & StringTable.GetString(1208424496) & CStr(classRecord.Name()) & StringTable.GetString(1208424481) & CStr(slot))
                         End If
                         If applyChanges = True Then
 
@@ -54,7 +54,7 @@ Module Reconciler
                             'Change class vendor net balance information 
                             '     Normal :  [PstBal] = [PstBal] + [CurBal] 
                             '--------------------------------------------------------
-                            classRecord.PrimaryValue(slot, classRecord.TotalValue(slot) + classRecord.PeriodValue(slot))
+                            classRecord.PrimaryValue(slot) = classRecord.TotalValue(slot) + classRecord.PeriodValue(slot)
                             ' Update runs once for each mismatched slot, so a record with three
                             ' bad slots is written three times.
                             status = dataFile.Update(0, 0)

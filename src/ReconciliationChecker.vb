@@ -43,9 +43,9 @@ Module ReconciliationChecker
             Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
         End If
         accessor.TrySelectRecord(lookup.FileHandle())
-        reader.ec(entryLookup.FileHandle())
+        reader.Attach(entryLookup.FileHandle())
 
-        If Options.up Then
+        If Options.WriteReport Then
             writer = New ReportWriter(StringTable.GetString(1208446517), StringTable.GetString(1208446473))
             logFilePath = writer.GetFilePath()
             writer.WriteHeader()           ' write header to log file
@@ -71,29 +71,29 @@ Module ReconciliationChecker
         lookup.SetKey("cp_AnalyzeApPayments_MarkCheckReviewed", 1, 4)
 
         status = lookup.GetGreaterOrEqual(7, 0)
-        ' The loop stops at the first record whose ex() is not 4, and records with 4 after it are
+        ' The loop stops at the first record whose JournalType() is not 4, and records with 4 after it are
         ' not visited.
-        While status = server.StatusOk() And accessor.ex() = 4
-            ' Only records whose ey() is exactly 0.0 are checked.
-            If accessor.ey() = 0.0 Then
+        While status = server.StatusOk() And accessor.JournalType() = 4
+            ' Only records whose Balance() is exactly 0.0 are checked.
+            If accessor.Balance() = 0.0 Then
                 adjustment = 0.0
-                ' Adds up the negated reader.ec() of every entry whose hy() matches accessor.fd(),
+                ' Adds up the negated reader.ec() of every entry whose hy() matches accessor.DocumentKey(),
                 ' stopping at the first entry that doesn't. Entries of 40.25 and 59.75 give -100.
-                entryLookup.SetKey(accessor.fd(), 0)
+                entryLookup.SetKey(accessor.DocumentKey(), 0)
                 status = entryLookup.GetGreaterOrEqual(CShort(keyNumber), 0)
-                While status = 0 And reader.hy() = accessor.fd()
-                    adjustment = adjustment - reader.ec()
+                While status = 0 And reader.DocumentKey() = accessor.DocumentKey()
+                    adjustment = adjustment - reader.Amount()
                     status = entryLookup.GetNext(CShort(keyNumber), 0)
                 End While
                 ' Rounding to 5 places turns leftover floating-point residue such as 1E-17 into 0,
                 ' so entries that sum to zero produce no adjustment.
                 adjustment = Math.Round(adjustment, 5)
                 If adjustment <> 0.0 Then
-                    If Options.up Then writer.WriteLine("Cust invoice = " & CStr(accessor.fd()) & _
-                                          " cs = " & accessor.qa() & _
-                                          " apPayD = " & CStr(accessor.hz()))
+                    If Options.WriteReport Then writer.WriteLine("Cust invoice = " & CStr(accessor.DocumentKey()) & _
+                                          " cs = " & accessor.AccountName() & _
+                                          " apPayD = " & CStr(accessor.TransactionDate()))
                     If createMode = True Then
-                        accessor.ey(adjustment)
+                        accessor.Balance = adjustment
                         status = lookup.Update(CShort(keyNumber), 0)
                         ' Only a successful save is counted in create mode, while report mode
                         ' counts every mismatch found.
@@ -115,8 +115,8 @@ Module ReconciliationChecker
         server = Nothing
         secondaryServer = Nothing
 
-        If Options.up Then
-            ' writer exists only if Options.up was set at the start, so this relies on it being
+        If Options.WriteReport Then
+            ' writer exists only if Options.WriteReport was set at the start, so this relies on it being
             ' unchanged.
             writer.WriteLine(String.Empty)
             writer.WriteLine("Successfully processed transactions: " & CStr(processedCount))

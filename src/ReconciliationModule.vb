@@ -40,7 +40,7 @@ Module ReconciliationModule
     End If
 
     GLAudTable.TrySelectRecord(header.GetHandle())
-    GLAnalTable.TrySelectRecord(headerRecr.GetHandle())
+    GLAnalTable.Attach(headerRecr.GetHandle())
 
     If Options.WriteToOutFile Then
       output = New ReportWriter("Properties for GLTRANS has problems", "Analysis Code Table - Transactions with no related GLAnalysis trans")
@@ -62,10 +62,10 @@ Module ReconciliationModule
     Do While abt <> statusCodes.EndOfFileCode()
       If abt <> statusCodes.SuccessCode() Then
         gc += 1
-      ElseIf GLAudTable.RecordType() = 3 Or GLAudTable.RecordType() = 4 Or (GLAudTable.RecordType() = 3 And GLAudTable.AllocAmount() = 2) Or (GLAudTable.RecordType() = 4 And GLAudTable.AllocAmount() = 3) Then
+      ElseIf GLAudTable.JournalType() = 3 Or GLAudTable.JournalType() = 4 Or (GLAudTable.JournalType() = 3 And GLAudTable.Balance() = 2) Or (GLAudTable.JournalType() = 4 And GLAudTable.Balance() = 3) Then
         ' Journal types 9 and 12 are never listed or checked.
         If Not (GLAudTable.JournalType() = 9 Or GLAudTable.JournalType() = 12) Then
-          dt.Rows.Add(GLAudTable.RecordType(), GLAudTable.JournalNumber(), GLAudTable.Description(), GLAudTable.AllocAmount(), 0D)
+          dt.Rows.Add(GLAudTable.JournalType(), GLAudTable.DocumentKey(), GLAudTable.Description(), GLAudTable.Balance(), 0D)
         End If
 
       End If
@@ -80,9 +80,9 @@ Module ReconciliationModule
       GLAnalTable.ReadCurrent()
       Dim isCASHMGMT As Boolean = (GLAnalTable.ModuleType() = 3 And (GLAnalTable.SourceType() >= 13 And GLAnalTable.SourceType() <= 15 Or (GLAnalTable.SourceType() = 0 And GLAnalTable.Status() = -1))) Or (GLAnalTable.ModuleType() = 4 And GLAnalTable.SourceType() >= 19 And GLAnalTable.SourceType() <= 21)
       'header type cash management 
-      If GLAnalTable.JournalNumber() <> 0 And (GLAnalTable.ModuleType() = 1 Or GLAnalTable.ModuleType() = 2 Or isCASHMGMT) _
+      If GLAnalTable.DocumentKey() <> 0 And (GLAnalTable.ModuleType() = 1 Or GLAnalTable.ModuleType() = 2 Or isCASHMGMT) _
           And (GLAnalTable.AllocationType() = 0 Or GLAnalTable.AllocationType() = 5 Or GLAnalTable.AllocationType() = 6) Then
-        Dim tmpJournaNr = GLAnalTable.JournalNumber()
+        Dim tmpJournaNr = GLAnalTable.DocumentKey()
         ' The row is looked up only when the journal number changes, so consecutive entries of one
         ' journal reuse the last match. Only the first row with that journal number receives
         ' amounts.
@@ -128,7 +128,7 @@ Module ReconciliationModule
           If abt = statusCodes.SuccessCode() Then
             ' Setting the ledger amount to the negated analysis total makes the check above come
             ' out zero.
-            GLAudTable.SetAllocAmount(-CDbl(row.Item("GLAnal")))
+            GLAudTable.Balance = -CDbl(row.Item("GLAnal"))
 
             abt = header.Update(1, 0)
             If abt = statusCodes.SuccessCode() Then

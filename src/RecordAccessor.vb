@@ -203,7 +203,7 @@ Public NotInheritable Class RecordAccessor
     End Function
 
     ''' <summary>
-    ''' Zeroes these fields of the selected record: Amount05, Amount04, Amount02, Amount03, all 20
+    ''' Zeroes these fields of the selected record: Total, TaxAmount, Balance, Amount03, all 20
     ''' rates, and the amount and double of each of the four lines. It always returns 0.
     ''' </summary>
     Public Function Reset() As Short
@@ -233,7 +233,7 @@ Public NotInheritable Class RecordAccessor
         DemoVersionDate = Format(d.ToUniversalTime.AddDays(-1), StringTable.GetString(1208449284))
     End Function
 
-    Public Property Text01() As String
+    Public Property Reference() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText01, 22S))
         End Get
@@ -243,11 +243,11 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Version 26 widens this slot from 31 to 51 bytes, and the width must match the layout
-    ''' InitOffsets chose. In versions 19 to 25, Text02 starts at 228 and Text03 at 259 (228 + 31).
+    ''' InitOffsets chose. In versions 19 to 25, AccountName starts at 228 and Text03 at 259 (228 + 31).
     ''' In version 26 they are at 240 and 291 (240 + 51). A 51-byte width in an older file would
     ''' cover the start of Text03.
     ''' </summary>
-    Public Property Text02() As String
+    Public Property AccountName() As String
         Get
             If fileVersion < 26.0 Then
                 Return (RecordStore.GetString(CInt(recordIndex), posText02, 31S))
@@ -264,7 +264,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Same 31/51 switch as Text02. The slot ends where Text17 begins: 259 + 31 = 290 in versions
+    ''' Same 31/51 switch as AccountName. The slot ends where LinkedReference begins: 259 + 31 = 290 in versions
     ''' 19 to 25, and 291 + 51 = 342 in version 26.
     ''' </summary>
     Public Property Text03() As String
@@ -285,10 +285,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' No width is passed, yet the amount slot is 8 bytes below version 13, 12 bytes from 13 and 20
-    ''' bytes from 19. Amount01 to Text39 spans 72 to 92 from version 19, 72 to 84 in version 18,
+    ''' bytes from 19. Amount to SerialNumber spans 72 to 92 from version 19, 72 to 84 in version 18,
     ''' and 70 to 78 in versions 11 and 12.
     ''' </summary>
-    Public Property Amount01() As Double
+    Public Property Amount() As Double
         Get
             Return (RecordStore.GetDouble(CInt(recordIndex), posAmount01))
         End Get
@@ -296,7 +296,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetDouble(CInt(recordIndex), posAmount01, Value)
         End Set
     End Property
-    Public Property Amount02() As Double
+    Public Property Balance() As Double
         Get
             Return (RecordStore.GetDouble(CInt(recordIndex), posAmount02))
         End Get
@@ -308,7 +308,7 @@ Public NotInheritable Class RecordAccessor
     ''' 15 bytes, present only from version 12. In versions 19 to 25 it runs from 6261 to Number20
     ''' at 6276.
     ''' </summary>
-    Public Property Text04() As String
+    Public Property Terms() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText04, 15S))
         End Get
@@ -317,10 +317,10 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' One byte wide (116, with Text41 at 117, in versions 19 to 25) and read through dhi. Flag03,
+    ''' One byte wide (116, with Text41 at 117, in versions 19 to 25) and read through GetBoolean. Flag03,
     ''' Flag04 and the line flag use their own encodings instead.
     ''' </summary>
-    Public Property Flag01() As Boolean
+    Public Property Voided() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag01))
         End Get
@@ -421,7 +421,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText10, Value, 129S)
         End Set
     End Property
-    Public Property Text11() As String
+    Public Property Key() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText11, 16S))
         End Get
@@ -437,7 +437,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Dates take 4 bytes in the record (Date01 at 3465, Text08 at 3469 in versions 19 to 25). dhg
+    ''' Dates take 4 bytes in the record (Date01 at 3465, Text08 at 3469 in versions 19 to 25). GetDate
     ''' reads them back as Date.
     ''' </summary>
     Public Property Date01() As Date
@@ -495,7 +495,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText16, Value, 16S)
         End Set
     End Property
-    Public Property Text17() As String
+    Public Property LinkedReference() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText17, 21S))
         End Get
@@ -503,7 +503,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText17, Value, 21S)
         End Set
     End Property
-    Public Property Flag02() As Boolean
+    Public Property Active() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag02))
         End Get
@@ -511,7 +511,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag02, Value)
         End Set
     End Property
-    Public Property Text18() As String
+    Public Property Code() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText18, 16S))
         End Get
@@ -527,7 +527,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText19, Value, 31S)
         End Set
     End Property
-    Public Property Text20() As String
+    Public Property Category() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText20, 21S))
         End Get
@@ -551,7 +551,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate02, Value)
         End Set
     End Property
-    Public Property Date03() As Date
+    Public Property EntryDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate03))
         End Get
@@ -559,7 +559,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate03, Value)
         End Set
     End Property
-    Public Property Date04() As Date
+    Public Property PaidDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate04))
         End Get
@@ -567,7 +567,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate04, Value)
         End Set
     End Property
-    Public Property Date05() As Date
+    Public Property DocumentDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate05))
         End Get
@@ -576,7 +576,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' 9 bytes before version 26 and 21 from 26. Text22 stays at 171 in both layouts, but Date05
+    ''' 9 bytes before version 26 and 21 from 26. Text22 stays at 171 in both layouts, but DocumentDate
     ''' moves from 180 (171 + 9) to 192 (171 + 21).
     ''' </summary>
     Public Property Text22() As String
@@ -604,7 +604,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Name of line lIndex. The index is first passed through RecordStore.bez with the bounds 1 and
+    ''' Name of line lIndex. The index is first passed through RecordStore.Clamp with the bounds 1 and
     ''' 4, and the result is used as a 1-based line number. The width is 18 bytes before version 26
     ''' and 49 from 26. The label then starts at 6 + 18 = 24 or 6 + 49 = 55 inside the line, which
     ''' is what posLineLabel holds.
@@ -705,7 +705,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Read through dhj without a width, like Text27. The slot is 16 bytes: 34 to 50 inside the
+    ''' Read through GetString without a width, like Text27. The slot is 16 bytes: 34 to 50 inside the
     ''' line before version 26, and 80 to 96 from 26.
     ''' </summary>
     Public Property TextAtIndex(ByVal lIndex As Short) As String
@@ -788,7 +788,7 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Unlike the one-byte flags, Flag03 is a 4-byte integer (5823 up to Text24 at 5827 in versions
-    ''' 19 to 25). It is read with dhm, and any nonzero value counts as True. It is present from
+    ''' 19 to 25). It is read with GetInteger, and any nonzero value counts as True. It is present from
     ''' version 11.
     ''' </summary>
     Public Property Flag03() As Boolean
@@ -815,7 +815,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posFlag03, nValue)
         End Set
     End Property
-    Public Property Amount04() As Double
+    Public Property TaxAmount() As Double
         Get
             Return (RecordStore.GetDouble(CInt(recordIndex), posAmount04))
         End Get
@@ -823,7 +823,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetDouble(CInt(recordIndex), posAmount04, Value)
         End Set
     End Property
-    Public Property Date06() As Date
+    Public Property PostDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate06))
         End Get
@@ -832,7 +832,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' One byte (464, with Number15 at 465, in versions 19 to 25) that holds 1 or 0. Only the exact
+    ''' One byte (464, with LinkNumber at 465, in versions 19 to 25) that holds 1 or 0. Only the exact
     ''' value 1 reads as True; any other byte, including 255, reads as False.
     ''' </summary>
     Public Property Flag04() As Boolean
@@ -876,7 +876,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText26, Value, 11S)
         End Set
     End Property
-    Public Property Flag05() As Boolean
+    Public Property PaidInFull() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag05))
         End Get
@@ -895,7 +895,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutByte(CInt(recordIndex), CInt(posByte01), Value)
         End Set
     End Property
-    Public Property Date07() As Date
+    Public Property InvoiceDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate07))
         End Get
@@ -904,8 +904,8 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Read through dhj without a width. The slot is 16 bytes (21 up to Number10 at 37 from version
-    ''' 11). In version 10 it sits at 5642, between Date11 at 5638 and Text40 at 5658. Below version
+    ''' Read through GetString without a width. The slot is 16 bytes (21 up to DocumentKey at 37 from version
+    ''' 11). In version 10 it sits at 5642, between Date11 at 5638 and Remark at 5658. Below version
     ''' 10 it is -1.
     ''' </summary>
     Public Property Text27() As String
@@ -916,7 +916,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText27, Value)
         End Set
     End Property
-    Public Property Flag06() As Boolean
+    Public Property Reconciled() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag06))
         End Get
@@ -924,7 +924,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag06, Value)
         End Set
     End Property
-    Public Property Number04() As Integer
+    Public Property Sequence() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber04))
         End Get
@@ -936,7 +936,7 @@ Public NotInheritable Class RecordAccessor
     ''' 2001 bytes. In versions 19 to 25 it runs from 3631 to 5632, where Text51 starts. It has no
     ''' slot below version 9.
     ''' </summary>
-    Public Property Text28() As String
+    Public Property Memo() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText28, 2001S))
         End Get
@@ -958,7 +958,7 @@ Public NotInheritable Class RecordAccessor
     ''' character. Asc throws ArgumentException on an empty or Nothing string, and CByte throws
     ''' OverflowException when Asc returns a code outside 0 to 255.
     ''' </summary>
-    Public Property Text29() As String
+    Public Property StatusText() As String
         Get
             Return (Chr(RecordStore.GetByte(CInt(recordIndex), posText29)).ToString)
         End Get
@@ -968,7 +968,7 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Present only from version 18. It occupies bytes 10 to 11, which is why every offset from
-    ''' Text29 on is 2 higher in version 18 than in version 13 (Text29 is 12 instead of 10, Amount01
+    ''' StatusText on is 2 higher in version 18 than in version 13 (StatusText is 12 instead of 10, Amount
     ''' is 72 instead of 70).
     ''' </summary>
     Public Property Short02() As Short
@@ -979,7 +979,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetShort(CInt(recordIndex), posShort02, Value)
         End Set
     End Property
-    Public Property Short03() As Short
+    Public Property JournalType() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort03))
         End Get
@@ -1079,7 +1079,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber06, Value)
         End Set
     End Property
-    Public Property Number07() As Integer
+    Public Property SourceCount() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber07))
         End Get
@@ -1087,7 +1087,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber07, Value)
         End Set
     End Property
-    Public Property Text30() As String
+    Public Property Title() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText30, 31S))
         End Get
@@ -1095,7 +1095,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText30, Value, 31S)
         End Set
     End Property
-    Public Property Text31() As String
+    Public Property TermsCode() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText31, 21S))
         End Get
@@ -1119,7 +1119,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber09, Value)
         End Set
     End Property
-    Public Property Text32() As String
+    Public Property Description() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText32, 40S))
         End Get
@@ -1135,7 +1135,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText33, Value, 2001S)
         End Set
     End Property
-    Public Property Flag08() As Boolean
+    Public Property Imported() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag08))
         End Get
@@ -1143,7 +1143,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag08, Value)
         End Set
     End Property
-    Public Property Number10() As Integer
+    Public Property DocumentKey() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber10))
         End Get
@@ -1175,7 +1175,7 @@ Public NotInheritable Class RecordAccessor
             Return length
         End Get
     End Property
-    Public Property Short04() As Short
+    Public Property StatusCode() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort04))
         End Get
@@ -1183,7 +1183,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetShort(CInt(recordIndex), posShort04, Value)
         End Set
     End Property
-    Public Property Text34() As String
+    Public Property Caption() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText34, 21S))
         End Get
@@ -1191,7 +1191,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText34, Value, 21S)
         End Set
     End Property
-    Public Property Number11() As Integer
+    Public Property ItemId() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber11))
         End Get
@@ -1199,7 +1199,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber11, Value)
         End Set
     End Property
-    Public Property Flag09() As Boolean
+    Public Property Recurring() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag09))
         End Get
@@ -1207,7 +1207,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag09, Value)
         End Set
     End Property
-    Public Property Amount05() As Double
+    Public Property Total() As Double
         Get
             Return (RecordStore.GetDouble(CInt(recordIndex), posAmount05))
         End Get
@@ -1216,7 +1216,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Rate lIndex. The index is passed through RecordStore.bez with the bounds 1 and 20 and used
+    ''' Rate lIndex. The index is passed through RecordStore.Clamp with the bounds 1 and 20 and used
     ''' 1-based. The 20 rates fill the space up to Text33: 854 + 20 * 20 = 1254 in versions 19 to
     ''' 25, 826 + 20 * 12 = 1066 in version 18, and 741 + 20 * 8 = 901 in versions 11 and 12.
     ''' </summary>
@@ -1230,7 +1230,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetDouble(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride, Value)
         End Set
     End Property
-    Public Property Date08() As Date
+    Public Property DiscountDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate08))
         End Get
@@ -1238,7 +1238,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate08, Value)
         End Set
     End Property
-    Public Property Text35() As String
+    Public Property ShipVia() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText35, 21S))
         End Get
@@ -1246,7 +1246,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText35, Value, 21S)
         End Set
     End Property
-    Public Property Short05() As Short
+    Public Property PaymentMethod() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort05))
         End Get
@@ -1262,7 +1262,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber12, Value)
         End Set
     End Property
-    Public Property Date09() As Date
+    Public Property ClosedDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate09))
         End Get
@@ -1270,7 +1270,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate09, Value)
         End Set
     End Property
-    Public Property Short06() As Short
+    Public Property Period() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort06))
         End Get
@@ -1278,7 +1278,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetShort(CInt(recordIndex), posShort06, Value)
         End Set
     End Property
-    Public Property Flag10() As Boolean
+    Public Property Posted() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag10))
         End Get
@@ -1286,7 +1286,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag10, Value)
         End Set
     End Property
-    Public Property Flag11() As Boolean
+    Public Property Printed() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag11))
         End Get
@@ -1294,7 +1294,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag11, Value)
         End Set
     End Property
-    Public Property Flag12() As Boolean
+    Public Property IsProcessed() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag12))
         End Get
@@ -1302,7 +1302,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag12, Value)
         End Set
     End Property
-    Public Property Flag13() As Boolean
+    Public Property Cleared() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag13))
         End Get
@@ -1310,7 +1310,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag13, Value)
         End Set
     End Property
-    Public Property Flag14() As Boolean
+    Public Property MarkedForDeletion() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag14))
         End Get
@@ -1318,7 +1318,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag14, Value)
         End Set
     End Property
-    Public Property Text36() As String
+    Public Property Salesperson() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText36, 21S))
         End Get
@@ -1359,7 +1359,7 @@ Public NotInheritable Class RecordAccessor
             Return (RecordStore.GetByte(CInt(recordIndex), CShort(lIndex)))
         End Get
     End Property
-    Public Property Number13() As Integer
+    Public Property AccountId() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber13))
         End Get
@@ -1367,7 +1367,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber13, Value)
         End Set
     End Property
-    Public Property Short07() As Short
+    Public Property EntryKind() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort07))
         End Get
@@ -1403,7 +1403,7 @@ Public NotInheritable Class RecordAccessor
             End Select
         End Get
     End Property
-    Public Property Text39() As String
+    Public Property SerialNumber() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText39, 21S))
         End Get
@@ -1411,7 +1411,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText39, Value, 21S)
         End Set
     End Property
-    Public Property Text40() As String
+    Public Property Remark() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText40, 21S))
         End Get
@@ -1419,7 +1419,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText40, Value, 21S)
         End Set
     End Property
-    Public Property Flag15() As Boolean
+    Public Property Reversed() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag15))
         End Get
@@ -1427,7 +1427,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag15, Value)
         End Set
     End Property
-    Public Property Number14() As Integer
+    Public Property Quantity() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber14))
         End Get
@@ -1451,7 +1451,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate11, Value)
         End Set
     End Property
-    Public Property Date12() As Date
+    Public Property DueDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate12))
         End Get
@@ -1459,7 +1459,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate12, Value)
         End Set
     End Property
-    Public Property Number15() As Integer
+    Public Property LinkNumber() As Integer
         Get
             Return (RecordStore.GetInteger(CInt(recordIndex), posNumber15))
         End Get
@@ -1468,10 +1468,10 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' 31 bytes before version 26 and 51 from 26. Text43 follows at 509 + 31 = 540, or at 561 + 51
+    ''' 31 bytes before version 26 and 51 from 26. AddressLine2 follows at 509 + 31 = 540, or at 561 + 51
     ''' = 612 in version 26.
     ''' </summary>
-    Public Property Text42() As String
+    Public Property AddressLine1() As String
         Get
             If fileVersion < 26.0 Then
                 Return (RecordStore.GetString(CInt(recordIndex), posText42, 31S))
@@ -1488,9 +1488,9 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Same 31/51 switch. Text44 follows at 540 + 31 = 571, or at 612 + 51 = 663 in version 26.
+    ''' Same 31/51 switch. City follows at 540 + 31 = 571, or at 612 + 51 = 663 in version 26.
     ''' </summary>
-    Public Property Text43() As String
+    Public Property AddressLine2() As String
         Get
             If fileVersion < 26.0 Then
                 Return (RecordStore.GetString(CInt(recordIndex), posText43, 31S))
@@ -1506,7 +1506,7 @@ Public NotInheritable Class RecordAccessor
             End If
         End Set
     End Property
-    Public Property Text44() As String
+    Public Property City() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText44, 21S))
         End Get
@@ -1514,7 +1514,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText44, Value, 21S)
         End Set
     End Property
-    Public Property Text45() As String
+    Public Property Country() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText45, 16S))
         End Get
@@ -1523,9 +1523,9 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' 40 bytes. Text42 follows at 469 + 40 = 509 in versions 19 to 25.
+    ''' 40 bytes. AddressLine1 follows at 469 + 40 = 509 in versions 19 to 25.
     ''' </summary>
-    Public Property Text46() As String
+    Public Property AddressName() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText46, 40S))
         End Get
@@ -1533,7 +1533,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText46, Value, 40S)
         End Set
     End Property
-    Public Property Text47() As String
+    Public Property State() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText47, 3S))
         End Get
@@ -1541,7 +1541,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText47, Value, 3S)
         End Set
     End Property
-    Public Property Text48() As String
+    Public Property PostalCode() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText48, 13S))
         End Get
@@ -1566,7 +1566,7 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' 161 bytes. Flag12 follows at 5632 + 161 = 5793 in versions 19 to 25. Below version 10 it has
+    ''' 161 bytes. IsProcessed follows at 5632 + 161 = 5793 in versions 19 to 25. Below version 10 it has
     ''' no slot.
     ''' </summary>
     Public Property Text51() As String
@@ -1665,7 +1665,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetString(CInt(recordIndex), posText58, Value, 21S)
         End Set
     End Property
-    Public Property Text59() As String
+    Public Property Comment() As String
         Get
             Return (RecordStore.GetString(CInt(recordIndex), posText59, 40S))
         End Get
@@ -1675,8 +1675,8 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' The slot holds a Long of 8 bytes (6283 up to Flag07 at 6291 in versions 19 to 25), not
-    ''' characters. The getter reads the Long with dhn and hands it to RecordStore.bez to get the
-    ''' string. The setter passes Value and l to RecordStore.bez and then writes l. The field is
+    ''' characters. The getter reads the Long with GetValue and hands it to RecordStore.LongToText to get the
+    ''' string. The setter passes Value and l to RecordStore.TextToLong and then writes l. The field is
     ''' present from version 17.
     ''' </summary>
     Public Property Text60() As String
@@ -1689,7 +1689,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutValue(CInt(recordIndex), posText60, l)
         End Set
     End Property
-    Public Property Date13() As Date
+    Public Property TransactionDate() As Date
         Get
             Return (RecordStore.GetDate(CInt(recordIndex), posDate13))
         End Get
@@ -1697,7 +1697,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.PutDate(CInt(recordIndex), posDate13, Value)
         End Set
     End Property
-    Public Property Short08() As Short
+    Public Property LinkType() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort08))
         End Get
@@ -1729,7 +1729,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetInteger(CInt(recordIndex), posNumber20, Value)
         End Set
     End Property
-    Public Property Flag16() As Boolean
+    Public Property Exported() As Boolean
         Get
             Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag16))
         End Get
@@ -1737,7 +1737,7 @@ Public NotInheritable Class RecordAccessor
             RecordStore.SetBoolean(CInt(recordIndex), posFlag16, Value)
         End Set
     End Property
-    Public Property Short09() As Short
+    Public Property Status() As Short
         Get
             Return (RecordStore.GetShort(CInt(recordIndex), posShort09))
         End Get

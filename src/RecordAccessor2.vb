@@ -51,6 +51,13 @@ Public NotInheritable Class RecordAccessor2
     Private lineLabelOffset As Short
     Private lineTextOffset As Short
     Private lineSize As Short
+    Private primaryOffset As Short
+    Private secondaryOffset As Short
+    Private groupTitleOffset As Short
+    Private groupCaptionOffset As Short
+    Private groupCodeOffset As Short
+    Private groupKeyOffset As Short
+    Private groupRemarkOffset As Short
 
     ''' <summary>
     ''' COM creation needs a public parameterless constructor, so keep this one.
@@ -79,6 +86,14 @@ Public NotInheritable Class RecordAccessor2
         RecordStore.ClearRecord(recordIndex)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' Makes the 42 period columns ready to read. The record already stores both dates of every
+    ''' column (the start at +0, read by SetTimeColumn, and the end at +4, read by SetDateColumn),
+    ''' so there is nothing to work out and nothing is changed.
+    ''' </summary>
+    Public Sub CalculatePeriods()
+    End Sub
 
     ''' <summary>
     ''' There are five line slots, numbered 1 to 5, of 17 bytes each. For slot 3 in a version 16
@@ -538,6 +553,102 @@ Public NotInheritable Class RecordAccessor2
         End Set
     End Property
 
+    ''' <summary>
+    ''' The record holds two groups of five texts, primary and secondary, each laid out like the
+    ''' lookup record's Title (31), Caption (21), Code (16), Key (16) and Remark (21): 105 bytes
+    ''' from primaryOffset or secondaryOffset. In a version 16 file the primary caption is at
+    ''' 678 + 31 = 709.
+    ''' </summary>
+    Public Property PrimaryTitle() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, primaryOffset + groupTitleOffset, 31)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, primaryOffset + groupTitleOffset, value, 31)
+        End Set
+    End Property
+
+    Public Property PrimaryCaption() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, primaryOffset + groupCaptionOffset, 21)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, primaryOffset + groupCaptionOffset, value, 21)
+        End Set
+    End Property
+
+    Public Property PrimaryCode() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, primaryOffset + groupCodeOffset, 16)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, primaryOffset + groupCodeOffset, value, 16)
+        End Set
+    End Property
+
+    Public Property PrimaryKey() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, primaryOffset + groupKeyOffset, 16)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, primaryOffset + groupKeyOffset, value, 16)
+        End Set
+    End Property
+
+    Public Property PrimaryRemark() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, primaryOffset + groupRemarkOffset, 21)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, primaryOffset + groupRemarkOffset, value, 21)
+        End Set
+    End Property
+
+    Public Property SecondaryTitle() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupTitleOffset, 31)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, secondaryOffset + groupTitleOffset, value, 31)
+        End Set
+    End Property
+
+    Public Property SecondaryCaption() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupCaptionOffset, 21)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, secondaryOffset + groupCaptionOffset, value, 21)
+        End Set
+    End Property
+
+    Public Property SecondaryCode() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupCodeOffset, 16)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, secondaryOffset + groupCodeOffset, value, 16)
+        End Set
+    End Property
+
+    Public Property SecondaryKey() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupKeyOffset, 16)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, secondaryOffset + groupKeyOffset, value, 16)
+        End Set
+    End Property
+
+    Public Property SecondaryRemark() As String
+        Get
+            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupRemarkOffset, 21)
+        End Get
+        Set(ByVal value As String)
+            RecordStore.PokeString(recordIndex, secondaryOffset + groupRemarkOffset, value, 21)
+        End Set
+    End Property
+
     'Sets the field offsets for the version of the data file.
     Private Sub SetOffsets()
         ' There are four layouts: version 16 and up, 14 up to 16, 11 up to 14, and everything
@@ -587,6 +698,9 @@ Public NotInheritable Class RecordAccessor2
             lineBaseOffset = 578
             optionFlagArrayOffset = 663
             extraOffset = 678
+            ' The primary and secondary texts follow the option flags, 105 bytes each, up to 888.
+            primaryOffset = 678
+            secondaryOffset = 783
         ElseIf fileVersion >= 14 Then
             headerOffset = 0
             pathOffset = 2
@@ -627,6 +741,9 @@ Public NotInheritable Class RecordAccessor2
             lineBaseOffset = 928
             optionFlagArrayOffset = -10000
             extraOffset = -1
+            ' The texts follow the line slots: 928 + 85 = 1013.
+            primaryOffset = 1013
+            secondaryOffset = 1118
         ElseIf fileVersion >= 11 Then
             headerOffset = 0
             pathOffset = -1
@@ -667,6 +784,9 @@ Public NotInheritable Class RecordAccessor2
             lineBaseOffset = 908
             optionFlagArrayOffset = -10000
             extraOffset = -1
+            ' The texts follow the line slots: 908 + 85 = 993.
+            primaryOffset = 993
+            secondaryOffset = 1098
         Else
             headerOffset = 0
             pathOffset = -1
@@ -707,7 +827,17 @@ Public NotInheritable Class RecordAccessor2
             lineBaseOffset = -10000
             optionFlagArrayOffset = -10000
             extraOffset = -1
+            ' No line slots here: the texts follow the created date, which ends at 928.
+            primaryOffset = 928
+            secondaryOffset = 1033
         End If
+
+        ' Title 31, caption 21, code 16, key 16 and remark 21 bytes, the same in every version.
+        groupTitleOffset = 0
+        groupCaptionOffset = 31
+        groupCodeOffset = 52
+        groupKeyOffset = 68
+        groupRemarkOffset = 84
 
         ' Each line slot holds an Integer at 0 to 3, an 11-character label at 4 to 14 and a
         ' 2-character text at 15 and 16, giving 17 bytes. Older files get -1 and a size of 0, and

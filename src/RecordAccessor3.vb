@@ -46,7 +46,7 @@ Public NotInheritable Class RecordAccessor3
     ''' vCurr is assigned before the check. A negative index therefore returns False while leaving
     ''' the offsets from the previous selection in place.
     ''' </summary>
-    Public Function getCurr(ByVal Index As Short) As Boolean
+    Public Function Attach(ByVal Index As Short) As Boolean
         'Make current
         vCurr = Index
         If vCurr < 0 Then

@@ -45,21 +45,21 @@ Module RecordExporter
             Company_Info.TrySelectRecord(Customer_File.FileHandle())
             RStatus = Customer_File.GetFirst(1, 0)
             Do Until Not RStatus = 0
-                If Company_Info.RecordType() = 5 Then
+                If Company_Info.JournalType() = 5 Then
                     'if we already have it - skip..
                     'Check our track array 
                     Dim FoundPrevious As Boolean = False
                     If TblData.Rows.Count <> 0 Then
                         For MyCount = 0 To TblData.Rows.Count - 1
-                            If CInt(TblData.Rows.Item(MyCount).Item(StringTable.GetString(1208445266))) = Company_Info.RecordType() Then
+                            If CInt(TblData.Rows.Item(MyCount).Item(StringTable.GetString(1208445266))) = Company_Info.DocumentKey() Then
                                 FoundPrevious = True
                                 Exit For
                             End If
                         Next
                     End If
                     ' Only non-zero values are kept, so the second pass never looks up key 0.
-                    If FoundPrevious = False And Company_Info.RecordType() <> 0 Then
-                        TblData.Rows.Add(Company_Info.RecordType(), Company_Info.Reference())
+                    If FoundPrevious = False And Company_Info.DocumentKey() <> 0 Then
+                        TblData.Rows.Add(Company_Info.DocumentKey(), Company_Info.Reference())
                     End If
                 End If
                 RStatus = Customer_File.GetNext(1, 0)
@@ -83,7 +83,7 @@ Module RecordExporter
         FsoDataRow = New RecordView2
         RStatus = StkCode_File.Open(RecordStore.DataPath & StringTable.GetString(1208445051), 0)
         If RStatus = 0 Then
-            FsoDataRow.Bind(StkCode_File.FileHandle())
+            FsoDataRow.SetFileNumber(StkCode_File.FileHandle())
             For MyCount = 0 To TblData.Rows.Count - 1
                 StkCode_File.SetKey(CInt(TblData.Rows(MyCount).Item(StringTable.GetString(1208445266))), 0)
                 ' The mode is chosen by data version and reused for the update below, so the
@@ -103,14 +103,14 @@ Module RecordExporter
                                              StringTable.GetString(1208424364) & CStr(TblData.Rows(MyCount).Item(StringTable.GetString(1208445246))))
                     End If
                     If bIssueWriteLinesWOF Then
-                        FsoDataRow.Reset()
+                        FsoDataRow.ClearFields()
                         LokDataRow = TblData.Rows(MyCount)
-                        FsoDataRow.Number(CInt(LokDataRow.Item(StringTable.GetString(1208445266))))
-                        FsoDataRow.SetDescription(StringTable.GetString(1208424348) & CStr(FsoDataRow.Number()))
-                        FsoDataRow.SetCustomer(CStr(LokDataRow.Item(StringTable.GetString(1208445246))))
+                        FsoDataRow.Number5 = CInt(LokDataRow.Item(StringTable.GetString(1208445266)))
+                        FsoDataRow.Text11 = StringTable.GetString(1208424348) & CStr(FsoDataRow.Number5())
+                        FsoDataRow.Text15 = CStr(LokDataRow.Item(StringTable.GetString(1208445246)))
                         ' The new record takes the file's current position as left by the failed
                         ' lookup.
-                        FsoDataRow.SetPosition(StkCode_File.CurrentPosition())
+                        FsoDataRow.Text24 = StkCode_File.CurrentPosition()
                         RStatus = StkCode_File.Insert(SearchMode)
                         ' In write mode only successful updates are counted. A failed update is
                         ' still in the report but not in the total.

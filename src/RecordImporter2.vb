@@ -21,7 +21,7 @@ Module RecordImporter2
         Dim paidDateText As String
         Dim appliedDateText As String
 
-        ' One row per distinct accessor.ex() value. bb and bj hold dates as text, and an empty
+        ' One row per distinct accessor.DocumentKey() value. bb and bj hold dates as text, and an empty
         ' string means no record of that type has been seen yet. ees and fc hold the amount from
         ' the same record as the date beside them.
         transactions = New System.Data.DataTable
@@ -35,9 +35,9 @@ Module RecordImporter2
         columns.Add("fc", GetType(Double))
         columns = Nothing
 
-        ' writer exists only when Options.up is set here, so the later writer calls rely on
-        ' Options.up not changing during the run.
-        If Options.up Then
+        ' writer exists only when Options.WriteReport is set here, so the later writer calls rely on
+        ' Options.WriteReport not changing during the run.
+        If Options.WriteReport Then
             writer = New ReportWriter(StringTable.GetString(1208423544), "36")
             logFilePath = writer.GetFilePath()
             writer.WriteHeader()           ' write header to log file
@@ -55,29 +55,29 @@ Module RecordImporter2
             accessor.TrySelectRecord(lookup.FileHandle())
             status = lookup.GetFirst(1, 0)
             While status = 0
-                recordType = accessor.ex()
+                recordType = accessor.JournalType()
                 ' Records of any other type are read past without touching the table.
                 If recordType = 1 Or recordType = 3 Or recordType = 11 Then
                     found = False
                     If transactions.Rows.Count <> 0 Then
                         For rowIndex = 0 To transactions.Rows.Count - 1
-                            If CInt(transactions.Rows(rowIndex).Item("cId")) = accessor.ex() Then
+                            If CInt(transactions.Rows(rowIndex).Item("cId")) = accessor.DocumentKey() Then
                                 found = True
                                 ' apPayD keeps the earliest date seen for the id, whatever the
                                 ' record type.
-                                If accessor.hz() < CDate(transactions.Rows(rowIndex).Item("apPayD")) Then transactions.Rows(rowIndex).Item("apPayD") = accessor.hz()
+                                If accessor.TransactionDate() < CDate(transactions.Rows(rowIndex).Item("apPayD")) Then transactions.Rows(rowIndex).Item("apPayD") = accessor.TransactionDate()
                                 ' For type 3 records bb keeps the latest date and ees the amount
                                 ' from that same record. With equal dates the first record read
                                 ' wins because the test is strictly greater.
                                 If recordType = 3 Then
                                     paidDateText = CStr(transactions.Rows(rowIndex).Item("bb"))
                                     If paidDateText = String.Empty Then
-                                        transactions.Rows(rowIndex).Item("bb") = accessor.hz()
-                                        transactions.Rows(rowIndex).Item("ees") = accessor.ee()
+                                        transactions.Rows(rowIndex).Item("bb") = accessor.TransactionDate()
+                                        transactions.Rows(rowIndex).Item("ees") = accessor.Amount()
                                     Else
-                                        If accessor.hz() > CDate(transactions.Rows(rowIndex).Item("bb")) Then
-                                            transactions.Rows(rowIndex).Item("bb") = accessor.hz()
-                                            transactions.Rows(rowIndex).Item("ees") = accessor.ee()
+                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("bb")) Then
+                                            transactions.Rows(rowIndex).Item("bb") = accessor.TransactionDate()
+                                            transactions.Rows(rowIndex).Item("ees") = accessor.Amount()
                                         End If
                                     End If
                                 End If
@@ -85,12 +85,12 @@ Module RecordImporter2
                                 If recordType = 1 Then
                                     appliedDateText = CStr(transactions.Rows(rowIndex).Item("bj"))
                                     If appliedDateText = String.Empty Then
-                                        transactions.Rows(rowIndex).Item("bj") = accessor.hz()
-                                        transactions.Rows(rowIndex).Item("fc") = accessor.ec()
+                                        transactions.Rows(rowIndex).Item("bj") = accessor.TransactionDate()
+                                        transactions.Rows(rowIndex).Item("fc") = accessor.Amount()
                                     Else
-                                        If accessor.hz() > CDate(transactions.Rows(rowIndex).Item("bj")) Then
-                                            transactions.Rows(rowIndex).Item("bj") = accessor.hz()
-                                            transactions.Rows(rowIndex).Item("fc") = accessor.ec()
+                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("bj")) Then
+                                            transactions.Rows(rowIndex).Item("bj") = accessor.TransactionDate()
+                                            transactions.Rows(rowIndex).Item("fc") = accessor.Amount()
                                         End If
                                     End If
                                 End If
@@ -100,16 +100,16 @@ Module RecordImporter2
                     End If
                     ' An id of 0 never gets a row. A type 11 record starts a row with only its
                     ' date, and later type 1 or 3 records for that id fill in the rest.
-                    If Not found And accessor.ex() <> 0 Then
+                    If Not found And accessor.DocumentKey() <> 0 Then
                         If recordType = 11 Then
-                            transactions.Rows.Add(accessor.ex(), accessor.il(), accessor.hz(), String.Empty, Decimal.Zero, String.Empty, Decimal.Zero)
+                            transactions.Rows.Add(accessor.DocumentKey(), accessor.AccountName(), accessor.TransactionDate(), String.Empty, Decimal.Zero, String.Empty, Decimal.Zero)
                         ElseIf recordType = 3 Then
                             ' The date is stored with ToString and read back with CDate, both
                             ' using the current culture, so the culture must not change while the
                             ' table is in use.
-                            transactions.Rows.Add(accessor.ex(), accessor.il(), accessor.hz(), accessor.hz().ToString, accessor.ee(), String.Empty, Decimal.Zero)
+                            transactions.Rows.Add(accessor.DocumentKey(), accessor.AccountName(), accessor.TransactionDate(), accessor.TransactionDate().ToString, accessor.Amount(), String.Empty, Decimal.Zero)
                         Else
-                            transactions.Rows.Add(accessor.ex(), accessor.il(), accessor.hz(), String.Empty, Decimal.Zero, accessor.hz().ToString, accessor.ec())
+                            transactions.Rows.Add(accessor.DocumentKey(), accessor.AccountName(), accessor.TransactionDate(), String.Empty, Decimal.Zero, accessor.TransactionDate().ToString, accessor.Amount())
                         End If
                     End If
                 End If
@@ -126,7 +126,7 @@ Module RecordImporter2
 
         ' With nothing collected no posting query is opened and no summary is written.
         If transactions.Rows.Count = 0 Then
-            If Options.up Then writer = Nothing
+            If Options.WriteReport Then writer = Nothing
             Return 0
         End If
 
@@ -145,7 +145,7 @@ Module RecordImporter2
                 Return 0
             End If
             ' The run values are read once here and reused for every adjustment created below.
-            slot.Rank(postingLookup.FileHandle())
+            slot.Open(postingLookup.FileHandle())
             runView.Load(runLookup.FileHandle())
             runLookup.SetKey(1, 0)
             status = runLookup.GetEqual(0, 0)
@@ -158,35 +158,35 @@ Module RecordImporter2
                 If status <> 0 Then
                     ' Written before the save is attempted, so a failed save still appears in the
                     ' log.
-                    If Options.up Then writer.WriteLine("Cannot create Adjustment (Revenue Posting): Applying Invoice " & CStr(CInt(transactions.Rows(index).Item("cId"))) & _
+                    If Options.WriteReport Then writer.WriteLine("Cannot create Adjustment (Revenue Posting): Applying Invoice " & CStr(CInt(transactions.Rows(index).Item("cId"))) & _
                                    " from Customer " & CStr(transactions.Rows(index).Item("cs")))
                     If createMode = True Then
-                        slot.ec()
+                        slot.CreateNew()
                         With transactions.Rows(index)
-                            slot.Priority(CInt(.Item("cId")))
-                            slot.Nickname("XX" & CStr(slot.fa()))
-                            slot.Comment(CStr(.Item("cs")))
-                            slot.Modified(CDate(.Item("apPayD")))
+                            slot.Priority = CInt(.Item("cId"))
+                            slot.Nickname = "XX" & CStr(slot.Priority())
+                            slot.Comment = CStr(.Item("cs"))
+                            slot.Modified = CDate(.Item("apPayD"))
                             ' Expires and Started are set only when the row holds that date. The
                             ' matching amount is written either way, as 0 when no such record was
                             ' seen.
-                            If CStr(.Item("bb")) <> String.Empty Then slot.Expires(CDate(.Item("bb")))
-                            slot.Cost(CDbl(.Item("ees")))
-                            If CStr(.Item("bj")) <> String.Empty Then slot.Started(CDate(.Item("bj")))
-                            slot.Progress(CDbl(.Item("fc")))
-                            slot.IsArchived(True)
-                            slot.Group(runView.fb())
-                            slot.Subtitle(runView.ey())
-                            slot.Title(runView.ee())
-                            slot.Owner(runView.ee())
-                            slot.Level(runView.Reset())
-                            slot.Mode(runView.ex())
-                            slot.Tier(runView.fb())
-                            slot.Label(runView.ez())
-                            slot.Code(runView.ey())
-                            slot.IsFavorite(False)
-                            slot.Hint(String.Empty)
-                            slot.Path(postingLookup.GetStamp())
+                            If CStr(.Item("bb")) <> String.Empty Then slot.Expires = CDate(.Item("bb"))
+                            slot.Cost = CDbl(.Item("ees"))
+                            If CStr(.Item("bj")) <> String.Empty Then slot.Started = CDate(.Item("bj"))
+                            slot.Progress = CDbl(.Item("fc"))
+                            slot.IsArchived = True
+                            slot.Group = runView.IntegerField10
+                            slot.Subtitle = runView.StringField6
+                            slot.Title = runView.StringField3
+                            slot.Owner = runView.StringField4
+                            slot.Level = runView.IntegerField1
+                            slot.Mode = runView.IntegerField12
+                            slot.Tier = runView.IntegerField2
+                            slot.Label = runView.StringField15
+                            slot.Code = runView.StringField18
+                            slot.IsFavorite = False
+                            slot.Hint = String.Empty
+                            slot.Path = postingLookup.GetStamp()
                             status = postingLookup.Insert(4)
                             ' In create mode only successful saves are counted, whereas report
                             ' mode counts every candidate, so the two counts can differ for the
@@ -208,7 +208,7 @@ Module RecordImporter2
         End If
         'End of Use validated transactions
 
-        If Options.up Then
+        If Options.WriteReport Then
             writer.WriteLine(String.Empty)
             writer.WriteLine("Successfully processed transactions: " & CStr(processedCount))
             ' The extra text lines are written only when something was processed.

@@ -65,8 +65,8 @@ Friend Module RecordLoader
         ' All 42 start and end dates are copied out so the period file can be closed before the
         ' entry scan.
         For period = 0 To 41
-            periodStart(period) = periodDates.TimeColumn(period)
-            periodEnd(period) = periodDates.DateColumn(period)
+            periodStart(period) = periodDates.SetTimeColumn(period)
+            periodEnd(period) = periodDates.SetDateColumn(period)
         Next period
 
 
@@ -92,12 +92,12 @@ Friend Module RecordLoader
 
         entry.TrySelectRecord(entryFile.Handle())
 
-        My.Forms.frmMain.lblStatus.ForeColor = Color.DarkBlue
-        My.Forms.frmMain.lblStatus.Text = StringTable.GetString(1208419278) & CStr(recordCount) & StringTable.GetString(1208419262)
+        My.Forms.MainForm.StatusLabel.ForeColor = Color.DarkBlue
+        My.Forms.MainForm.StatusLabel.Text = StringTable.GetString(1208419278) & CStr(recordCount) & StringTable.GetString(1208419262)
         ' recordIndex advances by one per record read. Value stays within Maximum only while the
         ' file holds no more records than RecordCount reported.
-        My.Forms.frmMain.pbProgress.Maximum = recordCount
-        My.Forms.frmMain.pbProgress.Value = 0
+        My.Forms.MainForm.ProgressBar.Maximum = recordCount
+        My.Forms.MainForm.ProgressBar.Value = 0
         System.Windows.Forms.Application.DoEvents()
 
         'count records
@@ -110,7 +110,7 @@ Friend Module RecordLoader
 
             recordIndex += 1
 
-            My.Forms.frmMain.pbProgress.Value = recordIndex
+            My.Forms.MainForm.ProgressBar.Value = recordIndex
 
             entryPeriod = entry.Period()
 

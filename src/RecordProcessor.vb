@@ -43,7 +43,7 @@ Friend Module RecordProcessor
         End If
 
         entry.TrySelectRecord(entryFile.Handle())
-        detail.TrySelectRecord(detailFile.Handle())
+        detail.Attach(detailFile.Handle())
 
         If Options.WriteReport Then
             report = New ReportWriter(StringTable.GetString(1208425850), StringTable.GetString(1208425821))
@@ -67,22 +67,22 @@ Friend Module RecordProcessor
         result = entryFile.GetGreaterOrEqual(7, 0)
 
         ' The scan stops at end of file or at the first entry of another type.
-        While Not (result = errorCodes.EndOfFile()) And entry.EntryType() = 7
+        While Not (result = errorCodes.EndOfFile()) And entry.JournalType() = 7
 
             ' A read error is counted, and the scan still moves on to the next key.
             If result <> errorCodes.NoError() Then
                 errorCount += 1
             ElseIf entry.LinkNumber() = 0 Then
-                detailFile.SetKeyField(entry.EntryNumber(), 0)
+                detailFile.SetKeyField(entry.DocumentKey(), 0)
                 detailFile.SetKeyField(0, 4)
                 result = detailFile.GetEqual(1, 0)
 
                 If result = errorCodes.NoError() Then
                     If Options.WriteReport Then
                         If fixErrors Then
-                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.EntryNumber()) & StringTable.GetString(1208425579))
+                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()) & StringTable.GetString(1208425579))
                         Else
-                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.EntryNumber()))
+                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()))
                         End If
                     End If
 
@@ -103,9 +103,9 @@ Friend Module RecordProcessor
                 ElseIf result = errorCodes.KeyNotFound() Then
                     If Options.WriteReport Then
                         If fixErrors Then
-                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.EntryNumber()) & StringTable.GetString(1208425564))
+                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()) & StringTable.GetString(1208425564))
                         Else
-                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.EntryNumber()))
+                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()))
                         End If
                     End If
 

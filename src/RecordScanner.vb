@@ -20,7 +20,7 @@ Module RecordScanner
 
         status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208422750), CShort(0))
         If status = 0 Then
-            itemRecord.AttachBuffer(dataFile.BufferHandle())
+            itemRecord.TrySelectRecord(dataFile.BufferHandle())
             If Options.WriteReport Then
                 ' Create a Version Check File
                 report = New ReportWriter(StringTable.GetString(1208446857), StringTable.GetString(1208446843))
@@ -53,7 +53,7 @@ Module RecordScanner
 
                     ' The walk leaves the period once a record has a higher period or another
                     ' type, and the next period is then sought afresh.
-                    If itemRecord.Period() > period Or itemRecord.RecordType() <> 10 Then
+                    If itemRecord.Period() > period Or itemRecord.JournalType() <> 10 Then
                         Exit Do
                     End If
 
@@ -68,7 +68,7 @@ Module RecordScanner
                             '--------------------------------------------------------
                             'mark for deletion if empty
                             '--------------------------------------------------------
-                            itemRecord.MarkedForDeletion(True)
+                            itemRecord.MarkedForDeletion = True
                             ' The update goes through key 7, the same key as the walk.
                             status = dataFile.Update(7, 0)
                             If status = 0 Then

@@ -53,7 +53,7 @@ Module ReportGenerator
       MsgBox("Error bjx-204524>>>" & status)
       Exit Sub
     End If
-    reader.Load(entryFile.Buffer)
+    reader.Attach(entryFile.Buffer)
     ' record is tied to journalFile's buffer here. InsertRecord passes nothing but journalFile to
     ' Insert, so this binding must be in place before any insert.
     record.TrySelectRecord(journalFile.Buffer)
@@ -76,13 +76,13 @@ Module ReportGenerator
     columns = Nothing
 
     progress.Show()
-    progress.ShowStatus(StringTable.GetString(1208448381))
-    progress.ShowDetail(entryFile.RecordCount)
+    progress.Title = StringTable.GetString(1208448381)
+    progress.MessageText = entryFile.RecordCount
 
     status = entryFile.GetFirst(1, 0)
     Do While status = server.SuccessStatus
       count += 1
-      progress.ShowStatus(count)
+      progress.Title = count
       entryId = reader.EntryId
       found = False
       ' An entry id of -2 is skipped entirely.
@@ -138,7 +138,7 @@ Module ReportGenerator
           values(14) = False
           rows.Add(values)
           index = table.Rows.Count - 1
-          progress.ShowDetail("Row Number " & index & " OK")
+          progress.MessageText = "Row Number " & index & " OK"
           Application.DoEvents()
           ' On a nonzero ErrorCode the row keeps the defaults above: ta 0, POP 0, ELTEVEL False.
           ' Such rows cannot meet the pairing tests against rows with real values.
@@ -147,10 +147,10 @@ Module ReportGenerator
               .Item("ELTEVEL") = reader.LinkId
               .Item("ta") = GetAccountId(reader)
               .Item("PD") = reader.JournalType
-              .Item("ds") = reader.CustomerId
-              .Item("cm") = reader.Value
-              .Item("Quantity") = reader.Value
-              .Item("POP") = reader.Value
+              .Item("ds") = reader.Reference
+              .Item("cm") = reader.Description
+              .Item("Quantity") = reader.Quantity
+              .Item("POP") = reader.Amount
             End With
           End If
         End If
@@ -235,7 +235,7 @@ Module ReportGenerator
         period = NameList.FindDateColumn(row.Item("dt"))
         lastIndex = NameList.FindLatestIndex(period, CShort(row.Item("tp")))
 
-        record.Clear()
+        record.Reset()
         record.Posted = False
         record.Printed = False
         record.EntryDate = CDate(row.Item("dt"))
@@ -243,7 +243,7 @@ Module ReportGenerator
         record.Cleared = False
         record.JournalType = CShort(row.Item("tp"))
         record.Voided = False
-        record.EntryNumber = CInt(row.Item("t"))
+        record.DocumentKey = CInt(row.Item("t"))
         record.Reconciled = False
         record.TaxAmount = 0.0
         record.Period = period
@@ -315,7 +315,7 @@ Module ReportGenerator
               record.DueDate = CDate(row.Item("dt"))
               record.StatusCode = 1
               record.ClosedDate = CDate(row.Item("dt"))
-              record.EntryNumber = CInt(row.Item("Bill"))
+              record.DocumentKey = CInt(row.Item("Bill"))
               record.EntryKind = 8
               InsertRecord(journalFile, record, StringTable.GetString(1208444077))
             End If
@@ -338,7 +338,7 @@ Module ReportGenerator
               record.DueDate = CDate(row.Item("dt"))
               record.StatusCode = 1
               record.ClosedDate = CDate(row.Item("dt"))
-              record.EntryNumber = CInt(row.Item("Bill"))
+              record.DocumentKey = CInt(row.Item("Bill"))
               record.EntryKind = 11
               InsertRecord(journalFile, record, StringTable.GetString(1208444068))
             End If
@@ -387,7 +387,7 @@ Module ReportGenerator
               record.DueDate = CDate(row.Item("dt"))
               record.StatusCode = 1
               record.ClosedDate = CDate(row.Item("dt"))
-              record.EntryNumber = CInt(row.Item("Bill"))
+              record.DocumentKey = CInt(row.Item("Bill"))
               record.EntryKind = 11
               InsertRecord(journalFile, record, StringTable.GetString(1208444068))
             End If
@@ -410,7 +410,7 @@ Module ReportGenerator
               record.DueDate = CDate(row.Item("dt"))
               record.StatusCode = 1
               record.ClosedDate = CDate(row.Item("dt"))
-              record.EntryNumber = CInt(row.Item("Bill"))
+              record.DocumentKey = CInt(row.Item("Bill"))
               record.EntryKind = 8
               InsertRecord(journalFile, record, StringTable.GetString(1208444077))
             End If
@@ -489,7 +489,7 @@ Module ReportGenerator
               record.DueDate = CDate(row.Item("dt"))
               record.StatusCode = 1
               record.ClosedDate = CDate(row.Item("dt"))
-              record.EntryNumber = CInt(row.Item("Bill"))
+              record.DocumentKey = CInt(row.Item("Bill"))
               record.EntryKind = 8
               InsertRecord(journalFile, record, StringTable.GetString(1208444077))
             End If
@@ -615,7 +615,7 @@ Module ReportGenerator
     Try
       status = lookup.Open(RecordStore.DataPath & "jag" & secondary.FileExtension, 0)
       If status = server.SuccessStatus Then
-        slot.Rank(lookup.Buffer)
+        slot.Open(lookup.Buffer)
         lookup.SetKey(CInt(accountId), 0)
         status = lookup.GetEqual(4, 0)
         If status = server.SuccessStatus Then
@@ -720,11 +720,11 @@ Module ReportGenerator
     Dim status As Short
     status = lookup.Open(RecordStore.DataPath & "agu", -2)
     If status = 0 Then
-      view.Load(lookup.Buffer)
+      view.SetFileNumber(lookup.Buffer)
       lookup.SetKey(accountId, 0)
       status = lookup.GetEqual(4, 0)
       If status = 0 Then
-        Select Case view.PaymentType
+        Select Case view.Choice1
           Case 0
             record.PaymentMethod = 1
           ' Case 0 is tested first, so this branch covers 1, 2 and any negative value. Types other
@@ -760,7 +760,7 @@ Module ReportGenerator
       record.Sequence += 1
       attempt += 1
     Loop While attempt <= 1000
-    MsgBox("bjx-7705525: Error In Customer>>>" & customer & " In Bill:>" & record.EntryNumber & " With Seq>>>" & CStr(status))
+    MsgBox("bjx-7705525: Error In Customer>>>" & customer & " In Bill:>" & record.DocumentKey & " With Seq>>>" & CStr(status))
   End Sub
 #End Region
 

@@ -61,9 +61,9 @@ Public NotInheritable Class ReportWriter
         writer.WriteLine(title)
         writer.WriteLine(String.Empty)
         ' The header text comes from the main form's text boxes as they read when this runs.
-        writer.WriteLine(StringTable.GetString(1208418958) & My.Forms.MainForm.CompanyTextBox.Text)
-        writer.WriteLine(StringTable.GetString(1208418939) & My.Forms.MainForm.DataPathTextBox.Text)
-        writer.WriteLine(StringTable.GetString(1208418920) & My.Forms.MainForm.VersionTextBox.Text)
+        writer.WriteLine(StringTable.GetString(1208418958) & My.Forms.MainForm.CompanyNameLabel.Text)
+        writer.WriteLine(StringTable.GetString(1208418939) & My.Forms.MainForm.CompanyPathLabel.Text)
+        writer.WriteLine(StringTable.GetString(1208418920) & My.Forms.MainForm.VersionLabel.Text)
         writer.WriteLine(StringTable.GetString(1208418901) & CStr(Now))
     End Sub
 

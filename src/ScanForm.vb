@@ -278,7 +278,7 @@ Friend NotInheritable Class ScanForm
                                             ' joined with comServer.il.
                                             isMatch = x.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
                                             If isMatch = 0 Then
-                                                row1.ec(x.FileHandle)
+                                                row1.Load(x.FileHandle)
 
                                                 ' itemIndex counts only rows actually added, so it
                                                 ' stays equal to the new row's index in ResultsList;
@@ -302,7 +302,7 @@ Friend NotInheritable Class ScanForm
                                                 FileInfoReader.sGetFpCo(companyDir, dataFileName, dataSize)
                                                 Dim FileTimeClsQB As New FileInfo(companyDir & "\" & comServer.GetCompanyFileName)
 
-                                                lvi = New ListViewItem(row1.ez)
+                                                lvi = New ListViewItem(row1.Location)
                                                 lvi.SubItems.Add(companyDir)
                                                 lvi.SubItems.Add(dataFileName)
                                                 dt = FileTimeClsQB.LastWriteTime
@@ -378,7 +378,7 @@ Friend NotInheritable Class ScanForm
 
                                                     isMatch = x.Open((listedDir + "\" + comServer.GetPathFileName).ToString, 0)
                                                     If isMatch = 0 Then
-                                                        row1.ec(x.FileHandle)
+                                                        row1.Load(x.FileHandle)
 
                                                         itemIndex = CShort(itemIndex + 1)
 
@@ -390,7 +390,7 @@ Friend NotInheritable Class ScanForm
                                                         FileInfoReader.sGetFpCo(listedDir, dataFileName, listSize)
                                                         Dim FileTimeClsQB As New FileInfo(listedDir & "\" & comServer.GetCompanyFileName)
 
-                                                        lvi = New ListViewItem(row1.ez)
+                                                        lvi = New ListViewItem(row1.Location)
                                                         lvi.SubItems.Add(listedDir)
                                                         lvi.SubItems.Add(dataFileName)
                                                         dt = FileTimeClsQB.LastWriteTime
@@ -447,13 +447,13 @@ Friend NotInheritable Class ScanForm
                     Dim row1 As New DetailRecord
                     isMatch = b.Open(strPathData + "\" + comServer.GetPathFileName, 0)
                     If isMatch = 0 Then
-                        row1.ec(b.FileHandle)
+                        row1.Load(b.FileHandle)
                         itemIndex = CShort(itemIndex + 1)
                         isMatch = b.GetFirst(0)
 
                         dataFileName = String.Empty
                         FileInfoReader.sGetFpCo(strPathData, dataFileName, iniSize)
-                        lvi = New ListViewItem(row1.ez)
+                        lvi = New ListViewItem(row1.Location)
                         lvi.SubItems.Add(strPathData)
                         lvi.SubItems.Add(dataFileName)
                         Dim FileTimeClsQB As New FileInfo(strPathData & "\" & comServer.GetCompanyFileName)
@@ -623,13 +623,13 @@ Friend NotInheritable Class ScanForm
                 j = stn.Open(s & "\" + comServer.GetPathFileName, 0)
 
                 If j = 0 Then
-                    row.ec(stn.FileHandle)
+                    row.Load(stn.FileHandle)
                     j = stn.GetFirst(0)
                     FileInfoReader.sGetFpCo(s, dataFileName, dataSize)
 
                     fd = New FileInfo(s & "\" & comServer.GetCompanyFileName)
 
-                    lvi = New ListViewItem(row.ez)
+                    lvi = New ListViewItem(row.Location)
                     lvi.SubItems.Add(s)
                     lvi.SubItems.Add(dataFileName)
                     lvi.ForeColor = Color.Blue

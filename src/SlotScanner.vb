@@ -41,12 +41,12 @@ Module SlotScanner
                 table.SetKey(StringTable.GetString(1208425602), 1, 4)
                 status = table.GetGreaterOrEqual(7, 0)
                 While status = 0
-                    If entry.Period > periodNumber Or Not (entry.RecordType = 11) Then
+                    If entry.Period > periodNumber Or Not (entry.JournalType = 11) Then
                         Exit While
                     End If
                     If Not entry.IsProcessed Then
                         If Options.CreateReport Then
-                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.RecordNumber) & StringTable.GetString(1208446530) & entry.Reference & StringTable.GetString(1208446694) & CStr(entry.Total))
+                            report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey) & StringTable.GetString(1208446530) & entry.Reference & StringTable.GetString(1208446694) & CStr(entry.Total))
                         End If
                         If fix Then
                             entry.IsProcessed = True

@@ -65,7 +65,7 @@
 
     End Function
 
-    Public Function Heading() As Short
+    Public Function ClearRecord() As Short
         ' Unlike Load, does not return a True/False value, just a signal value
         RecordStore.ClearRecord(CInt(_fileNum))
         Return 0

@@ -46,8 +46,8 @@ Module Verifier
             Throw New System.ApplicationException(StringTable.GetString(1208420251) + CStr(status))
         End If
 
-        balanceRecord.AttachBuffer(balanceFile.BufferHandle())
-        historyRecord.AttachBuffer(historyFile.BufferHandle())
+        balanceRecord.Load(balanceFile.BufferHandle())
+        historyRecord.Open(historyFile.BufferHandle())
 
         '##################################################
         ' Print Version Report Header
@@ -82,7 +82,7 @@ Module Verifier
         ' last value of 57 gives new rows 58, 59 and so on.
         balanceFile.GetLast(CShort(0), CShort(0))
 
-        lastId = balanceRecord.ClearRecord()
+        lastId = balanceRecord.Start
 
         ' Only end-of-file ends the walk; other read failures are counted and skipped. GetNext
         ' reassigns status before each test, so lookup and insert results never end the loop.
@@ -112,7 +112,7 @@ Module Verifier
                         ' INSERT Balance Info into the Balance Info Table
                         '############################################################
                         If historyRecord.Comment() = String.Empty Then
-                            historyRecord.Comment(StringTable.GetString(1208422952))
+                            historyRecord.Comment = StringTable.GetString(1208422952)
                             status = historyFile.Update(0, 0)
                         End If
 
@@ -122,15 +122,15 @@ Module Verifier
                         ' field values reach the new row.
                         balanceRecord.ClearRecord()
 
-                        balanceRecord.Start(lastId)
-                        balanceRecord.Span(0)
-                        balanceRecord.Description(historyRecord.Comment())
-                        balanceRecord.Title(StringTable.GetString(1208422936))
+                        balanceRecord.Start = lastId
+                        balanceRecord.Span = 0
+                        balanceRecord.Description = historyRecord.Comment()
+                        balanceRecord.Title = StringTable.GetString(1208422936)
                         ' History rows link through End with Step 0; VerifyIndexes links payment
                         ' rows the other way, through Step.
-                        balanceRecord.[End](historyRecord.Priority())
-                        balanceRecord.[Step](0)
-                        balanceRecord.Footer(balanceFile.PositionKey())
+                        balanceRecord.[End] = historyRecord.Priority()
+                        balanceRecord.[Step] = 0
+                        balanceRecord.Footer = balanceFile.PositionKey()
                         ' Inserts through key 2, the same key used for the lookup.
                         status = balanceFile.Insert(CShort(2))
 
@@ -223,8 +223,8 @@ Module Verifier
             Throw New System.ApplicationException(StringTable.GetString(1208420205) + CStr(status))
         End If
 
-        balanceRecord.AttachBuffer(balanceFile.BufferHandle())
-        historyRecord.AttachBuffer(historyFile.BufferHandle())
+        balanceRecord.Load(balanceFile.BufferHandle())
+        historyRecord.Initialize(historyFile.BufferHandle())
 
         '*************************************************************
         ' Process Open History
@@ -235,7 +235,7 @@ Module Verifier
         status = historyFile.GetFirst(CShort(0), CShort(0))
         balanceFile.GetLast(CShort(0), CShort(0))
 
-        lastId = balanceRecord.ClearRecord()
+        lastId = balanceRecord.Start
 
 
         Do While status <> codes.StatusEndOfFile()
@@ -258,23 +258,23 @@ Module Verifier
                         ' INSERT Balance Info into the Balance Info Table
                         '############################################################
                         If historyRecord.Comment() = String.Empty Then
-                            historyRecord.Comment(StringTable.GetString(1208422952))
+                            historyRecord.Comment = StringTable.GetString(1208422952)
                             status = historyFile.Update(0, 0)
                         End If
 
                         lastId += 1
                         balanceRecord.ClearRecord()
 
-                        balanceRecord.Start(lastId)
-                        balanceRecord.Span(0)
-                        balanceRecord.Title(StringTable.GetString(1208422922))
-                        balanceRecord.Description(historyRecord.Comment())
-                        balanceRecord.[End](0)
+                        balanceRecord.Start = lastId
+                        balanceRecord.Span = 0
+                        balanceRecord.Title = StringTable.GetString(1208422922)
+                        balanceRecord.Description = historyRecord.Comment()
+                        balanceRecord.[End] = 0
                         ' The payment Number goes into Step with End 0, so a later key-1 lookup on
                         ' that Number finds this row.
-                        balanceRecord.[Step](historyRecord.Number())
+                        balanceRecord.[Step] = historyRecord.Number()
 
-                        balanceRecord.Footer(balanceFile.PositionKey())
+                        balanceRecord.Footer = balanceFile.PositionKey()
                         status = balanceFile.Insert(CShort(1))
                         If status <> codes.StatusOk() Then
                             errorCount += 1
