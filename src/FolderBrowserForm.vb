@@ -130,12 +130,12 @@ Public Class FolderBrowserForm
         Dim tnSubNode As TreeNode
 
 
-        ' Combo items are the drive name plus the volume label, so the first three characters give
-        ' the root, e.g. "C:\".
-        strPathDrive = cbDrive.SelectedItem.ToString().Substring(0, 3)
+        ' Combo items are the drive name plus the volume label, so the item's path root gives
+        ' the root, e.g. "C:\" or "/".
+        strPathDrive = IO.Path.GetPathRoot(cbDrive.SelectedItem.ToString())
 
         DirToPopulate = New DirectoryInfo(strPathDrive)
-        RootNode = New TreeNode(strPathDrive)
+        RootNode = New TreeNode(strPathDrive.TrimEnd("\"c, "/"c))
 
         Me.Cursor = Cursors.WaitCursor
         tvFolders.Nodes.Clear()
@@ -192,7 +192,7 @@ Public Class FolderBrowserForm
                 For Each tnSubNode In tnCurParent.Nodes
                     If tnSubNode.Text = sSubDir Then
                         tnCurParent = tnSubNode
-                        strCompanyPath = tnCurParent.FullPath
+                        strCompanyPath = FolderPath(tnCurParent)
                         ' If we're not at the last level, expand the branch
                         If nCurLevel < nLastDir Then
                             ' expand the treenode
@@ -217,13 +217,13 @@ Public Class FolderBrowserForm
             ' If we're on the 2nd-to-last level, save the stopping point
             ' to be used with the new ATU process.
             If nCurLevel = nLastDir - 1 Then
-                strAccessDir = tnCurParent.FullPath
+                strAccessDir = FolderPath(tnCurParent)
                 ' If we're at the last level, Show its files
                 ' and get out of this routine
             ElseIf nCurLevel = nLastDir Then
 
                 ' show the access files
-                txtCurDir.Text = tnCurParent.FullPath
+                txtCurDir.Text = FolderPath(tnCurParent)
                 'If the path has access file then save the company name which will be used as the 
                 'Guid Only in selection of Company.
                 If blDBMode = True Then
@@ -232,7 +232,7 @@ Public Class FolderBrowserForm
                     strGuidOver = sSubDir
                 Else
                     'for AtU path.
-                    strAccessDir = tnCurParent.FullPath
+                    strAccessDir = FolderPath(tnCurParent)
                 End If
 
                 showRVGFiles()
@@ -289,7 +289,7 @@ Public Class FolderBrowserForm
                 strCompanyPath = System.IO.Path.GetFullPath(sAtuLoc)
             Else
                 If strGuid = String.Empty Then
-                    Dim myProfile As String = CType(System.Environment.GetEnvironmentVariable("UserProfile"), String)
+                    Dim myProfile As String = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
                     ' Only the top of the profile folder is searched. If there are several
                     ' matches, the last one is used.
                     Dim files As String() = IO.Directory.GetFiles(myProfile, "ATU.MDB", IO.SearchOption.TopDirectoryOnly)
@@ -439,7 +439,7 @@ Public Class FolderBrowserForm
             Exit Sub
         End If
         'set the text box with the company path.
-        txtCurDir.Text = e.Node.FullPath
+        txtCurDir.Text = FolderPath(e.Node)
         strAccessDir = txtCurDir.Text
         showRVGFiles()
     End Sub
@@ -451,7 +451,7 @@ Public Class FolderBrowserForm
             If e.Node.FirstNode.Text = "Dummy" Then
                 ' Remove the Dummy node, Replace with all child folders.
                 e.Node.FirstNode.Remove()
-                DirToPopulate = New DirectoryInfo(e.Node.FullPath)
+                DirToPopulate = New DirectoryInfo(FolderPath(e.Node))
 
                 PopulateChildLevels(DirToPopulate, e.Node)
                 ' Expanding a folder also lists the companies in its subfolders.
@@ -463,6 +463,15 @@ Public Class FolderBrowserForm
     End Sub
 #End Region
 #Region "Class Private Methods"
+    ''' <summary>
+    ''' The folder that a tree node stands for. FullPath joins the root's text, which already ends
+    ''' with a separator, to the next folder with another one, and a path that starts with two
+    ''' separators ("/\tmp") is not a folder outside Windows.
+    ''' </summary>
+    Private Function FolderPath(ByVal node As TreeNode) As String
+        Return node.FullPath.Replace(strPathDrive & tvFolders.PathSeparator, strPathDrive)
+    End Function
+
     Private Sub PopulateChildLevels(ByVal ParentDirectory As DirectoryInfo, ByVal ParentNode As TreeNode)
         Dim SubDirectory As DirectoryInfo
         Dim ChildNode As TreeNode

@@ -541,10 +541,14 @@ Friend NotInheritable Class ScanForm
         Try
             For Each sDir In folder.GetDirectories
                 If cancelRequested Then Exit Sub
-                Try
-                    Call Me.SearchDirectory(sDir)
-                Catch
-                End Try
+                ' A linked folder is not followed, so that a link back up the tree cannot make
+                ' the search endless.
+                If (sDir.Attributes And FileAttributes.ReparsePoint) = 0 Then
+                    Try
+                        Call Me.SearchDirectory(sDir)
+                    Catch
+                    End Try
+                End If
             Next
 
         Catch
@@ -594,7 +598,7 @@ Friend NotInheritable Class ScanForm
             For Each f In folder.GetFiles
                 If cancelRequested Then Exit Sub
                 Try
-                    If Len(f.Name) >= 11 Then
+                    If Len(f.Name) >= 7 Then
                         If f.Name.ToUpper = "MINIMUMATTEST.DAT" Then
                             If f.Length <> 0 Then xc = CShort(xc + 1)
                         ElseIf f.Name.ToUpper = "REGCODE.DAT" Then
