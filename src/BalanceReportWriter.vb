@@ -123,7 +123,7 @@ Module BalanceReportWriter
             Audit_File.Close()
             Audit_File = Nothing
             If HasData <> 0 AndAlso File.Exists(AuditFileName) Then
-                Process.Start(AuditFileName)
+                ReportWriter.OpenReport(AuditFileName)
             End If
         End If
         Return HasData

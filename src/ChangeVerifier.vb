@@ -184,7 +184,7 @@ Friend Module ChangeVerifier
             ' The report is opened only when differences were found and the file exists.
             If Prbl <> 0 Then
                 If System.IO.File.Exists(aFile) Then
-                    Process.Start(aFile)
+                    ReportWriter.OpenReport(aFile)
                 End If
             End If
 

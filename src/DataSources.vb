@@ -117,7 +117,7 @@ Friend Module RecordImporter
             infoFile = Nothing
             ' The report is opened only when something was counted and the file exists.
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
-                Process.Start(InfoFilePath)
+                ReportWriter.OpenReport(InfoFilePath)
             End If
         End If
 
@@ -199,7 +199,7 @@ Friend Module MarkedLineCleaner
             infoFile.Close()
             infoFile = Nothing
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
-                Process.Start(InfoFilePath)
+                ReportWriter.OpenReport(InfoFilePath)
             End If
         End If
 
@@ -440,7 +440,7 @@ Friend Module TableSyncer
             infoFile.Close()
             infoFile = Nothing
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
-                Process.Start(InfoFilePath)
+                ReportWriter.OpenReport(InfoFilePath)
             End If
         End If
 
@@ -578,7 +578,7 @@ Friend Module PairImporter
             infoFile.Close()
             infoFile = Nothing
             If Result <> 0 AndAlso File.Exists(InfoFilePath) Then
-                Process.Start(InfoFilePath)
+                ReportWriter.OpenReport(InfoFilePath)
             End If
         End If
 

@@ -145,7 +145,7 @@ Module ConsistencyChecker
             ' The report is opened only when bad records were found and the file exists. A run
             ' with no findings leaves it closed on disk.
             If badCount <> 0 AndAlso File.Exists(reportPath) Then
-                Process.Start(reportPath)
+                ReportWriter.OpenReport(reportPath)
             End If
         End If
 
@@ -280,7 +280,7 @@ Module RecordReconciler
             report.Close()
             report = Nothing
             If addedCount <> 0 AndAlso File.Exists(reportPath) Then
-                Process.Start(reportPath)
+                ReportWriter.OpenReport(reportPath)
             End If
         End If
 

@@ -108,7 +108,7 @@ Module Reconciler
             ' the file still exists.
             If count <> 0 Then
                 If System.IO.File.Exists(reportPath) Then
-                    System.Diagnostics.Process.Start(reportPath)
+                    ReportWriter.OpenReport(reportPath)
                 End If
             End If
         End If

@@ -123,7 +123,7 @@ Module ReconciliationChecker
             writer.Close()
             writer = Nothing
             If processedCount <> 0 Then
-                If System.IO.File.Exists(logFilePath) Then System.Diagnostics.Process.Start(logFilePath)
+                If System.IO.File.Exists(logFilePath) Then ReportWriter.OpenReport(logFilePath)
             End If
         End If
 

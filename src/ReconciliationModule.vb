@@ -161,7 +161,7 @@ Module ReconciliationModule
       output.Close()
       output = Nothing
       If (it <> 0 AndAlso System.IO.File.Exists(fileName)) Then
-        System.Diagnostics.Process.Start(fileName)
+        ReportWriter.OpenReport(fileName)
       End If
 
     End If

@@ -155,7 +155,7 @@ Module RecordExporter
             ' The report is opened in its associated program only when something was counted and
             ' the file exists. Process.Start would throw on a missing path.
             If HasData > 0 AndAlso File.Exists(SIntRateDesc) Then
-                Process.Start(SIntRateDesc)
+                ReportWriter.OpenReport(SIntRateDesc)
             End If
         End If
         ' Returns the count from the preview or write branch, or 0 on any early exit.

@@ -228,7 +228,7 @@ Module RecordImporter2
             ' Opened with the program associated with the file type, and only when there is
             ' something to look at.
             If processedCount > 0 Then
-                If System.IO.File.Exists(logFilePath) Then System.Diagnostics.Process.Start(logFilePath)
+                If System.IO.File.Exists(logFilePath) Then ReportWriter.OpenReport(logFilePath)
             End If
         End If
 

@@ -142,7 +142,7 @@ Friend Module RecordProcessor
             report = Nothing
             ' The report is opened only if something was counted and the file exists.
             If fixedCount <> 0 AndAlso System.IO.File.Exists(reportPath) Then
-                Process.Start(reportPath)
+                ReportWriter.OpenReport(reportPath)
             End If
         End If
 

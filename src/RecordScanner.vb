@@ -112,7 +112,7 @@ Module RecordScanner
             report = Nothing
             If count <> 0 Then
                 If System.IO.File.Exists(reportPath) Then
-                    System.Diagnostics.Process.Start(reportPath)
+                    ReportWriter.OpenReport(reportPath)
                 End If
             End If
         End If

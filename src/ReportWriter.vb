@@ -91,6 +91,18 @@ Public NotInheritable Class ReportWriter
         Return filePath
     End Function
 
+    ''' <summary>
+    ''' Opens a finished report in the program that the system associates with it. Where there is
+    ''' none (Mono outside Windows refuses with a Win32Exception), the report stays on disk and the
+    ''' caller goes on.
+    ''' </summary>
+    Public Shared Sub OpenReport(ByVal path As String)
+        Try
+            Process.Start(path)
+        Catch ex As ComponentModel.Win32Exception
+        End Try
+    End Sub
+
     Private Sub CreateFile()
 
         ' The report folder is created on first use; a failure is rethrown with the folder name

@@ -79,7 +79,7 @@ Module SlotScanner
             report.Close()
             report = Nothing
             If count <> 0 AndAlso File.Exists(reportPath) Then
-                Process.Start(reportPath)
+                ReportWriter.OpenReport(reportPath)
             End If
         End If
 

@@ -169,7 +169,7 @@ Module Verifier
 
             If fixedCount <> 0 Then
                 If System.IO.File.Exists(reportPath) Then
-                    System.Diagnostics.Process.Start(reportPath)
+                    ReportWriter.OpenReport(reportPath)
                 End If
             End If
 

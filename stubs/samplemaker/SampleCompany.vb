@@ -16,8 +16,8 @@ Public Module SampleCompany
     ''' One record length for every file, enough for the largest record layout.
     ''' </summary>
     Private Const RecordLength As Short = 16384
-    Private Const IntegerKey As Byte = 1
-    Private Const TextKey As Byte = 11
+    Public Const IntegerKey As Byte = 1
+    Public Const TextKey As Byte = 11
 
     <Runtime.InteropServices.DllImport("w3btrv7.dll", EntryPoint:="BTRCALL")>
     Private Function BtrCall(ByVal operation As Short, ByVal positionBlock As Byte(), ByVal dataBuffer As Byte(), ByRef dataLength As Integer, ByVal keyBuffer As Byte(), ByVal keyLength As Byte, ByVal keyNumber As Short) As Short
