@@ -78,6 +78,87 @@ Public Module SampleCompany
         RecordStore.DataPath = IO.Path.GetFullPath(folder)
         Dim names As New ComClassExports.SecondaryComServer
         MakeCompanyFiles(RecordStore.gCoName, names)
+        CreateDataFiles(names)
+    End Sub
+
+    ''' <summary>
+    ''' The path of a data file that the jobs name by a file-name member.
+    ''' </summary>
+    Public Function NamedFile(ByVal name As String) As String
+        Return RecordStore.DataPath & StringTable.GetString(1208429051) & name
+    End Function
+
+    ''' <summary>
+    ''' The path of a data file that the jobs name by a StringTable id.
+    ''' </summary>
+    Public Function TableFile(ByVal id As Integer) As String
+        Return RecordStore.DataPath & StringTable.GetString(id)
+    End Function
+
+    ''' <summary>
+    ''' Opens a data file of the sample for writing, so that a job's sample records can be added.
+    ''' </summary>
+    Public Function OpenData(ByVal fileName As String) As CacheLookup
+        Return OpenFile(fileName)
+    End Function
+
+    ''' <summary>
+    ''' Creates every data file that the jobs open, empty, with the keys by which the jobs read it
+    ''' (positions are those of the record class's layout at the sample's version).
+    ''' </summary>
+    Private Sub CreateDataFiles(ByVal names As ComClassExports.SecondaryComServer)
+        ' Header records (RecordAccessor): 0 = [type byte][Int32][period][journal type][byte]
+        ' [sequence], 1 = document key, 7 = journal type, period and reference, 9 = journal type and
+        ' reference.
+        Dim headerKeys As Short()() = {Segment(0, 0, 1, IntegerKey), Segment(0, 1, 4, IntegerKey), Segment(0, 5, 2, IntegerKey), Segment(0, 7, 2, IntegerKey), Segment(0, 9, 1, IntegerKey), Segment(0, 13, 4, IntegerKey),
+            Segment(1, 37, 4, IntegerKey, True), Segment(7, 7, 2, IntegerKey, True), Segment(7, 5, 2, IntegerKey, True), Segment(7, 876, 22, TextKey, True),
+            Segment(9, 7, 2, IntegerKey, True), Segment(9, 876, 22, TextKey, True)}
+        For Each fileName As String In {NamedFile(names.JournalFileName()), NamedFile(names.HeaderFileName()), TableFile(1208447606), TableFile(1208422750),
+                NamedFile(names.PrimaryFileSuffix()), NamedFile(names.GetTransFileName()), NamedFile(names.LookupFileName()), NamedFile(names.DetailFile()),
+                RecordStore.DataPath & "jpac", RecordStore.DataPath & "cp_AnalyzeApPayments", RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & names.PrimaryFileSuffix()}
+            CreateFile(fileName, RecordLength, Version, headerKeys)
+        Next
+        ' Line records (EntryReader): 1 = document key and line number, 3 and 11 = document key.
+        For Each fileName As String In {NamedFile(names.DetailFileName()), TableFile(1208447666), NamedFile(names.JournalDetailFileName()), NamedFile(names.SecondaryFileSuffix()),
+                NamedFile(names.GetTransHeaderFileName()), RecordStore.DataPath & "pjmp", RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & names.SecondaryFileSuffix()}
+            CreateFile(fileName, RecordLength, Version, Segment(1, 0, 4, IntegerKey), Segment(1, 4, 2, IntegerKey), Segment(3, 0, 4, IntegerKey, True), Segment(11, 0, 4, IntegerKey, True))
+        Next
+        ' Company and period records (RecordAccessor2): 0 = record id.
+        For Each fileName As String In {NamedFile(names.CompanyFileName()), NamedFile(names.MainFileName())}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 0, 2, IntegerKey))
+        Next
+        ' Account records (RecordAccessor3): 0 and 5 = code.
+        For Each fileName As String In {TableFile(1208424694), TableFile(1208453480), NamedFile(names.CodeFileName())}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 0, 16, TextKey), Segment(5, 0, 16, TextKey))
+        Next
+        ' Summary records: 0 = start, 1 = step and end, 2 = end and step.
+        For Each fileName As String In {NamedFile(names.BalanceInfoFile()), NamedFile(names.SummaryTable()), RecordStore.DataPath & "uo"}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 0, 4, IntegerKey), Segment(1, 8, 4, IntegerKey, True), Segment(1, 4, 4, IntegerKey, True), Segment(2, 4, 4, IntegerKey, True), Segment(2, 8, 4, IntegerKey, True))
+        Next
+        ' Slot records: 0 = nickname, 4 = priority.
+        For Each fileName As String In {NamedFile(names.HistoryFile()), NamedFile(names.SlotTable()), RecordStore.DataPath & "jag" & names.FileExtension(), RecordStore.DataPath & "cp_AnalyzeApPayments_CreateRevPosting"}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 0, 21, TextKey, True), Segment(4, 2355, 4, IntegerKey, True))
+        Next
+        ' View records (RecordView3): 0 = offset, 2 = priority and enabled.
+        CreateFile(NamedFile(names.RecordViewTable()), RecordLength, Version, Segment(0, 0, 4, IntegerKey), Segment(2, 530, 4, IntegerKey, True), Segment(2, 538, 1, IntegerKey, True))
+        ' Master records (RecordView2): 3 and 4 = number.
+        For Each fileName As String In {TableFile(1208445051), RecordStore.DataPath & "agu"}
+            CreateFile(fileName, RecordLength, Version, Segment(3, 21, 4, IntegerKey), Segment(4, 21, 4, IntegerKey))
+        Next
+        ' Template records (RecordView): 0 = an Integer id, 1 = a Short id.
+        For Each fileName As String In {RecordStore.DataPath & "gap", RecordStore.DataPath & "cp_AnalyzeApPayments_CheckRevRunNo"}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 18, 4, IntegerKey), Segment(1, 0, 2, IntegerKey))
+        Next
+        ' Target records (BtrieveRecord): 0 = category, 5 = number.
+        For Each fileName As String In {NamedFile(names.PaymentFile()), TableFile(1208446107)}
+            CreateFile(fileName, RecordLength, Version, Segment(0, 0, 21, TextKey, True), Segment(5, 2290, 4, IntegerKey))
+        Next
+        ' Template record (VersionedRecord): 0 = kind.
+        CreateFile(TableFile(1208424404), RecordLength, Version, Segment(0, 0, 2, IntegerKey))
+        ' Item lines (LineReader): 0 and 2 = item id.
+        CreateFile(TableFile(1208422469), RecordLength, Version, Segment(0, 0, 4, IntegerKey, True), Segment(2, 0, 4, IntegerKey, True))
+        ' Queue records (RecordQueue): 0 = note.
+        CreateFile(NamedFile(names.QueueFileName()), RecordLength, Version, Segment(0, 0, 16, TextKey, True))
     End Sub
 
     ''' <summary>
