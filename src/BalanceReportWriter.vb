@@ -57,7 +57,7 @@ Module BalanceReportWriter
         End If
 
         ' This one mode drives both the entry reads and the ledger write below.
-        If RecordStore.Version >= 17 Then
+        If RecordStore.gGuid >= 17 Then
             SearchMode = 3
         Else
             SearchMode = 11

@@ -37,6 +37,8 @@ Public NotInheritable Class MainForm
         RecordStore.Company = SettingsModule.AppSettings.CompanyName
         RecordStore.Path = SettingsModule.AppSettings.CompanyPath
         RecordStore.Version = SettingsModule.AppSettings.Version
+        ' The data version, as the company browser reads it when a company is chosen.
+        RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.Path & "\" & (New ComClassExports.SecondaryComServer).GetPathFileName())
 
         If RecordStore.Path = String.Empty Then
             Call SelectSageData()

@@ -30,6 +30,14 @@ Public NotInheritable Class MainForm2
     End Sub
 
     ''' <summary>
+    ''' The report that New began, with every pass's lines, is written out and closed when the
+    ''' window closes.
+    ''' </summary>
+    Private Sub MainForm2_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        _reportWriter.Close()
+    End Sub
+
+    ''' <summary>
     ''' Creates the setup record when it is missing. It seeks by key and inserts only when the seek
     ''' fails, so running it twice never writes a second record.
     ''' </summary>
@@ -489,7 +497,7 @@ Public NotInheritable Class MainForm2
 
     End Sub
 
-    Private Sub PostOffsetEntries(sender As Object, e As EventArgs)
+    Private Sub PostOffsetEntries(sender As Object, e As EventArgs) Handles ResetButton.Click
         Dim entry As EntryReader
         Dim detailFile As CacheLookup
         Dim header As RecordAccessor

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Answers the windows that the program opens while a test drives it, so that no modal window waits
 ''' for a user: each handler runs once on the first open window of its type, and a message box is
-''' closed at once with its text kept in Messages.
+''' closed (or answered with MessageAnswer) at once with its text kept in Messages.
 ''' </summary>
 Friend NotInheritable Class DialogDriver
     Implements IDisposable
@@ -9,6 +9,11 @@ Friend NotInheritable Class DialogDriver
     Private ReadOnly timer As New Timer With {.Interval = 50}
     Private ReadOnly handlers As New Dictionary(Of Type, Action(Of Form))
     Friend ReadOnly Messages As New List(Of String)
+    ''' <summary>
+    ''' The button that answers every message box (e.g. DialogResult.No of a Yes/No question); with
+    ''' None, the default, a message box is closed without a button.
+    ''' </summary>
+    Friend MessageAnswer As DialogResult = DialogResult.None
 
     Friend Sub New()
         AddHandler timer.Tick, AddressOf Answer
@@ -28,7 +33,11 @@ Friend NotInheritable Class DialogDriver
                 handler(window)
             ElseIf window.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(window.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(window)))
-                window.Close()
+                If MessageAnswer = DialogResult.None Then
+                    window.Close()
+                Else
+                    window.DialogResult = MessageAnswer
+                End If
             End If
         Next
     End Sub

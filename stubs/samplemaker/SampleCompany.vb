@@ -79,6 +79,12 @@ Public Module SampleCompany
         Dim names As New ComClassExports.SecondaryComServer
         MakeCompanyFiles(RecordStore.gCoName, names)
         CreateDataFiles(names)
+        SamplePassesA.Make(names)
+        SamplePassesB.Make(names)
+        SamplePassesC.Make(names)
+        SampleMaintenanceB.Make(names)
+        SampleMaintenanceA.Make(names)
+        SampleJournalData.Make(names)
     End Sub
 
     ''' <summary>
@@ -118,10 +124,11 @@ Public Module SampleCompany
                 RecordStore.DataPath & "jpac", RecordStore.DataPath & "cp_AnalyzeApPayments", RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & names.PrimaryFileSuffix()}
             CreateFile(fileName, RecordLength, Version, headerKeys)
         Next
-        ' Line records (EntryReader): 1 = document key and line number, 3 and 11 = document key.
+        ' Line records (EntryReader): 1 = document key and line number (the item, account and tax
+        ' lines of one group share a line number), 3 and 11 = document key.
         For Each fileName As String In {NamedFile(names.DetailFileName()), TableFile(1208447666), NamedFile(names.JournalDetailFileName()), NamedFile(names.SecondaryFileSuffix()),
                 NamedFile(names.GetTransHeaderFileName()), RecordStore.DataPath & "pjmp", RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & names.SecondaryFileSuffix()}
-            CreateFile(fileName, RecordLength, Version, Segment(1, 0, 4, IntegerKey), Segment(1, 4, 2, IntegerKey), Segment(3, 0, 4, IntegerKey, True), Segment(11, 0, 4, IntegerKey, True))
+            CreateFile(fileName, RecordLength, Version, Segment(1, 0, 4, IntegerKey, True), Segment(1, 4, 2, IntegerKey, True), Segment(3, 0, 4, IntegerKey, True), Segment(11, 0, 4, IntegerKey, True))
         Next
         ' Company and period records (RecordAccessor2): 0 = record id.
         For Each fileName As String In {NamedFile(names.CompanyFileName()), NamedFile(names.MainFileName())}
