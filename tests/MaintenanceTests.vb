@@ -4,7 +4,7 @@
 ''' three buttons show a fixed message. Each press closes the window after it, and its report must then be
 ''' closed and hold what the pass wrote.
 ''' </summary>
-Public Class MaintenanceATests
+Public Class MaintenanceTests
     Implements IDisposable
 
     Private ReadOnly company As String = NewFolder() & "company"

@@ -1,0 +1,104 @@
+''' <summary>
+''' MainForm's jobs on a sample company, through its own buttons: Load Data counts the journal
+''' entries dated outside their period, the Directory Report lists and pairs the line records that
+''' have no journal record and, on the insert answer, writes their journal records, and About shows
+''' the version.
+''' </summary>
+Public Class MainFormJobsTests
+    Implements IDisposable
+
+    Private ReadOnly company As String = NewFolder() & "company"
+
+    ''' <summary>
+    ''' Makes the sample and starts the main window on it, as a user who chose it before.
+    ''' </summary>
+    Public Sub New()
+        SampleCompany.Make(company)
+        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
+        SettingsModule.AppSettings.CompanyPath = company
+        SettingsModule.AppSettings.Version = SampleCompany.VersionText
+        My.MyProject.Forms.MainForm.Refresh()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each review As DataTableForm In Application.OpenForms.OfType(Of DataTableForm)().ToList()
+            review.Close()
+        Next
+        My.MyProject.Forms.MainForm.Close()
+        My.MyProject.Forms.MainForm = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Runs the Directory Report with the review answer and returns the table it shows.
+    ''' </summary>
+    Private Shared Function ReviewedTable() As DataTable
+        Using dialogs As New DialogDriver With {.MessageAnswer = DialogResult.Yes}
+            My.MyProject.Forms.MainForm.ToggleButton.PerformClick()
+            Assert.Single(dialogs.Messages)
+        End Using
+        Dim review As DataTableForm = Application.OpenForms.OfType(Of DataTableForm)().Single()
+        Dim table As DataTable = DirectCast(review.GetGrid.DataSource, DataTable)
+        review.Close()
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' The number of journal records in "jpac".
+    ''' </summary>
+    Private Function JournalCount() As Integer
+        Dim file As New CacheLookup
+        Assert.Equal(0S, file.Open(RecordStore.DataPath & "jpac", -2))
+        JournalCount = file.RecordCount()
+        file.Close()
+    End Function
+
+    <Fact>
+    Public Sub LoadDataCountsTheEntriesOutsideTheirPeriod()
+        Dim main As MainForm = My.MyProject.Forms.MainForm
+        Using dialogs As New DialogDriver
+            main.RunButton.PerformClick()
+            Assert.Empty(dialogs.Messages)
+        End Using
+        Assert.StartsWith(SampleJournalData.OutOfPeriodCount & " Warning(s)", main.StatusLabel.Text)
+        Assert.True(main.RunButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub DirectoryReportListsAndPairsTheUnjournaledEntries()
+        Dim table As DataTable = ReviewedTable()
+        Dim rows As Dictionary(Of Integer, DataRow) = table.Rows.Cast(Of DataRow)().ToDictionary(Function(row) CInt(row("t")))
+        Assert.Equal(SampleJournalData.UnjournaledIds, rows.Keys.OrderBy(Function(id) id))
+        ' 501 (type 1) pairs with 500 (type 3, one id lower); 610 (type 1) with 600 (type 4).
+        Assert.True(CBool(rows(501)("Canceled")))
+        Assert.Equal(500, CInt(rows(501)("Bill")))
+        Assert.True(CBool(rows(610)("ELTEVEL BACK")))
+        Assert.Equal(600, CInt(rows(610)("Bill")))
+        Assert.True(CBool(rows(500)("Son Sold To")))
+        Assert.True(CBool(rows(600)("Son Sold To")))
+        Assert.False(CBool(rows(700)("Son Sold To")))
+        Assert.Equal(1, JournalCount())
+        Assert.Equal("Directory Report", My.MyProject.Forms.MainForm.ToggleButton.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesTheMainWindow()
+        Dim main As MainForm = My.MyProject.Forms.MainForm
+        main.ExitMenuItem.PerformClick()
+        Assert.True(main.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheVersion()
+        Dim shown As String = Nothing
+        Using dialogs As New DialogDriver
+            dialogs.Answer(Of AboutForm)(
+                Sub(about)
+                    shown = about.VersionLabel.Text
+                    about.OkButton.PerformClick()
+                End Sub)
+            My.MyProject.Forms.MainForm.AboutButton.PerformClick()
+        End Using
+        Assert.Contains(GetType(MainForm).Assembly.GetName().Version.ToString(), shown)
+    End Sub
+
+End Class
