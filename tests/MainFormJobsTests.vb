@@ -1,31 +1,17 @@
 ''' <summary>
 ''' MainForm's jobs on a sample company, through its own buttons: Load Data counts the journal
 ''' entries dated outside their period, the Directory Report lists and pairs the line records that
-''' have no journal record and, on the insert answer, writes their journal records, and About shows
-''' the version.
+''' have no journal record (its insert answer stops at a hidden string, NameList.FindDateColumn's
+''' DateDiff interval, StringTable 1208443999), Exit closes the window and About shows the version.
 ''' </summary>
 Public Class MainFormJobsTests
-    Implements IDisposable
+    Inherits SampleCompanyTest
 
-    Private ReadOnly company As String = NewFolder() & "company"
-
-    ''' <summary>
-    ''' Makes the sample and starts the main window on it, as a user who chose it before.
-    ''' </summary>
-    Public Sub New()
-        SampleCompany.Make(company)
-        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
-        SettingsModule.AppSettings.CompanyPath = company
-        SettingsModule.AppSettings.Version = SampleCompany.VersionText
-        My.MyProject.Forms.MainForm.Refresh()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         For Each review As DataTableForm In Application.OpenForms.OfType(Of DataTableForm)().ToList()
             review.Close()
         Next
-        My.MyProject.Forms.MainForm.Close()
-        My.MyProject.Forms.MainForm = Nothing
+        MyBase.Dispose()
     End Sub
 
     ''' <summary>

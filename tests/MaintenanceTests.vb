@@ -5,26 +5,9 @@
 ''' closed and hold what the pass wrote.
 ''' </summary>
 Public Class MaintenanceTests
-    Implements IDisposable
+    Inherits SampleCompanyTest
 
-    Private ReadOnly company As String = NewFolder() & "company"
     Private report As String
-
-    ''' <summary>
-    ''' Makes the sample and starts the main window on it, as a user who chose it before.
-    ''' </summary>
-    Public Sub New()
-        SampleCompany.Make(company)
-        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
-        SettingsModule.AppSettings.CompanyPath = company
-        SettingsModule.AppSettings.Version = SampleCompany.VersionText
-        My.MyProject.Forms.MainForm.Refresh()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        My.MyProject.Forms.MainForm.Close()
-        My.MyProject.Forms.MainForm = Nothing
-    End Sub
 
     ''' <summary>
     ''' Opens Maintenance, presses one of its buttons, closes the window and returns the messages

@@ -5,29 +5,9 @@
 ''' and a pass run from the Options window.
 ''' </summary>
 Public Class PassesATests
-    Implements IDisposable
+    Inherits SampleCompanyTest
 
-    Private ReadOnly company As String = NewFolder() & "company"
     Private ReadOnly names As New ComClassExports.SecondaryComServer
-
-    ''' <summary>
-    ''' Makes the sample and starts the main window on it, as a user who chose it before; the
-    ''' reports read their header from that window.
-    ''' </summary>
-    Public Sub New()
-        SampleCompany.Make(company)
-        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
-        SettingsModule.AppSettings.CompanyPath = company
-        SettingsModule.AppSettings.Version = SampleCompany.VersionText
-        Options.WriteReport = False
-        My.MyProject.Forms.MainForm.Refresh()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Options.WriteReport = False
-        My.MyProject.Forms.MainForm.Close()
-        My.MyProject.Forms.MainForm = Nothing
-    End Sub
 
     ''' <summary>
     ''' Runs pass in check mode, in repair mode with the report written, and in check mode again,

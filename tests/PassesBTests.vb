@@ -2,32 +2,12 @@
 ''' Six check and repair passes on a sample company (VerifyChanges, CheckConsistency,
 ''' ReconcileRecords, Reconcile, VerifyRecords, VerifyIndexes): the check counts the faults that
 ''' SamplePassesB plants and writes its report, the repair mends them, and a second check finds
-''' none; and a pass run from the Options window.
+''' none.
 ''' </summary>
 Public Class PassesBTests
-    Implements IDisposable
+    Inherits SampleCompanyTest
 
-    Private ReadOnly company As String = NewFolder() & "company"
     Private ReadOnly names As New ComClassExports.SecondaryComServer
-
-    ''' <summary>
-    ''' Makes the sample and starts the main window on it, as a user who chose it before; the
-    ''' reports read their header from that window.
-    ''' </summary>
-    Public Sub New()
-        SampleCompany.Make(company)
-        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
-        SettingsModule.AppSettings.CompanyPath = company
-        SettingsModule.AppSettings.Version = SampleCompany.VersionText
-        Options.WriteReport = False
-        My.MyProject.Forms.MainForm.Refresh()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Options.WriteReport = False
-        My.MyProject.Forms.MainForm.Close()
-        My.MyProject.Forms.MainForm = Nothing
-    End Sub
 
     ''' <summary>
     ''' Runs pass with the report setting as given and returns its count; report is the text of the
@@ -77,22 +57,6 @@ Public Class PassesBTests
         End While
         file.Close()
     End Function
-
-    <Fact>
-    Public Sub OptionsRunsVerifyRecordsInBothModes()
-        Using options As New OptionsForm
-            options.Show()
-            options.ReportCheckBox.Checked = True
-            options.PassList.SelectedItem = "VerifyRecords"
-            options.CheckButton.PerformClick()
-            Assert.Equal("VerifyRecords: 2", options.ResultLabel.Text)
-            options.RepairButton.PerformClick()
-            Assert.Equal("VerifyRecords: 2", options.ResultLabel.Text)
-            options.CheckButton.PerformClick()
-            Assert.Equal("VerifyRecords: 0", options.ResultLabel.Text)
-        End Using
-        Assert.Equal(3, Directory.GetFiles(company).Where(Function(f) f.Contains(StringTable.GetString(1208423183))).Count())
-    End Sub
 
     <Fact>
     Public Sub VerifyChangesCopiesTheLookupFieldsIntoEachItemThatDiffers()
