@@ -59,7 +59,7 @@ Module ReconciliationChecker
         End If
 
         ' The same key number is used to read the entries and to save the record, so both depend
-        ' on RecordStore.bbd.
+        ' on RecordStore.gGuid.
         If RecordStore.gGuid >= 17 Then
             keyNumber = 3
         Else

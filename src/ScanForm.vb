@@ -16,8 +16,8 @@ Friend NotInheritable Class ScanForm
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Naming", "CA1726")> _
     Public Sub New()
 
-        ' comServer supplies the names joined to each folder: il for the lookup and for
-        ' StoreSelection, px for the file whose write time is shown.
+        ' comServer supplies the names joined to each folder: GetPathFileName for the lookup and for
+        ' StoreSelection, GetCompanyFileName for the file whose write time is shown.
         comServer = New ComClassExports.SecondaryComServer
 
         ' This call is required by the Windows Form Designer.
@@ -274,8 +274,8 @@ Friend NotInheritable Class ScanForm
                                                 Exit For
                                             End Try
 
-                                            ' A row is added only when ec returns 0 for the folder
-                                            ' joined with comServer.il.
+                                            ' A row is added only when Open returns 0 for the folder
+                                            ' joined with comServer.GetPathFileName.
                                             isMatch = x.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
                                             If isMatch = 0 Then
                                                 row1.Load(x.FileHandle)
@@ -307,9 +307,9 @@ Friend NotInheritable Class ScanForm
                                                 lvi.SubItems.Add(dataFileName)
                                                 dt = FileTimeClsQB.LastWriteTime
                                                 ' When no folder was stored before, the row whose
-                                                ' comServer.px was written most recently is
+                                                ' comServer.GetCompanyFileName was written most recently is
                                                 ' preselected. Otherwise it is the row whose folder
-                                                ' equals RecordStore.bbn, ignoring case, and a later
+                                                ' equals RecordStore.DataPath, ignoring case, and a later
                                                 ' duplicate wins. FileInfo reports a missing file as
                                                 ' 1 January 1601, which never beats the 1 January
                                                 ' 1900 starting value.
@@ -328,7 +328,7 @@ Friend NotInheritable Class ScanForm
                                                 'CLS check end
 
                                             End If
-                                            ' ee runs for every lookup, matched or not, before the
+                                            ' Close runs for every lookup, matched or not, before the
                                             ' objects are released.
                                             isMatch = x.Close
 
