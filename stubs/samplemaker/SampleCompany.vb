@@ -58,14 +58,17 @@ Public Module SampleCompany
     ''' <summary>
     ''' Opens a file made by CreateFile for writing, and fails loudly when it cannot.
     ''' </summary>
-    Private Function OpenFile(ByVal fileName As String) As CacheLookup
+    Public Function OpenData(ByVal fileName As String) As CacheLookup
         Dim file As New CacheLookup
         Dim status As Short = file.Open(fileName, 0)
         If status <> 0 Then Throw New IOException("Open " & fileName & " gave status " & status)
         Return file
     End Function
 
-    Private Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
+    ''' <summary>
+    ''' Inserts the handle's buffer as a new record, and fails loudly when the record manager refuses.
+    ''' </summary>
+    Public Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
         Dim status As Short = file.Insert(keyNumber)
         If status <> 0 Then Throw New IOException("Insert gave status " & status)
     End Sub
@@ -99,13 +102,6 @@ Public Module SampleCompany
     ''' </summary>
     Public Function TableFile(ByVal id As Integer) As String
         Return RecordStore.DataPath & StringTable.GetString(id)
-    End Function
-
-    ''' <summary>
-    ''' Opens a data file of the sample for writing, so that a job's sample records can be added.
-    ''' </summary>
-    Public Function OpenData(ByVal fileName As String) As CacheLookup
-        Return OpenFile(fileName)
     End Function
 
     ''' <summary>
@@ -176,7 +172,7 @@ Public Module SampleCompany
     Private Sub MakeCompanyFiles(ByVal folder As String, ByVal names As ComClassExports.SecondaryComServer)
         Dim pathFileName As String = folder & "\" & names.GetPathFileName()
         CreateFile(pathFileName, RecordLength, Version, Segment(0, 0, 4, IntegerKey))
-        Dim pathFile As CacheLookup = OpenFile(pathFileName)
+        Dim pathFile As CacheLookup = OpenData(pathFileName)
         Dim detail As New DetailRecord
         detail.Load(pathFile.FileHandle())
         detail.Heading()
@@ -186,7 +182,7 @@ Public Module SampleCompany
 
         Dim companyFileName As String = folder & "\" & names.GetCompanyFileName()
         CreateFile(companyFileName, RecordLength, Version, Segment(0, 0, 4, IntegerKey, True))
-        Dim companyFile As CacheLookup = OpenFile(companyFileName)
+        Dim companyFile As CacheLookup = OpenData(companyFileName)
         Dim company As New SlotRecord
         company.Open(companyFile.FileHandle())
         company.CreateNew()

@@ -46,7 +46,7 @@ Public Module SampleJournalData
                 periods.SetDateColumn(CShort(14 * year + month)) = first.AddMonths(1).AddDays(-1)
             Next
         Next
-        Check(file.Insert(0))
+        Insert(file, 0)
         file.Close()
     End Sub
 
@@ -71,7 +71,7 @@ Public Module SampleJournalData
             entry.EntryDate = CDate(item(1))
             entry.TransactionDate = CDate(item(1))
             entry.DocumentKey = sequence
-            Check(file.Insert(0))
+            Insert(file, 0)
         Next
         file.Close()
     End Sub
@@ -110,7 +110,7 @@ Public Module SampleJournalData
                 line.Quantity = 2
                 line.Reference = "REF" & CStr(item(0))
                 line.Description = "Line of entry " & CStr(item(0))
-                Check(file.Insert(1))
+                Insert(file, 1)
             Next
         Next
         file.Close()
@@ -124,7 +124,7 @@ Public Module SampleJournalData
         record.Sequence = 1
         record.DocumentKey = 100
         record.EntryDate = #3/1/2019#
-        Check(journal.Insert(0))
+        Insert(journal, 0)
         journal.Close()
     End Sub
 
@@ -140,7 +140,7 @@ Public Module SampleJournalData
         view.Reset()
         view.ShortField3 = 1
         view.SetTitle(1, "Sample Salesperson")
-        Check(file.Insert(0))
+        Insert(file, 0)
         file.Close()
 
         file = OpenData(RecordStore.DataPath & "jag" & names.FileExtension())
@@ -153,7 +153,7 @@ Public Module SampleJournalData
         terms.Score = 30
         terms.Mode = 10
         terms.Hint = "Net 30"
-        Check(file.Insert(0))
+        Insert(file, 0)
         file.Close()
 
         file = OpenData(RecordStore.DataPath & "uo")
@@ -167,7 +167,7 @@ Public Module SampleJournalData
             address.Description = CStr(item(3))
             address.Comment = "1 Sample Street"
             address.Label = "Sampletown"
-            Check(file.Insert(0))
+            Insert(file, 0)
         Next
         file.Close()
 
@@ -177,12 +177,8 @@ Public Module SampleJournalData
         payment.ClearFields()
         payment.Number5 = 5
         payment.Choice1 = 3
-        Check(file.Insert(4))
+        Insert(file, 4)
         file.Close()
-    End Sub
-
-    Private Sub Check(ByVal status As Short)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
     End Sub
 
 End Module

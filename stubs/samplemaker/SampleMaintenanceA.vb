@@ -86,9 +86,4 @@ Public Module SampleMaintenanceA
         Insert(file, 1)
     End Sub
 
-    Private Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
-        Dim status As Short = file.Insert(keyNumber)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
-    End Sub
-
 End Module

@@ -112,9 +112,4 @@ Public Module SampleMaintenanceB
         Insert(file, 0)
     End Sub
 
-    Private Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
-        Dim status As Short = file.Insert(keyNumber)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
-    End Sub
-
 End Module

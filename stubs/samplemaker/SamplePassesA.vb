@@ -54,8 +54,7 @@ Public Module SamplePassesA
     End Function
 
     Private Sub Save(ByVal file As CacheLookup)
-        Dim status As Short = file.Insert(0)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
+        Insert(file, 0)
     End Sub
 
     ''' <summary>

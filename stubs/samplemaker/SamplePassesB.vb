@@ -16,11 +16,6 @@ Public Module SamplePassesB
         AddBalanceRecords(names)
     End Sub
 
-    Private Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
-        Dim status As Short = file.Insert(keyNumber)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
-    End Sub
-
     ''' <summary>
     ''' VerifyChanges: the lookup file holds two records, found by their number (key 1) and carrying
     ''' that number as their Code and Key. Main item 1 agrees with both; item 2 has another primary

@@ -28,11 +28,6 @@ Public Module SamplePassesC
     ''' </summary>
     Public Const PairFaults As Integer = 2
 
-    Private Sub Insert(ByVal file As CacheLookup, ByVal keyNumber As Integer)
-        Dim status As Short = file.Insert(keyNumber)
-        If status <> 0 Then Throw New IOException("Insert gave status " & status)
-    End Sub
-
     ''' <summary>
     ''' Adds the records of the passes to the sample company's files (already created, empty).
     ''' </summary>
