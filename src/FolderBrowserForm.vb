@@ -135,7 +135,7 @@ Public Class FolderBrowserForm
         strPathDrive = IO.Path.GetPathRoot(cbDrive.SelectedItem.ToString())
 
         DirToPopulate = New DirectoryInfo(strPathDrive)
-        RootNode = New TreeNode(strPathDrive.TrimEnd("\"c, "/"c))
+        RootNode = New TreeNode(strPathDrive)
 
         Me.Cursor = Cursors.WaitCursor
         tvFolders.Nodes.Clear()
@@ -466,10 +466,12 @@ Public Class FolderBrowserForm
     ''' <summary>
     ''' The folder that a tree node stands for. FullPath joins the root's text, which already ends
     ''' with a separator, to the next folder with another one, and a path that starts with two
-    ''' separators ("/\tmp") is not a folder outside Windows.
+    ''' separators ("/\tmp") is not a folder outside Windows; the tree's separator is written as
+    ''' this machine's ("/tmp/books").
     ''' </summary>
     Private Function FolderPath(ByVal node As TreeNode) As String
-        Return node.FullPath.Replace(strPathDrive & tvFolders.PathSeparator, strPathDrive)
+        Return node.FullPath.Replace(strPathDrive & tvFolders.PathSeparator, strPathDrive) _
+            .Replace(tvFolders.PathSeparator, IO.Path.DirectorySeparatorChar)
     End Function
 
     Private Sub PopulateChildLevels(ByVal ParentDirectory As DirectoryInfo, ByVal ParentNode As TreeNode)

@@ -61,6 +61,31 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub TheBrowserShowsFoldersAsThisMachineWritesThemAndListsTheDriveRoot()
+        Dim parent As String = NewFolder()
+        SampleCompany.Make(parent & "company")
+        SaveCompany(String.Empty, String.Empty, String.Empty)
+        Dim folderShown, rootShown As String
+        Using dialogs As New DialogDriver
+            dialogs.Answer(Of FolderBrowserForm)(
+                Sub(browser)
+                    Try
+                        OpenFolder(browser, parent)
+                        folderShown = browser.txtCurDir.Text
+                        browser.tvFolders.SelectedNode = browser.tvFolders.Nodes(0)
+                        rootShown = browser.txtCurDir.Text
+                    Finally
+                        browser.btnBack.PerformClick()
+                    End Try
+                End Sub)
+            Using main As New MainForm
+            End Using
+        End Using
+        Assert.Equal(parent.TrimEnd(IO.Path.DirectorySeparatorChar), folderShown)
+        Assert.Equal(IO.Path.GetPathRoot(parent), rootShown)
+    End Sub
+
+    <Fact>
     Public Sub TheSearchListsAFolderHoldingTheSample()
         Dim parent As String = NewFolder()
         SampleCompany.Make(parent & "found" & IO.Path.DirectorySeparatorChar & "company")
