@@ -539,8 +539,7 @@ Public NotInheritable Class MainForm2
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
             While status = okStatus.StatusOk()
-                ' This read loop stops on the line's journal type rather than its document key.
-                If entry.JournalType <> journalType Then Exit While
+                If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
             End While

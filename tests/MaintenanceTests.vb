@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The Maintenance window (MainForm2) on a sample company, through its own buttons: "Rebuild
-''' Account Balances" creates the setup record, the seven passes stop where they look for it, and
-''' three buttons show a fixed message. Each press closes the window after it, and its report must then be
-''' closed and hold what the pass wrote.
+''' Account Balances" creates the setup record, the seven passes mend the sample documents with the
+''' sample's setup record (and stop without it), and three buttons show a fixed message. Each press
+''' closes the window after it, and its report must then be closed and hold what the pass wrote.
 ''' </summary>
 Public Class MaintenanceTests
     Inherits SampleCompanyTest
@@ -32,10 +32,21 @@ Public Class MaintenanceTests
     End Function
 
     ''' <summary>
-    ''' The lines of one document in line number order: number, amount, account and kind.
+    ''' Presses a pass twice: the first press shows firstMessages, the second finds nothing more to
+    ''' do and leaves the documents as the first press left them.
     ''' </summary>
-    Private Shared Function DocumentLines(ByVal fileName As String, ByVal documentKey As Integer) As List(Of (Number As Short, Amount As Double, Account As Integer, Kind As Integer))
-        Dim result As New List(Of (Number As Short, Amount As Double, Account As Integer, Kind As Integer))
+    Private Sub PressTwice(ByVal button As Func(Of MainForm2, Button), ByVal firstMessages As String(), ByVal secondMessages As String(), ByVal fileName As String, ByVal ParamArray documents As Integer())
+        Assert.Equal(firstMessages, Press(button))
+        Dim afterFirst As List(Of String)() = documents.Select(Function(d) DocumentLines(fileName, d)).ToArray()
+        Assert.Equal(secondMessages, Press(button))
+        Assert.Equal(afterFirst, documents.Select(Function(d) DocumentLines(fileName, d)).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' The lines of one document in line number order, each as "number amount account kind".
+    ''' </summary>
+    Private Shared Function DocumentLines(ByVal fileName As String, ByVal documentKey As Integer) As List(Of String)
+        Dim result As New List(Of String)
         Dim file As New CacheLookup
         Assert.Equal(0S, file.Open(fileName, -2))
         Dim entry As New EntryReader
@@ -44,15 +55,33 @@ Public Class MaintenanceTests
         file.SetKey(0S, 4)
         Dim status As Short = file.SeekGreaterOrEqual(1)
         While status = 0 AndAlso entry.DocumentKey = documentKey
-            result.Add((entry.LineNumber, entry.Amount, entry.AccountId, entry.TransactionKind))
+            result.Add(FormattableString.Invariant($"{entry.LineNumber} {entry.Amount} {entry.AccountId} {entry.TransactionKind}"))
             status = file.MoveNext(1)
         End While
         file.Close()
         Return result
     End Function
 
+    ''' <summary>
+    ''' The line file of the journal type 1-4 documents (the header and detail files of the
+    ''' file-name members).
+    ''' </summary>
     Private Shared Function DetailFile() As String
         Return SampleCompany.NamedFile(New ComClassExports.SecondaryComServer().DetailFileName())
+    End Function
+
+    ''' <summary>
+    ''' The line file of the journal type 0, 10 and 11 documents.
+    ''' </summary>
+    Private Shared Function TableLines() As String
+        Return SampleCompany.TableFile(1208447666)
+    End Function
+
+    ''' <summary>
+    ''' A message as the passes show it: a count, when there is one, followed by its text.
+    ''' </summary>
+    Private Shared Function Message(ByVal id As Integer, Optional ByVal count As Integer = 0) As String
+        Return If(count = 0, String.Empty, CStr(count)) & StringTable.GetText(id)
     End Function
 
     <Fact>
@@ -72,26 +101,75 @@ Public Class MaintenanceTests
         Assert.Contains(StringTable.GetText(1208464795) & Environment.NewLine & StringTable.GetText(1208464776), report)
     End Sub
 
-    ''' <summary>
-    ''' Every pass reads its balancing account from the setup record, in file StringTable 1208453480
-    ''' under key text 1208463945, while Rebuild Account Balances writes it into file 1208424694
-    ''' under code 1208463927: with the stand-in's texts the two never meet, so each pass stops with
-    ''' its message and changes no document, even after the setup record was made.
-    ''' </summary>
     <Fact>
-    Public Sub EveryPassStopsWithoutTheSetupRecordAndChangesNothing()
-        Press(Function(f) f.RegisterButton)
-        Dim passes As New List(Of Func(Of MainForm2, Button)) From {
-            Function(f) f.StandardReportButton, Function(f) f.DetailReportButton, Function(f) f.ResetButton,
-            Function(f) f.SummaryReportButton, Function(f) f.AuditReportButton, Function(f) f.ExportButton,
-            Function(f) f.ExtendedReportButton}
-        For Each pass As Func(Of MainForm2, Button) In passes
-            Assert.Equal({StringTable.GetText(1208464656)}, Press(pass))
-        Next
+    Public Sub APassWithoutTheSetupRecordStopsAndChangesNothing()
+        Dim file As New CacheLookup
+        Assert.Equal(0S, file.Open(SampleCompany.TableFile(1208453480), 0))
+        file.SetKey(StringTable.GetText(1208463945), 16, 0)
+        Assert.Equal(0S, file.SeekEqual(0))
+        Assert.Equal(0S, file.Delete())
+        file.Close()
+        Assert.Equal({Message(1208464656)}, Press(Function(f) f.StandardReportButton))
         Assert.Equal(2, DocumentLines(DetailFile(), 1001).Count)
-        Assert.Equal(2, DocumentLines(DetailFile(), 1101).Count)
-        Assert.Equal(2, DocumentLines(SampleCompany.TableFile(1208447666), 1202).Count)
-        Assert.Equal(2, DocumentLines(SampleCompany.TableFile(1208447666), 2001).Count)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFinanceChargesAddsLineZeroAndBalancesToTheSetupAccount()
+        PressTwice(Function(f) f.StandardReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 1001, 1002, 1003, 1004)
+        Assert.Equal({"0 100 1100 2", "1 -60 4000 0", "2 -25 4000 0", "3 -15 1900 0"}, DocumentLines(DetailFile(), 1001))
+        Assert.Equal({"0 50 1100 0", "1 -50 4000 0"}, DocumentLines(DetailFile(), 1002))
+        Assert.Equal({"0 40 1100 0", "1 -30 4000 0", "2 -10 1900 0"}, DocumentLines(DetailFile(), 1003))
+        Assert.Equal({"0 70 1100 2", "1 -70 4000 0"}, DocumentLines(DetailFile(), 1004))
+        Assert.Equal({"1 -70 4000 0", "2 -5 4000 0"}, DocumentLines(DetailFile(), 1101))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFrtOnAllLinesAddsLineZeroAndBalancesToTheSetupAccount()
+        PressTwice(Function(f) f.DetailReportButton, {Message(1208464400, 2)}, {Message(1208464442)}, DetailFile(), 1101, 1102)
+        Assert.Equal({"0 80 1100 5", "1 -70 4000 0", "2 -5 4000 0", "3 -5 1900 0"}, DocumentLines(DetailFile(), 1101))
+        Assert.Equal({"0 30 1100 0", "1 -30 4000 0"}, DocumentLines(DetailFile(), 1102))
+    End Sub
+
+    <Fact>
+    Public Sub RemovePrepaymentsBalancesEachDocumentByItsOwnLines()
+        PressTwice(Function(f) f.ResetButton, {Message(1208465285, 1)}, {Message(1208464442)}, TableLines(), 1201, 1202)
+        Assert.Equal({"1 100 4000 0", "2 -100 4000 0"}, DocumentLines(TableLines(), 1201))
+        Assert.Equal({"0 200 1100 0", "1 -150 4000 0", "2 -50 1900 2"}, DocumentLines(TableLines(), 1202))
+    End Sub
+
+    <Fact>
+    Public Sub ApplyDiscountsPerDocumentAddsLinesOrMendsLineZeroAndTheHeader()
+        PressTwice(Function(f) f.SummaryReportButton, {Message(1208465285, 3), Message(1208465120, 1)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2001, 2002, 2003)
+        Assert.Equal({"0 -80 1200 27", "1 100 4000 0", "2 0 4000 0", "3 -12.5 1900 27"}, DocumentLines(TableLines(), 2001))
+        Assert.Equal({"0 -50 1200 28", "1 50 4000 0"}, DocumentLines(TableLines(), 2002))
+        Assert.Equal({"0 -105 1200 0", "1 100 4000 0", "2 5 4050 0"}, DocumentLines(TableLines(), 2003))
+        Dim headers As New CacheLookup
+        Assert.Equal(0S, headers.Open(SampleCompany.TableFile(1208447606), -2))
+        Dim header As New RecordAccessor
+        header.TrySelectRecord(headers.FileHandle())
+        headers.SetKey(2003, 0)
+        Assert.Equal(0S, headers.SeekEqual(1))
+        Assert.Equal(-105.0, header.Amount)
+        headers.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ApplyDiscountsPerItemCompletesEachGroupAndBalancesTheDocument()
+        PressTwice(Function(f) f.AuditReportButton, {Message(1208464400, 8)}, {Message(1208464442)}, DetailFile(), 2201, 2202)
+        Assert.Equal({"0 -50 1200 9", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 50 1200 9"}, DocumentLines(DetailFile(), 2201))
+        Assert.Equal({"0 -4 1200 9", "1 -20 5100 0", "1 10 4310 10", "1 -20 4310 0", "2 34 1200 9"}, DocumentLines(DetailFile(), 2202))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFixedFrtTaxExemptAddsLineZeroAndAnInactiveBalancingLine()
+        PressTwice(Function(f) f.ExportButton, {Message(1208465285, 2), Message(1208465172)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2101)
+        Assert.Equal({"0 -30 1200 26", "1 40 4400 0", "2 -10 1900 26"}, DocumentLines(TableLines(), 2101))
+    End Sub
+
+    <Fact>
+    Public Sub RecalculateItemServiceCostsCompletesTheGroupAndBalancesTheDocument()
+        PressTwice(Function(f) f.ExtendedReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 2301)
+        Assert.Equal({"0 -20 1200 2", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 20 1200 16"}, DocumentLines(DetailFile(), 2301))
     End Sub
 
     <Fact>

@@ -3,11 +3,16 @@
 ''' In the header and detail files of the file-name members: journal type 1
 ''' documents for "Remove Finance Charges" and journal type 2 documents for "Remove Frt - On All
 ''' Lines". In the files named by StringTable 1208447606 (headers) and 1208447666 (lines): journal
-''' type 0 documents for "Remove Prepayments". The faults are listed beside each document.
+''' type 0 documents for "Remove Prepayments". The faults are listed beside each document. And the
+''' setup record that every Maintenance pass reads first.
 ''' </summary>
 Public Module SampleMaintenanceA
 
     Private Const HeaderAccount As Integer = 1100
+    ''' <summary>
+    ''' The account of the setup record, which the passes write into the lines they add.
+    ''' </summary>
+    Public Const SetupAccount As Integer = 1900
     Private Const IncomeAccount As Integer = 4000
     Private ReadOnly Posted As New Date(2019, 4, 10)
 
@@ -15,6 +20,7 @@ Public Module SampleMaintenanceA
     ''' Adds the documents to the sample company selected in RecordStore.
     ''' </summary>
     Public Sub Make(ByVal names As ComClassExports.SecondaryComServer)
+        AddSetupRecord()
         Dim headers As CacheLookup = SampleCompany.OpenData(SampleCompany.NamedFile(names.HeaderFileName()))
         Dim lines As CacheLookup = SampleCompany.OpenData(SampleCompany.NamedFile(names.DetailFileName()))
         ' Type 1: no line 0, and with the header amount the lines leave 15.00 to balance.
@@ -54,6 +60,25 @@ Public Module SampleMaintenanceA
         AddLine(lines, 1202, 1, 0, -150)
         headers.Close()
         lines.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The setup record where the passes read it (MainForm2.GetDefaultAccount): in the file of
+    ''' StringTable 1208453480 under the key text 1208463945, with the fields that "Rebuild Account
+    ''' Balances" writes.
+    ''' </summary>
+    Private Sub AddSetupRecord()
+        Dim file As CacheLookup = SampleCompany.OpenData(SampleCompany.TableFile(1208453480))
+        Dim record As New RecordAccessor3
+        record.Attach(file.GetBuffer())
+        RecordStore.ClearRecord(file.FileHandle())
+        record.Name = StringTable.GetText(1208464891)
+        record.Code = StringTable.GetText(1208463945)
+        record.Number = 24S
+        record.Count = SetupAccount
+        record.Text = file.GetStamp()
+        Insert(file, 0)
+        file.Close()
     End Sub
 
     Private Sub AddHeader(ByVal file As CacheLookup, ByVal documentKey As Integer, ByVal journalType As Short, ByVal reference As String, ByVal amount As Double)

@@ -38,17 +38,19 @@ Public Module SampleMaintenanceB
 
         headers = SampleCompany.OpenData(SampleCompany.NamedFile(names.HeaderFileName()))
         lines = SampleCompany.OpenData(SampleCompany.NamedFile(names.DetailFileName()))
-        ' Type 3 whose group 1 has only its item line, and its linked type 11 document.
+        ' Type 3 whose group 1 has only its item line (12.00 x 5 with no amount), and its linked
+        ' type 11 document.
         AddHeader(headers, 2201, 3, "PUR2201", "DIS2211", -50, 0)
-        AddLine(lines, 2201, 1, 3, 0, 60, 12, 5, 2901, 1, 5000)
+        AddLine(lines, 2201, 1, 3, 0, 0, 12, 5, 2901, 1, 5000)
         AddHeader(headers, 2211, 11, "DIS2211", String.Empty, -60, 0)
         AddLine(lines, 2211, 1, 11, 0, 60, 12, 5, 2901, 1, 5000)
-        ' Type 3 whose group 1 has only its account line (2.50 x 4).
+        ' Type 3 whose group 1 has only its account line (2.50 x 4, amount -20.00).
         AddHeader(headers, 2202, 3, "PUR2202", "DIS2211", -4, 0)
-        AddLine(lines, 2202, 1, 3, 1, 10, 2.5, 4, 2902, 1, 5100)
-        ' Type 4 whose group 1 has only its item line, and its linked type 10 document.
+        AddLine(lines, 2202, 1, 3, 1, -20, 2.5, 4, 2902, 1, 5100)
+        ' Type 4 whose group 1 has only its item line (10.00 x 3 with no amount), and its linked
+        ' type 10 document.
         AddHeader(headers, 2301, 4, "CST2301", "FRT2311", -20, 0)
-        AddLine(lines, 2301, 1, 4, 0, 30, 10, 3, 2901, 1, 5000)
+        AddLine(lines, 2301, 1, 4, 0, 0, 10, 3, 2901, 1, 5000)
         AddHeader(headers, 2311, 10, "FRT2311", String.Empty, -30, 0)
         AddLine(lines, 2311, 1, 10, 0, 30, 10, 3, 2901, 1, 5000)
         headers.Close()
