@@ -12,7 +12,7 @@ Public Module SampleMaintenanceA
     ''' <summary>
     ''' The account of the setup record, which the passes write into the lines they add.
     ''' </summary>
-    Public Const SetupAccount As Integer = 1900
+    Private Const SetupAccount As Integer = 1900
     Private Const IncomeAccount As Integer = 4000
     Private ReadOnly Posted As New Date(2019, 4, 10)
 
