@@ -155,8 +155,8 @@ Public NotInheritable Class RecordAccessor
     Private posShort09 As Short
     Private posText61 As Short
     ''' <summary>
-    ''' Offsets inside one line slot, measured from the slot's start. They change only at version
-    ''' 26, where the name and the label get wider.
+    ''' Offsets inside one line slot, measured from the slot's start. The amount and double follow
+    ''' the amount width (8, 12 or 20 bytes), and from version 26 the name and the label get wider.
     ''' </summary>
     Private posLineFlag As Short
     Private posLineShort As Short
@@ -489,10 +489,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Text16() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText16, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posText16, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText16, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posText16, Value, 13S)
         End Set
     End Property
     Public Property LinkedReference() As String
@@ -628,7 +628,8 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' 4-byte integer at posLineInt: 74 inside the line before version 26 and 136 from 26.
+    ''' 4-byte integer at posLineInt: 66 inside the line below version 13, 74 from 13, 90 from 19
+    ''' and 136 from 26.
     ''' </summary>
     Public Property IntAtIndex(ByVal lIndex As Short) As Integer
         Get
@@ -642,7 +643,7 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Reset zeroes this value for all four lines. From version 26 it spans 116 to 136 inside the
-    ''' line; before that it spans 62 to 74.
+    ''' line, 70 to 90 from 19, 62 to 74 from 13 and 58 to 66 below 13.
     ''' </summary>
     Public Property DoubleAtIndex(ByVal lIndex As Short) As Double
         Get
@@ -656,7 +657,7 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Reset zeroes this value for all four lines. It sits directly before the double: 96 to 116
-    ''' from version 26, 50 to 62 before.
+    ''' from version 26, 50 to 70 from 19, 50 to 62 from 13 and 50 to 58 below 13.
     ''' </summary>
     Public Property AmountAtIndex(ByVal lIndex As Short) As Double
         Get
@@ -2342,7 +2343,7 @@ Public NotInheritable Class RecordAccessor
             posText31 = -1
             posNumber09 = -1
             posNumber08 = -1
-            posText34 = 706
+            posText34 = 669
             posFlag16 = 690
             posText20 = 691
             posDate08 = 712
@@ -2531,8 +2532,8 @@ Public NotInheritable Class RecordAccessor
             posText24 = -1
             posText25 = -1
             ' -10000 rather than -1. Line offsets add (line - 1) * lineStride and a sub-offset of
-            ' up to 74 to this base, so a base of -1 would land on real positions such as 73.
-            ' -10000 keeps the sum negative as long as three line steps plus 74 stay under 10000.
+            ' up to 66 to this base, so a base of -1 would land on real positions such as 65.
+            ' -10000 keeps the sum negative as long as three line steps plus 66 stay under 10000.
             posLineBase = -10000
             posNumber06 = -1
             posByte01 = -1
@@ -2625,7 +2626,7 @@ Public NotInheritable Class RecordAccessor
             posNumber19 = 2930
             posNumber05 = 2934
             posText13 = 2938
-            posText06 = 2980
+            posText06 = 2978
             posText07 = 3009
             posText09 = 3040
             posText14 = 3061
@@ -2829,6 +2830,18 @@ Public NotInheritable Class RecordAccessor
             ' matching the 20-byte amounts of versions 19 and up.
             posLineDouble = 116
             posLineInt = 136
+            lineStride = 140
+        ElseIf fileVersion >= 19.0 Then
+            posLineFlag = 0
+            posLineShort = 4
+            posLineName = 6
+            posLineLabel = 24
+            posLineText = 34
+            posLineAmount = 50
+            ' Here the amount and double are 20 bytes each (50 to 70 to 90).
+            posLineDouble = 70
+            posLineInt = 90
+            lineStride = 94
         ElseIf fileVersion >= 13.0 Then
             posLineFlag = 0
             posLineShort = 4
@@ -2839,6 +2852,7 @@ Public NotInheritable Class RecordAccessor
             ' Here the amount and double are 12 bytes each (50 to 62 to 74).
             posLineDouble = 62
             posLineInt = 74
+            lineStride = 78
         Else
             posLineFlag = 0
             posLineShort = 4
@@ -2846,8 +2860,9 @@ Public NotInheritable Class RecordAccessor
             posLineLabel = 24
             posLineText = 34
             posLineAmount = 50
-            posLineDouble = 62
-            posLineInt = 74
+            posLineDouble = 58
+            posLineInt = 66
+            lineStride = 70
         End If
         ' rateStride equals the amount width of the band: 20 bytes from version 19, 12 from 13,
         ' and 8 below 13.

@@ -43,4 +43,38 @@ Public Class RecordAccessorTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Line 2 lies one line size after line 1 (70, 94 bytes) with its double and integer after
+    ''' amounts of the layout's width (8, 20 bytes), and Text16, Text06 and Caption keep to their
+    ''' slots without touching Key, Text07 or Active.
+    ''' </summary>
+    <Fact>
+    Public Sub LinesAndTextsKeepToTheirSlots()
+        For Each version As Double In {9.0, 11.0, 19.0}
+            Dim name As String = NewFolder() & "journal.dat"
+            CreateFile(name, 6700, version, Segment(0, 0, 1, IntegerKey))
+            Dim file As New CacheLookup
+            Dim record As New RecordAccessor
+            Assert.Equal(0S, file.Open(name, 0))
+            Assert.True(record.TrySelectRecord(file.FileHandle()))
+            record.Key = "K1"
+            record.Text07 = "T7"
+            record.Active = True
+            record.Text16 = "abc"
+            record.Text06 = "T6"
+            record.Caption = "C1"
+            Assert.Equal("K1", record.Key)
+            Assert.Equal("T7", record.Text07)
+            Assert.True(record.Active)
+            If version >= 11.0 Then
+                record.DoubleAtIndex(2) = 2.5
+                record.IntAtIndex(2) = 3
+                Dim line2 As Integer = If(version >= 19.0, 5855 + 94, 5665 + 70)
+                Assert.Equal(2.5, RecordStore.GetDouble(file.FileHandle(), line2 + If(version >= 19.0, 70, 58)))
+                Assert.Equal(3, RecordStore.GetInteger(file.FileHandle(), line2 + If(version >= 19.0, 90, 66)))
+            End If
+            file.Close()
+        Next
+    End Sub
+
 End Class
