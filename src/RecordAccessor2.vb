@@ -670,7 +670,7 @@ Public NotInheritable Class RecordAccessor2
             readOnlyOffset = 74
             visibleOffset = 75
             selectedOffset = 76
-            checkedOffset = 77
+            checkedOffset = 78
             flagArrayOffset = 80
             enabledOffset = 95
             dateColumnOffset = 96

@@ -41,12 +41,15 @@ Public Class RecordClassTests
                     record.SetDateColumn(41) = #1/31/2024#
                     record.PrimaryCode = "A100"
                     record.SecondaryKey = "K200"
+                    record.SetSelected = True
                 End Sub)
             Assert.Equal(#1/1/2024#, record.SetTimeColumn(41))
             Assert.Equal(#1/31/2024#, record.SetDateColumn(41))
             Assert.Equal(#1/31/2024#, RecordStore.GetDate(file.FileHandle(), If(version >= 16, 96, 446) + 41 * 8 + 4))
             Assert.Equal("A100", record.PrimaryCode)
             Assert.Equal("K200", record.SecondaryKey)
+            Assert.True(record.SetSelected)
+            Assert.False(record.SetChecked)
             file.Close()
         Next
     End Sub
