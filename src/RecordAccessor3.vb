@@ -80,9 +80,9 @@ Public NotInheritable Class RecordAccessor3
             RecordStore.SetDouble(vCurr, pStrt + i * pDspl, 0)
         Next
         For i = 0 To 14
-            RecordStore.SetDouble(vCurr, (pGrup + pColB) + i * pDspl, 0)
-            RecordStore.SetDouble(vCurr, (pGrup + pColA) + i * pDspl, 0)
-            RecordStore.SetDouble(vCurr, (pGrup + pColC) + i * pDspl, 0)
+            RecordStore.SetDouble(vCurr, (pGrup + pColB) + (3S * i) * pDspl, 0)
+            RecordStore.SetDouble(vCurr, (pGrup + pColA) + (3S * i) * pDspl, 0)
+            RecordStore.SetDouble(vCurr, (pGrup + pColC) + (3S * i) * pDspl, 0)
         Next
         Return 0
     End Function
@@ -349,12 +349,12 @@ Public NotInheritable Class RecordAccessor3
                 Return 0
             End If
             Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-            Return RecordStore.GetDouble(vCurr, (pGrup + pColB) + p * pDspl)
+            Return RecordStore.GetDouble(vCurr, (pGrup + pColB) + (3S * p) * pDspl)
         End Get
         Set(ByVal value As Double)
             If pGrup >= 0 Then
                 Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-                RecordStore.SetDouble(vCurr, (pGrup + pColB) + p * pDspl, value)
+                RecordStore.SetDouble(vCurr, (pGrup + pColB) + (3S * p) * pDspl, value)
             End If
         End Set
     End Property
@@ -365,12 +365,12 @@ Public NotInheritable Class RecordAccessor3
                 Return 0
             End If
             Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-            Return RecordStore.GetDouble(vCurr, (pGrup + pColA) + p * pDspl)
+            Return RecordStore.GetDouble(vCurr, (pGrup + pColA) + (3S * p) * pDspl)
         End Get
         Set(ByVal value As Double)
             If pGrup >= 0 Then
                 Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-                RecordStore.SetDouble(vCurr, (pGrup + pColA) + p * pDspl, value)
+                RecordStore.SetDouble(vCurr, (pGrup + pColA) + (3S * p) * pDspl, value)
             End If
         End Set
     End Property
@@ -379,14 +379,14 @@ Public NotInheritable Class RecordAccessor3
         Get
             If pGrup >= 0 Then
                 Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-                Return RecordStore.GetDouble(vCurr, (pGrup + pColC) + p * pDspl)
+                Return RecordStore.GetDouble(vCurr, (pGrup + pColC) + (3S * p) * pDspl)
             End If
             Return 0
         End Get
         Set(ByVal value As Double)
             If pGrup >= 0 Then
                 Dim p As Short = RecordStore.MapIndex(0, 14, perd)
-                RecordStore.SetDouble(vCurr, (pGrup + pColC) + p * pDspl, value)
+                RecordStore.SetDouble(vCurr, (pGrup + pColC) + (3S * p) * pDspl, value)
             End If
         End Set
     End Property

@@ -65,10 +65,15 @@ Public Class RecordClassTests
                     record.TotalValue(41) = 1.5
                     record.PeriodValue(41) = 2.25
                     record.PrimaryValue(41) = 3.75
+                    record.GroupRate(1) = 4.5
+                    record.GroupValue(0) = 5.5
                 End Sub)
             Assert.Equal(1.5, record.TotalValue(41))
             Assert.Equal(2.25, record.PeriodValue(41))
             Assert.Equal(3.75, record.PrimaryValue(41))
+            ' Group columns exist from version 16; each group is three columns wide.
+            Assert.Equal(If(version >= 16, 4.5, 0.0), record.GroupRate(1))
+            Assert.Equal(If(version >= 16, 5.5, 0.0), record.GroupValue(0))
             Assert.Equal(3.75, RecordStore.GetDouble(file.FileHandle(), If(version >= 19, 70 + 40 + 41 * 60, 70 + 24 + 41 * 36)))
             file.Close()
         Next
