@@ -416,6 +416,7 @@ Friend Module TableSyncer
             targetRecord = Nothing
             targetFile.Close()
             targetFile = Nothing
+            templateFile.Close()
         Else
             targetFile = Nothing
             MsgBox(StringTable.GetString(1208420205) & CStr(res))

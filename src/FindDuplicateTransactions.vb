@@ -82,11 +82,11 @@ Module ConsistencyChecker
 
         status = viewTable.GetFirst(0, 0)
         While status <> server.StatusEndOfFile
+            removeRecord = False
             ' A read error is counted and the loop goes on with GetNext instead of stopping.
             If status <> server.StatusOk Then
                 errorCount = errorCount + 1
             Else
-                removeRecord = False
                 'to find the linked records
                 slotTable.SetKey(view.Priority, 0)
                 ' The summary lookup runs only when the slot lookup found a match, so one view

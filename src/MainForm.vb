@@ -147,10 +147,10 @@ Public NotInheritable Class MainForm
 
         Try
 
-            Call RecordLoader.LoadRecords(lError, iError)
+            Dim loaded As Boolean = RecordLoader.LoadRecords(lError, iError)
 
-            ' A warning count of zero means the load succeeded.
-            If iError = 0 Then
+            ' A load that did not fail and counted no warnings succeeded.
+            If loaded And iError = 0 Then
                 Me.StatusLabel.ForeColor = System.Drawing.Color.DarkGreen
                 Me.StatusLabel.Text = "Job Completed successfully"
 

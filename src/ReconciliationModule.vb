@@ -65,7 +65,13 @@ Module ReconciliationModule
       ElseIf GLAudTable.JournalType() = 3 Or GLAudTable.JournalType() = 4 Or (GLAudTable.JournalType() = 3 And GLAudTable.Balance() = 2) Or (GLAudTable.JournalType() = 4 And GLAudTable.Balance() = 3) Then
         ' Journal types 9 and 12 are never listed or checked.
         If Not (GLAudTable.JournalType() = 9 Or GLAudTable.JournalType() = 12) Then
-          dt.Rows.Add(GLAudTable.JournalType(), GLAudTable.DocumentKey(), GLAudTable.Description(), GLAudTable.Balance(), 0D)
+          ' Key 1 reads the rows of one journal together; a later row of the same journal adds its
+          ' amount to the journal's row, which its analysis entries are compared with.
+          If dt.Rows.Count > 0 AndAlso CInt(dt.Rows(dt.Rows.Count - 1).Item("JournalNr")) = GLAudTable.DocumentKey() Then
+            dt.Rows(dt.Rows.Count - 1).Item("GLAlloc") = CDbl(dt.Rows(dt.Rows.Count - 1).Item("GLAlloc")) + GLAudTable.Balance()
+          Else
+            dt.Rows.Add(GLAudTable.JournalType(), GLAudTable.DocumentKey(), GLAudTable.Description(), GLAudTable.Balance(), 0D)
+          End If
         End If
 
       End If
@@ -84,8 +90,7 @@ Module ReconciliationModule
           And (GLAnalTable.AllocationType() = 0 Or GLAnalTable.AllocationType() = 5 Or GLAnalTable.AllocationType() = 6) Then
         Dim tmpJournaNr = GLAnalTable.DocumentKey()
         ' The row is looked up only when the journal number changes, so consecutive entries of one
-        ' journal reuse the last match. Only the first row with that journal number receives
-        ' amounts.
+        ' journal reuse the last match. Each journal number has one row.
         If (Not currJournaNr = tmpJournaNr) Then
           For index = 0 To dt.Rows.Count - 1
             If CInt(dt.Rows(index).Item("JournalNr")) = tmpJournaNr Then
@@ -126,9 +131,9 @@ Module ReconciliationModule
           header.Seek(CInt(row.Item("JournalNr").ToString()), 0)
           abt = header.ReadForUpdate(1, 0)
           If abt = statusCodes.SuccessCode() Then
-            ' Setting the ledger amount to the negated analysis total makes the check above come
-            ' out zero.
-            GLAudTable.Balance = -CDbl(row.Item("GLAnal"))
+            ' Taking the difference off the journal's first ledger amount makes the check above
+            ' come out zero; a journal of one row gets the negated analysis total.
+            GLAudTable.Balance = GLAudTable.Balance() - CDbl(row.Item("GLAlloc")) - CDbl(row.Item("GLAnal"))
 
             abt = header.Update(1, 0)
             If abt = statusCodes.SuccessCode() Then

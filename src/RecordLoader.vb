@@ -149,14 +149,15 @@ Friend Module RecordLoader
         entry = Nothing
 
 
-' The early exits and the normal path all end here and return True.
+' The early exits and the normal path all end here. They return False when the journal file
+' failed to open or a read failed, so the last status is neither success nor end of file.
 computeDownExit:
 
+        LoadRecords = (result = errorCodes.NoError() Or result = errorCodes.EndOfFile())
         entryFile = Nothing
         errorCodes = Nothing
         fileNames = Nothing
 
-        LoadRecords = True
 
 
     End Function

@@ -122,7 +122,8 @@ Public NotInheritable Class ReportWriter
         filePath = folder & StringTable.GetString(1208429051) & reportName & StringTable.GetString(1208418838)
 
         ' The plain name is used when it is free; otherwise numbered names are tried from 2 up to
-        ' 100, and the first free one is taken.
+        ' 100, and the first free one is taken. When none is free, no file is opened and this
+        ' throws.
         If Not IO.File.Exists(GetFilePath()) Then
             Try
                 writer = IO.File.CreateText(filePath)
@@ -144,9 +145,11 @@ Public NotInheritable Class ReportWriter
                         filePath = String.Empty
                         Throw New Exception(StringTable.GetString(1208419812) & ex.Message)
                     End Try
-                    Exit While
+                    Exit Sub
                 End If
             End While
+            filePath = String.Empty
+            Throw New Exception(StringTable.GetString(1208419812) & reportName)
         End If
 
     End Sub

@@ -47,6 +47,13 @@ Public Class MainFormJobsTests
         End Using
         Assert.StartsWith(SampleJournalData.OutOfPeriodCount & " Warning(s)", main.StatusLabel.Text)
         Assert.True(main.RunButton.Enabled)
+        ' Without the journal file the load shows its error and does not report success.
+        File.Delete(SampleCompany.NamedFile(New ComClassExports.SecondaryComServer().JournalFileName()))
+        Using dialogs As New DialogDriver
+            main.RunButton.PerformClick()
+            Assert.Single(dialogs.Messages)
+        End Using
+        Assert.NotEqual("Job Completed successfully", main.StatusLabel.Text)
     End Sub
 
     <Fact>

@@ -66,6 +66,7 @@ Public Class PassesATests
     Public Sub ReconcileOpenItemsSetsTheLedgerAmountToTheNegatedAnalysis()
         Assert.Equal({2, 2, 0}, CheckRepairCheck(AddressOf ReconciliationModule.ReconcileOpenItems))
         Assert.Contains("Journal Nr: 2902", Report())
+        ' Journal 2902 has two ledger rows: its first takes the difference (-250 - 10).
         Assert.Equal(-240.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2902, Function(r) r.Balance))
         Assert.Equal(0.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2903, Function(r) r.Balance))
         Assert.Equal(60.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2904, Function(r) r.Balance))
@@ -109,6 +110,15 @@ Public Class PassesATests
             form.PassList.SelectedItem = "WriteBalanceReport"
             form.RepairButton.PerformClick()
             Assert.Equal("WriteBalanceReport: " & StringTable.GetString(1208424465) & "12", form.ResultLabel.Text)
+            ' With the report's plain name and its numbered names up to 100 taken, the pass stops
+            ' with the writer's error.
+            For i As Integer = 1 To 100
+                Call New ReportWriter(StringTable.GetString(1208446680), String.Empty).Close()
+            Next
+            form.ReportCheckBox.Checked = True
+            form.PassList.SelectedItem = "ScanSlots"
+            form.CheckButton.PerformClick()
+            Assert.Equal("ScanSlots: " & StringTable.GetString(1208419812) & StringTable.GetString(1208446680), form.ResultLabel.Text)
             Assert.Empty(dialogs.Messages)
         End Using
     End Sub

@@ -122,6 +122,9 @@ Public Class PassesCTests
         Assert.Equal(31.0, target.Rate)
         Assert.Equal("TEMPLATE", target.Subtitle)
         targets.Close()
+        ' The pass closed the template file: once gone from disk, it cannot be opened again.
+        File.Delete(SampleCompany.TableFile(1208424404))
+        Assert.Equal(12S, targets.Open(SampleCompany.TableFile(1208424404), -2))
     End Sub
 
     <Fact>

@@ -83,8 +83,8 @@ Public Module SamplePassesA
 
     ''' <summary>
     ''' Ledger amounts and their analysis lines: 2901 matches (-250 against 250); 2902 does not
-    ''' (-250 against 240); 2903 has no analysis; 2904 matches a cash-management line, which counts
-    ''' with the opposite sign.
+    ''' (-250 and a second row of -50 against 240 and 50); 2903 has no analysis; 2904 matches a
+    ''' cash-management line, which counts with the opposite sign.
     ''' </summary>
     Private Sub AddOpenItems(ByVal transName As String, ByVal analysisName As String)
         Dim trans As CacheLookup = SampleCompany.OpenData(transName)
@@ -97,11 +97,17 @@ Public Module SamplePassesA
             item.Balance = balances(i)
             Save(trans)
         Next
+        Dim second As RecordAccessor = NewHeader(trans, 4, 1, 2902, "TR-2902")
+        second.Sequence = 2905
+        second.Balance = -50
+        Save(trans)
         NewLine(analysis, 2901, 1, 250).ModuleType = 1
         Save(analysis)
         Dim line As EntryReader = NewLine(analysis, 2902, 1, 240)
         line.ModuleType = 2
         line.AllocationType = 5
+        Save(analysis)
+        NewLine(analysis, 2902, 2, 50).ModuleType = 1
         Save(analysis)
         line = NewLine(analysis, 2904, 1, 60)
         line.ModuleType = 3
