@@ -37,6 +37,7 @@ Friend Module ChangeVerifier
 
         rCode = aLookL.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & aNames.LookupFileName(), -2)
         If rCode <> R.edrvSuccess() Then
+            aMainL.Close()
             aMainL = Nothing
             aLookL = Nothing
             Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(rCode))

@@ -47,6 +47,7 @@ Friend Module RecordImporter
         If (res <> keyReference.StatusOk()) Then
             Dim message As String = StringTable.GetString(1208419858) & fileNames.CodeFileName() & StringTable.GetString(1208424956) & CStr(res)
             recordCopy = Nothing
+            recordCollection.Close()
             recordCollection = Nothing
             fileNames = Nothing
             keyReference = Nothing
@@ -341,6 +342,7 @@ Friend Module TableSyncer
             If res <> 0 Then
                 MsgBox(StringTable.GetString(1208418448) & CStr(res))
                 templateFile = Nothing
+                targetFile.Close()
                 targetFile = Nothing
                 Return 0
             End If

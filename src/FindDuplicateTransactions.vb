@@ -200,6 +200,7 @@ Module RecordReconciler
 
         status = viewTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.RecordViewTable, 0)
         If status <> server.StatusOk Then
+            summaryTable.Close()
             summaryTable = Nothing
             viewTable = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208425444) & CStr(status))

@@ -126,7 +126,10 @@ Module RecordImporter2
 
         ' With nothing collected no posting query is opened and no summary is written.
         If transactions.Rows.Count = 0 Then
-            If Options.WriteReport Then writer = Nothing
+            If Options.WriteReport Then
+                writer.Close()
+                writer = Nothing
+            End If
             Return 0
         End If
 
@@ -141,7 +144,9 @@ Module RecordImporter2
             If status <> 0 Then
                 MsgBox("VIEW ERROR - cp_AnalyzeApPayments_CheckRevRunNo " & CStr(status))
                 runLookup = Nothing
+                postingLookup.Close()
                 postingLookup = Nothing
+                If Options.WriteReport Then writer.Close()
                 Return 0
             End If
             ' The run values are read once here and reused for every adjustment created below.
@@ -201,6 +206,7 @@ Module RecordImporter2
             slot = Nothing
             postingLookup.Close()
             postingLookup = Nothing
+            runLookup.Close()
         Else
             postingLookup = Nothing
             MsgBox("SELECT ERROR - cp_AnalyzeApPayments_CreateRevPosting " & CStr(status))

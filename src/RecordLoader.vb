@@ -139,6 +139,7 @@ Friend Module RecordLoader
             ' cleanup.
             If result <> errorCodes.NoError() And result <> errorCodes.EndOfFile() Then
                 MsgBox(StringTable.GetString(1208419239))
+                entryFile.Close()
                 GoTo computeDownExit
             End If
 

@@ -86,13 +86,15 @@ Friend Module RecordProcessor
                         End If
                     End If
 
-                    ' A failed update is counted neither as fixed nor as an error.
+                    ' A failed update is counted as an error, not as fixed.
                     If fixErrors Then
                         Dim linkNumber As Integer = detail.EntryId()
                         entry.LinkNumber = linkNumber
                         result = entryFile.Update(7, 0)
                         If result = errorCodes.NoError() Then
                             fixedCount += 1
+                        Else
+                            errorCount += 1
                         End If
                     Else
                         ' Without fixErrors, fixedCount counts only entries that could be

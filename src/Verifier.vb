@@ -41,6 +41,7 @@ Module Verifier
         If status <> codes.StatusOk() Then
             'Error
 
+            balanceFile.CloseFile()
             balanceFile = Nothing
             historyFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420251) + CStr(status))
@@ -114,6 +115,9 @@ Module Verifier
                         If historyRecord.Comment() = String.Empty Then
                             historyRecord.Comment = StringTable.GetString(1208422952)
                             status = historyFile.Update(0, 0)
+                            If status <> codes.StatusOk() Then
+                                errorCount += 1
+                            End If
                         End If
 
                         lastId += 1
@@ -218,6 +222,7 @@ Module Verifier
         status = historyFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
         If status <> codes.StatusOk() Then
             'Error
+            balanceFile.CloseFile()
             balanceFile = Nothing
             historyFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420205) + CStr(status))
@@ -260,6 +265,9 @@ Module Verifier
                         If historyRecord.Comment() = String.Empty Then
                             historyRecord.Comment = StringTable.GetString(1208422952)
                             status = historyFile.Update(0, 0)
+                            If status <> codes.StatusOk() Then
+                                errorCount += 1
+                            End If
                         End If
 
                         lastId += 1
