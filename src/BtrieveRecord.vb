@@ -645,6 +645,13 @@ Public NotInheritable Class BtrieveRecord
     ''' everything older. A field shared by several layouts has to be changed in each branch.
     ''' </summary>
     Private Sub SetOffsets()
+        ' Notes (from version 26), Identifier (from 24.2), RunningCounter, KeyTwo and KeyOne (from
+        ' 21) get an offset only in the branch below that has them; older layouts keep these -1.
+        nNotes = -1
+        nRunningCounter = -1
+        nKeyTwo = -1
+        nKeyOne = -1
+        nIdentifier = -1
         If Major >= 21 Then
             nCategory = 0
             nMemo = 21
@@ -953,7 +960,7 @@ Public NotInheritable Class BtrieveRecord
             nRecordName = 1429
             nNumber = 1455
             nDescription = 1459
-            nExtra = 1574
+            nExtra = 1524
             nFirstCount = -1
             nSecondCount = -1
             nThirdCount = -1

@@ -137,10 +137,13 @@ Public Class RecordClassTests
                     record.Category = "C1"
                     record.Number = 42
                     record.Comment = LongText
+                    record.Extra = "E1"
+                    record.Notes = "N1"
                 End Sub)
             Assert.Equal(42, record.Number)
             Assert.Equal(42, RecordStore.GetInteger(file.FileHandle(), If(version >= 19, 2290, 1455)))
             Assert.Equal(LongText.Substring(0, If(version >= 9, 39, 30)), record.Comment)
+            Assert.Equal("E1", RecordStore.GetString(file.FileHandle(), If(version >= 19, 2359, 1524), 256))
             file.Close()
         Next
     End Sub
