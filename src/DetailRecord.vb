@@ -552,7 +552,7 @@
             Return RecordStore.GetShort(CInt(_fileNum), _iDX_Mode)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Mode, CInt(value))
+            RecordStore.SetShort(CInt(_fileNum), _iDX_Mode, value)
         End Set
     End Property
 

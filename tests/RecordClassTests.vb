@@ -7,6 +7,20 @@ Public Class RecordClassTests
 
     Private Shared ReadOnly LongText As String = New String("x"c, 60)
 
+    <Fact>
+    Public Sub DetailRecordModeKeepsSlot()
+        Dim record As New DetailRecord
+        Dim file As CacheLookup = WriteAndRead(17.0, 1300, Segment(0, 0, 4, IntegerKey), Sub(h) record.Load(h),
+            Sub()
+                record.Heading()
+                record.Slot = 7
+                record.Mode = 3
+            End Sub)
+        Assert.Equal(3S, record.Mode)
+        Assert.Equal(7S, record.Slot)
+        file.Close()
+    End Sub
+
     ''' <summary>
     ''' Creates a file of the given version and record length with key 0 on one field, inserts one
     ''' record through a lookup (attach with its handle, then fill, which clears and sets the
