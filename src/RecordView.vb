@@ -706,7 +706,7 @@ Public NotInheritable Class RecordView
             Dim index As Short
             Dim count As Short = 0
             For index = 1 To 5
-                If RecordStore.ReadBoolean(recordIndex, CShort(labelOffset + (index - 1) * 18)) Then
+                If RecordStore.ReadBoolean(recordIndex, CShort(labelOffset + (index - 1) * 18 + 17)) Then
                     count += 1S
                 End If
             Next

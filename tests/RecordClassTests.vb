@@ -109,6 +109,9 @@ Public Class RecordClassTests
                     view.StringField4 = "owner"
                     view.StringField18 = "code"
                     view.SetTitle(10, "last title")
+                    view.SetFlag(1, True)
+                    view.SetFlag(2, True)
+                    view.SetLabel(3, "L3")
                 End Sub)
             Assert.Equal(11, view.IntegerField1)
             Assert.Equal(11, RecordStore.GetInteger(file.FileHandle(), If(version >= 21, 4167, 4163)))
@@ -119,6 +122,7 @@ Public Class RecordClassTests
             Assert.Equal("owner", view.StringField4)
             Assert.Equal("code", view.StringField18)
             Assert.Equal("last title", view.GetTitle(10))
+            Assert.Equal(2S, view.LabelCount)
             file.Close()
         Next
     End Sub
