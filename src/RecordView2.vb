@@ -229,8 +229,8 @@ Public NotInheritable Class RecordView2
     Private m_iSetWordOffset As Short
     Private m_iSetSize As Short
     ''' <summary>
-    ''' Size of one slot in the m_iFlagBlock area: 17 bytes below version 11 and 5 from 11. At
-    ''' version 16: 12033 + 20 * 5 = 12133, which is m_iCode10.
+    ''' Size of one slot in the m_iFlagBlock area: 16 bytes below version 9, 17 from 9 and 5 from
+    ''' 11. At version 16: 12033 + 20 * 5 = 12133, which is m_iCode10.
     ''' </summary>
     Private m_iFlagSize As Short
     ''' <summary>
@@ -961,9 +961,7 @@ Public NotInheritable Class RecordView2
             Else
                 line = RecordStore.CheckRange(0, 30, index)
             End If
-            If Me.m_dVersion >= 11 Then
-                RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset, value)
-            End If
+            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset, value)
         End If
     End Sub
 
@@ -1160,7 +1158,7 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 14 Then
             item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
         Else
-            item = CShort(RecordStore.CheckRange(0, 10, index) - 1)
+            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
         End If
         Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset)
     End Function
@@ -1171,7 +1169,7 @@ Public NotInheritable Class RecordView2
             If Me.m_dVersion < 14 Then
                 item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
             Else
-                item = CShort(RecordStore.CheckRange(0, 10, index) - 1)
+                item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
             End If
             RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset, value)
         End If
@@ -2830,7 +2828,7 @@ Public NotInheritable Class RecordView2
             Me.m_iFlag8 = 9189
             Me.m_iChoice1 = 9190
             Me.m_iFlag1 = 9192
-            ' From version 14 lines start right after Flag1 (9192 + 1), and 31 lines of 46 bytes
+            ' In every version lines start right after Flag1 (9192 + 1), and 31 lines of 46 bytes
             ' end at 10619, which is m_iItemBlock.
             Me.m_iLineBlock = 9193
             Me.m_iItemBlock = 10619
@@ -2898,7 +2896,7 @@ Public NotInheritable Class RecordView2
             Me.m_iFlag8 = 8984
             Me.m_iChoice1 = 8985
             Me.m_iFlag1 = 8987
-            Me.m_iLineBlock = 9034
+            Me.m_iLineBlock = 8988
             Me.m_iItemBlock = 10414
             Me.m_iText38 = 10874
             Me.m_iText37 = 10877
@@ -2964,7 +2962,7 @@ Public NotInheritable Class RecordView2
             Me.m_iFlag8 = 6068
             Me.m_iChoice1 = 6069
             Me.m_iFlag1 = 6071
-            Me.m_iLineBlock = 6104
+            Me.m_iLineBlock = 6072
             Me.m_iItemBlock = 7064
             Me.m_iText38 = 7384
             Me.m_iText37 = 7387
@@ -2983,7 +2981,7 @@ Public NotInheritable Class RecordView2
             Me.m_iText36 = 7443
             Me.m_iRateBlock = 7464
             Me.m_iTextBlock = 7624
-            Me.m_iFlag9 = 7929
+            Me.m_iFlag9 = 7829
             Me.m_iFlag5 = 7830
             Me.m_iFlagBlock = 7831
             Me.m_iCode10 = 7931
@@ -3029,7 +3027,7 @@ Public NotInheritable Class RecordView2
             Me.m_iFlag8 = 6048
             Me.m_iChoice1 = 6049
             Me.m_iFlag1 = 6051
-            Me.m_iLineBlock = 6108
+            Me.m_iLineBlock = 6052
             Me.m_iItemBlock = 7788
             Me.m_iText38 = 8348
             Me.m_iText37 = 8351
@@ -3099,7 +3097,7 @@ Public NotInheritable Class RecordView2
             Me.m_iFlag8 = 6039
             Me.m_iChoice1 = 6040
             Me.m_iFlag1 = 6042
-            Me.m_iLineBlock = 6099
+            Me.m_iLineBlock = 6043
             Me.m_iItemBlock = 7779
             Me.m_iText38 = 8339
             Me.m_iText37 = 8342
@@ -3234,8 +3232,10 @@ Public NotInheritable Class RecordView2
         ' The integer in each flag slot starts at byte 1, so GetNumberAt adds 1 to the slot start.
         If Me.m_dVersion >= 11 Then
             Me.m_iFlagSize = 5
-        Else
+        ElseIf Me.m_dVersion >= 9 Then
             Me.m_iFlagSize = 17
+        Else
+            Me.m_iFlagSize = 16
         End If
         ' Version 26 group widths: code 2 to 51 (49 bytes), note 51 to 76 (25), text 78 to 94
         ' (16), date 94 to 98, real 98 to 118 (20), and integer 118 to 122.

@@ -146,6 +146,31 @@ Public Class RecordClassTests
     End Sub
 
     <Fact>
+    Public Sub RecordView2KeepsLineItemAndFlagSlotsApart()
+        For Each version As Double In {8.0, 11.0, 14.0}
+            Dim row As New RecordView2
+            Dim file As CacheLookup = WriteAndRead(version, 20000, Segment(0, 21, 4, IntegerKey), Sub(h) row.SetFileNumber(h),
+                Sub()
+                    row.ClearFields()
+                    row.SetOptionAt(1, True)
+                    row.Amount26 = 2.5
+                    row.SetNumberAt(20, 5)
+                    row.Flag9 = True
+                    row.SetPairChoiceAt(1, 1, 5)
+                    row.SetChoiceAt(30, 1, 7)
+                    row.SetMarkAt(0, True)
+                End Sub)
+            Assert.True(row.GetOptionAt(1))
+            Assert.Equal(2.5, row.Amount26)
+            Assert.Equal(5, row.GetNumberAt(20))
+            Assert.Equal(CByte(5), row.GetPairChoiceAt(1, 1))
+            Assert.False(row.GetToggleAt(30))
+            Assert.True(row.GetMarkAt(0))
+            file.Close()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub BtrieveRecordMovesNumberAndNarrowsCommentBeforeVersion9()
         For Each version As Double In {8.0, 19.0}
             Dim record As New BtrieveRecord
