@@ -373,7 +373,7 @@ Public NotInheritable Class VersionedRecord
         End Get
         Set(ByVal value As Byte)
             Dim pos As Short = RecordStore.Clamp(1, dataSize, position) - 1S
-            RecordStore.SetShort(recordHandle, offData + pos, value)
+            RecordStore.PutByte(recordHandle, offData + pos, value)
         End Set
     End Property
 
@@ -515,7 +515,7 @@ Public NotInheritable Class VersionedRecord
             offIndex = 4817
             offTotal = 4821
             offOffset = 4825
-            offSlot = 4929
+            offSlot = 4829
             offActive = 4901
             offLabel = 4902
             offLabelCode = 4943
@@ -552,7 +552,7 @@ Public NotInheritable Class VersionedRecord
             offIndex = 4797
             offTotal = 4801
             offOffset = 4805
-            offSlot = 4909
+            offSlot = 4809
             offActive = 4881
             offLabel = 4882
             offLabelCode = 4923
@@ -602,7 +602,7 @@ Public NotInheritable Class VersionedRecord
             offData = 288
             dataSize = 2778
         ElseIf fileVersion >= 8 Then
-            ' Versions 8 to 10 lack Count, Index, Total, Offset, Ready and Length as well.
+            ' Versions 8 to 10 lack Count, Index, Total, Offset, Ready, Title and Length as well.
             offKind = 0
             offName = -1
             offHeader = -1
@@ -622,6 +622,7 @@ Public NotInheritable Class VersionedRecord
             offVisible = 202
             offLocked = 203
             offChecked = 204
+            offTitle = -1
             offDescription = 205
             offItem = 221
             offLength = -1

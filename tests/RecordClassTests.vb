@@ -220,6 +220,26 @@ Public Class RecordClassTests
     End Sub
 
     <Fact>
+    Public Sub VersionedRecordKeepsKindSlotsAndDataBytesApart()
+        For Each version As Double In {8.0, 13.0, 14.0}
+            Dim template As New VersionedRecord
+            Dim file As CacheLookup = WriteAndRead(version, 11600, Segment(0, 0, 2, IntegerKey), Sub(h) template.TrySelectRecord(h),
+                Sub()
+                    template.Clear()
+                    template.Kind = 2
+                    template.SlotText(4) = "S4"
+                    template.Title = "T1"
+                    template.DataByte(2) = 7
+                    template.DataByte(1) = 5
+                End Sub)
+            Assert.Equal(2S, template.Kind)
+            Assert.Equal("S4", template.SlotText(4))
+            Assert.Equal(7, template.DataByte(2))
+            file.Close()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SlotRecordMovesHistoryFieldsAtVersion19()
         For Each version As Double In {18.0, 19.0}
             Dim slot As New SlotRecord
