@@ -940,6 +940,12 @@ Public NotInheritable Class SlotRecord
     Private Sub Rebase()
         ' level marks here are used to identify which fields were added or removed from
         ' one version to the next
+        ' Token, Description, Primary and Secondary have no place below level 21; from 21 on the
+        ' first branch sets them.
+        tokenPos = -1
+        descriptionPos = -1
+        primaryPos = -1
+        secondaryPos = -1
         If versionLevel >= 21.0 Then
             nicknamePos = 0
             shortCodePos = 21
@@ -1038,6 +1044,10 @@ Public NotInheritable Class SlotRecord
                 ' levels 23 to 25.
                 primaryPos = 3178
                 secondaryPos = 3194
+                zonePos = -1
+                originPos = -1
+                extraPos = -1
+                depthPos = -1
             End If
         ElseIf versionLevel >= 19.0 Then
             ' Levels 19 and 20 share level 21's layout up to scorePos, with Number fields 20 wide.
@@ -1353,7 +1363,7 @@ Public NotInheritable Class SlotRecord
             extraPos = 2764
             headerPos = 2785
             depthPos = 2806
-            isCompletedPos = 2806
+            isCompletedPos = 2808
             stagePos = 2809
             signaturePos = 2811
             priorityPos = 2876
@@ -1376,6 +1386,7 @@ Public NotInheritable Class SlotRecord
                 footerPos = -1
             End If
             notesPos = -1
+            remarkPos = -1
             createdPos = -1
             levelPos = -1
             commentPos = -1
@@ -1385,6 +1396,7 @@ Public NotInheritable Class SlotRecord
             statusPos = -1
             indexPos = -1
             groupPos = -1
+            pathPos = -1
             tierPos = -1
             slotPos = -1
             originPos = -1
@@ -1435,7 +1447,7 @@ Public NotInheritable Class SlotRecord
             priorityPos = 2786
             ' Body exists only from level 8.
             If versionLevel >= 8.0 Then
-                bodyPos = 2880
+                bodyPos = 2790
             Else
                 bodyPos = -1
             End If
@@ -1444,6 +1456,7 @@ Public NotInheritable Class SlotRecord
             titlePos = -1
             detailPos = -1
             notesPos = -1
+            remarkPos = -1
             createdPos = -1
             createdPos = -1
             levelPos = -1
@@ -1454,6 +1467,7 @@ Public NotInheritable Class SlotRecord
             statusPos = -1
             indexPos = -1
             groupPos = -1
+            pathPos = -1
             tierPos = -1
             slotPos = -1
             originPos = -1

@@ -266,6 +266,29 @@ Public Class RecordClassTests
     End Sub
 
     <Fact>
+    Public Sub SlotRecordKeepsNicknameDepthAndBodyAtEveryLevel()
+        For Each version As Double In {8.0, 9.0, 19.0, 26.0}
+            Dim slot As New SlotRecord
+            Dim file As CacheLookup = WriteAndRead(version, 3300, Segment(0, 0, 21, TextKey), Sub(h) slot.Open(h),
+                Sub()
+                    slot.CreateNew()
+                    slot.Nickname = "N1"
+                    slot.Depth = 300
+                    slot.IsCompleted = True
+                    slot.Body = "B1"
+                    slot.Path = "P1"
+                    slot.Remark = "R1"
+                    slot.Zone = "Z1"
+                    slot.Description = "D1"
+                End Sub)
+            Assert.Equal("N1", slot.Nickname)
+            Assert.Equal(If(version < 11, 300S, 0S), slot.Depth)
+            Assert.Equal("B1", RecordStore.GetString(file.FileHandle(), If(version >= 19, 2359, If(version >= 9, 2880, 2790)), 256))
+            file.Close()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SummaryRecordWidensCommentAndNoteFromVersion26()
         For Each version As Double In {19.0, 26.0}
             Dim summary As New SummaryRecord
