@@ -144,7 +144,7 @@ Public Class FolderBrowserForm
         ' Fill the root node with folders below it here.
 
         PopulateChildLevels(DirToPopulate, RootNode)
-        tvFolders.Nodes(0).FirstNode.EnsureVisible()
+        If Not tvFolders.Nodes(0).FirstNode Is Nothing Then tvFolders.Nodes(0).FirstNode.EnsureVisible()
 
         ' DB mode needs the path file, the company file and ATU.mdb together. Failure to delete
         ' ATU.mdb is ignored.
@@ -197,7 +197,7 @@ Public Class FolderBrowserForm
                         If nCurLevel < nLastDir Then
                             ' expand the treenode
                             tnCurParent.Expand()
-                            tnCurParent.FirstNode.EnsureVisible()
+                            If Not tnCurParent.FirstNode Is Nothing Then tnCurParent.FirstNode.EnsureVisible()
                         End If
 
                         ' We found it, no need to keep looking, so exit the loop
@@ -404,18 +404,22 @@ Public Class FolderBrowserForm
                                             End If
                                             Exit For
                                         Next
+                                        RegKey3.Close()
 
                                     End If
                                 Next
+                                RegKey2.Close()
 
                             End If
                         Next
+                        RegKeyCur.Close()
                     End If
                 Catch
                     'do nothing
                 End Try
             End If
         Next
+        RegKey.Close()
 
 
         Return sCoLoc
@@ -502,7 +506,7 @@ Public Class FolderBrowserForm
         Dim File As FileInfo
 
         Dim files As FileInfo()
-        Dim dirs As DirectoryInfo()
+        Dim dirs As DirectoryInfo() = {}
 
         Dim nFiles As Integer = 0
         Dim oDatasource As CacheLookup
@@ -520,7 +524,12 @@ Public Class FolderBrowserForm
 
         Dim DirToPopulate As New DirectoryInfo(strAccessDir)
 
-        dirs = DirToPopulate.GetDirectories()
+        ' A folder that cannot be listed, such as one the user may not read, shows no companies.
+        Try
+            dirs = DirToPopulate.GetDirectories()
+        Catch
+            'Do Nothing
+        End Try
 
         For Each Directory In dirs
             'Find the Rvg file in the directory

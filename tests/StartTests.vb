@@ -86,6 +86,32 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub SelectingAFolderThatCannotBeListedRestoresTheCursor()
+        Dim parent As String = NewFolder()
+        IO.Directory.CreateDirectory(parent & "gone")
+        SaveCompany(String.Empty, String.Empty, String.Empty)
+        Dim cursorShown As Cursor
+        Using dialogs As New DialogDriver
+            dialogs.Answer(Of FolderBrowserForm)(
+                Sub(browser)
+                    Try
+                        OpenFolder(browser, parent & "gone")
+                        Dim gone As TreeNode = browser.tvFolders.SelectedNode
+                        IO.Directory.Delete(parent & "gone")
+                        browser.tvFolders.SelectedNode = gone.Parent
+                        browser.tvFolders.SelectedNode = gone
+                        cursorShown = browser.Cursor
+                    Finally
+                        browser.btnBack.PerformClick()
+                    End Try
+                End Sub)
+            Using main As New MainForm
+            End Using
+        End Using
+        Assert.Equal(Cursors.Default, cursorShown)
+    End Sub
+
+    <Fact>
     Public Sub TheSearchListsAFolderHoldingTheSample()
         Dim parent As String = NewFolder()
         SampleCompany.Make(parent & "found" & IO.Path.DirectorySeparatorChar & "company")
