@@ -163,8 +163,8 @@ Friend NotInheritable Class ScanForm
             Else
                 order = SortOrder.Ascending
             End If
-            ' Drops the two-character "? " prefix from the previously sorted header before the new
-            ' one is marked, so the prefix must stay exactly two characters long.
+            ' Drops the two-character "? " or "v " prefix from the previously sorted header before
+            ' the new one is marked, so each prefix must stay exactly two characters long.
             sortColumn.Text = sortColumn.Text.Substring(2)
         End If
 
@@ -172,7 +172,7 @@ Friend NotInheritable Class ScanForm
         If order = SortOrder.Ascending Then
             sortColumn.Text = "? " & sortColumn.Text
         Else
-            sortColumn.Text = "? " & sortColumn.Text
+            sortColumn.Text = "v " & sortColumn.Text
         End If
         ResultsList.ListViewItemSorter = New ListViewItemComparer(e.Column, order)
         ResultsList.Sort()
@@ -606,7 +606,8 @@ Friend NotInheritable Class ScanForm
                         ElseIf f.Name.ToUpper = "TMP.WRI" Then
                             xc = CShort(xc + 1)
                         End If
-                    ElseIf Len(f.Name) = 10 Then
+                    End If
+                    If Len(f.Name) = 13 Then
                         If f.Name.ToUpper = "SIGNATURE.DAT" Then
                             Try
                                 f.Delete()

@@ -115,8 +115,10 @@ Public Class StartTests
     Public Sub TheSearchListsAFolderHoldingTheSample()
         Dim parent As String = NewFolder()
         SampleCompany.Make(parent & "found" & IO.Path.DirectorySeparatorChar & "company")
+        File.WriteAllText(parent & "found" & IO.Path.DirectorySeparatorChar & "SIGNATURE.DAT", "signature")
         Using search As New ScanForm
             search.GetType().GetMethod("SearchDirectory", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(search, {New DirectoryInfo(parent)})
+            Assert.False(File.Exists(parent & "found" & IO.Path.DirectorySeparatorChar & "SIGNATURE.DAT"))
             Dim row As ListViewItem = search.ResultsList.Items.Cast(Of ListViewItem)().Single()
             Assert.Equal(parent & "found" & IO.Path.DirectorySeparatorChar & "company", row.SubItems(1).Text)
             Assert.Equal(SampleCompany.CompanyName, row.SubItems(2).Text)
