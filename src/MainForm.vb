@@ -92,6 +92,8 @@ Public NotInheritable Class MainForm
             fBrowse = Nothing
             Exit Sub
         End If
+        ' A browse left without a company keeps the company displayed and its saved settings.
+        If fBrowse.Title = String.Empty Then Exit Sub
 
         SettingsModule.AppSettings.CompanyPath = fBrowse.DocumentFile
 

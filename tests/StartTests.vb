@@ -32,6 +32,13 @@ Public Class StartTests
             Assert.Equal("Accounts 2019", main.VersionLabel.Text)
             Assert.Equal("/data/saved", RecordStore.Path)
             Assert.True(main.RunButton.Enabled)
+            ' Leaving the browse of Select Company keeps the company shown and saved.
+            Using dialogs As New DialogDriver
+                dialogs.Answer(Of FolderBrowserForm)(Sub(browser) browser.btnBack.PerformClick())
+                main.RefreshMenuItem.PerformClick()
+            End Using
+            Assert.Equal("Saved Co", main.CompanyNameLabel.Text)
+            Assert.Equal("Saved Co", SettingsModule.AppSettings.CompanyName)
         End Using
     End Sub
 
