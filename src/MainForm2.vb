@@ -213,11 +213,10 @@ Public NotInheritable Class MainForm2
                 Next
             End While
 
-            ' No Clear comes before this insert, so any field not set below keeps what the buffer
-            ' last held from the reads above.
             If Not doc_key_err Then
 
                 ' add a jounal entry line to compensate for the total of the costs
+                entry.Clear()
                 entry.DocumentKey = header.DocumentKey
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
@@ -411,11 +410,10 @@ Public NotInheritable Class MainForm2
                 Next
             End While
 
-            ' No Clear comes before this insert, so any field not set below keeps what the buffer
-            ' last held from the reads above.
             If Not doc_key_err Then
 
                 ' add a jounal entry line to compensate for the total of the costs
+                entry.Clear()
                 entry.DocumentKey = header.DocumentKey
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
@@ -895,6 +893,7 @@ Public NotInheritable Class MainForm2
             If Not doc_key_err Then
 
                 ' add a jounal entry line to compensate for the total of the costs
+                entry.Clear()
                 entry.DocumentKey = header.DocumentKey
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
@@ -1682,6 +1681,7 @@ Public NotInheritable Class MainForm2
             If Not doc_key_err Then
 
                 ' add a jounal entry line to compensate for the total of the costs
+                entry.Clear()
                 entry.DocumentKey = header.DocumentKey
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount

@@ -63,6 +63,26 @@ Public Class MaintenanceTests
     End Function
 
     ''' <summary>
+    ''' Item, quantity and text of each document's line 0 as "item quantity 'text'". A pass that adds
+    ''' line 0 builds it from the header alone, so these read "0 0 ''".
+    ''' </summary>
+    Private Shared Function LineZeroRest(ByVal fileName As String, ByVal ParamArray documentKeys As Integer()) As List(Of String)
+        Dim result As New List(Of String)
+        Dim file As New CacheLookup
+        Assert.Equal(0S, file.Open(fileName, -2))
+        Dim entry As New EntryReader
+        entry.Attach(file.FileHandle())
+        For Each documentKey As Integer In documentKeys
+            file.SetKey(documentKey, 0)
+            file.SetKey(0S, 4)
+            Assert.Equal(0S, file.SeekEqual(1))
+            result.Add(FormattableString.Invariant($"{entry.ItemId} {entry.Quantity} '{entry.Description}'"))
+        Next
+        file.Close()
+        Return result
+    End Function
+
+    ''' <summary>
     ''' The line file of the journal type 1-4 documents (the header and detail files of the
     ''' file-name members).
     ''' </summary>
@@ -121,6 +141,7 @@ Public Class MaintenanceTests
         Assert.Equal({"0 40 1100 0", "1 -30 4000 0", "2 -10 1900 0"}, DocumentLines(DetailFile(), 1003))
         Assert.Equal({"0 70 1100 2", "1 -70 4000 0"}, DocumentLines(DetailFile(), 1004))
         Assert.Equal({"1 -70 4000 0", "2 -5 4000 0"}, DocumentLines(DetailFile(), 1101))
+        Assert.Equal({"0 0 ''", "0 0 ''"}, LineZeroRest(DetailFile(), 1001, 1004))
     End Sub
 
     <Fact>
@@ -128,6 +149,7 @@ Public Class MaintenanceTests
         PressTwice(Function(f) f.DetailReportButton, {Message(1208464400, 2)}, {Message(1208464442)}, DetailFile(), 1101, 1102)
         Assert.Equal({"0 80 1100 5", "1 -70 4000 0", "2 -5 4000 0", "3 -5 1900 0"}, DocumentLines(DetailFile(), 1101))
         Assert.Equal({"0 30 1100 0", "1 -30 4000 0"}, DocumentLines(DetailFile(), 1102))
+        Assert.Equal({"0 0 ''"}, LineZeroRest(DetailFile(), 1101))
     End Sub
 
     <Fact>
@@ -158,6 +180,7 @@ Public Class MaintenanceTests
         PressTwice(Function(f) f.AuditReportButton, {Message(1208464400, 8)}, {Message(1208464442)}, DetailFile(), 2201, 2202)
         Assert.Equal({"0 -50 1200 9", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 50 1200 9"}, DocumentLines(DetailFile(), 2201))
         Assert.Equal({"0 -4 1200 9", "1 -20 5100 0", "1 10 4310 10", "1 -20 4310 0", "2 34 1200 9"}, DocumentLines(DetailFile(), 2202))
+        Assert.Equal({"0 0 ''", "0 0 ''"}, LineZeroRest(DetailFile(), 2201, 2202))
     End Sub
 
     <Fact>
@@ -170,6 +193,7 @@ Public Class MaintenanceTests
     Public Sub RecalculateItemServiceCostsCompletesTheGroupAndBalancesTheDocument()
         PressTwice(Function(f) f.ExtendedReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 2301)
         Assert.Equal({"0 -20 1200 2", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 20 1200 16"}, DocumentLines(DetailFile(), 2301))
+        Assert.Equal({"0 0 ''"}, LineZeroRest(DetailFile(), 2301))
     End Sub
 
     <Fact>

@@ -3,8 +3,9 @@
 ''' In the header and detail files of the file-name members: journal type 1
 ''' documents for "Remove Finance Charges" and journal type 2 documents for "Remove Frt - On All
 ''' Lines". In the files named by StringTable 1208447606 (headers) and 1208447666 (lines): journal
-''' type 0 documents for "Remove Prepayments". The faults are listed beside each document. And the
-''' setup record that every Maintenance pass reads first.
+''' type 0 documents for "Remove Prepayments". The faults are listed beside each document; every line
+''' carries a text of its own, which a line that a pass adds must not take over. And the setup
+''' record that every Maintenance pass reads first.
 ''' </summary>
 Public Module SampleMaintenanceA
 
@@ -105,6 +106,7 @@ Public Module SampleMaintenanceA
         entry.JournalType = journalType
         entry.Amount = amount
         entry.AccountId = If(lineNumber = 0, HeaderAccount, IncomeAccount)
+        entry.Description = "Line " & lineNumber & " of " & documentKey
         entry.IsActive = True
         entry.EntryDate = Posted
         entry.PostedDate = Posted
