@@ -1459,7 +1459,7 @@ Public NotInheritable Class MainForm2
                 End If
             End If
             If System.Math.Abs(total) > 0.00001 Then
-                If total = adjustAmount Then
+                If System.Math.Abs(total - adjustAmount) < 0.00001 Then
                     detailFile.SetKey(header.DocumentKey, 0S)
                     detailFile.SetKey(0S, 4S)
                     status = detailFile.SeekEqual(1S, 0S)

@@ -164,14 +164,14 @@ Public Class MaintenanceTests
         PressTwice(Function(f) f.SummaryReportButton, {Message(1208465285, 3), Message(1208465120, 1)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2001, 2002, 2003)
         Assert.Equal({"0 -80 1200 27", "1 100 4000 0", "2 0 4000 0", "3 -12.5 1900 27"}, DocumentLines(TableLines(), 2001))
         Assert.Equal({"0 -50 1200 28", "1 50 4000 0"}, DocumentLines(TableLines(), 2002))
-        Assert.Equal({"0 -105 1200 0", "1 100 4000 0", "2 5 4050 0"}, DocumentLines(TableLines(), 2003))
+        Assert.Equal({"0 -105.3 1200 0", "1 100.1 4000 0", "2 0.2 4000 0", "3 5 4050 0"}, DocumentLines(TableLines(), 2003))
         Dim headers As New CacheLookup
         Assert.Equal(0S, headers.Open(SampleCompany.TableFile(1208447606), -2))
         Dim header As New RecordAccessor
         header.TrySelectRecord(headers.FileHandle())
         headers.SetKey(2003, 0)
         Assert.Equal(0S, headers.SeekEqual(1))
-        Assert.Equal(-105.0, header.Amount)
+        Assert.Equal(-105.3, header.Amount)
         headers.Close()
     End Sub
 

@@ -25,11 +25,13 @@ Public Module SampleMaintenanceB
         ' Type 11 of document kind 8 that balances once line 0 is added.
         AddHeader(headers, 2002, 11, "DIS2002", String.Empty, -50, 8)
         AddLine(lines, 2002, 1, 11, 0, 50, 0, 0, 0, 0, 4000)
-        ' Type 11 with a line 0, off by the amount of its type 6 line.
-        AddHeader(headers, 2003, 11, "DIS2003", String.Empty, -100, 0)
-        AddLine(lines, 2003, 0, 11, 0, -100, 0, 0, 0, 0, 1200)
-        AddLine(lines, 2003, 1, 11, 0, 100, 0, 0, 0, 0, 4000)
-        AddLine(lines, 2003, 2, 11, 6, 5, 0, 0, 0, 0, 4050)
+        ' Type 11 with a line 0, off by the amount of its type 6 line; summed as Doubles, its lines
+        ' come to that amount less a residue of about 3E-15.
+        AddHeader(headers, 2003, 11, "DIS2003", String.Empty, -100.3, 0)
+        AddLine(lines, 2003, 0, 11, 0, -100.3, 0, 0, 0, 0, 1200)
+        AddLine(lines, 2003, 1, 11, 0, 100.1, 0, 0, 0, 0, 4000)
+        AddLine(lines, 2003, 2, 11, 0, 0.2, 0, 0, 0, 0, 4000)
+        AddLine(lines, 2003, 3, 11, 6, 5, 0, 0, 0, 0, 4050)
         ' Type 10 without a line 0, 10.00 off.
         AddHeader(headers, 2101, 10, "FRT2101", String.Empty, -30, 0)
         AddLine(lines, 2101, 1, 10, 0, 40, 0, 0, 0, 0, 4400)
