@@ -9,7 +9,7 @@ Partial Class MainForm2
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
-            If Not disposing Then
+            If disposing AndAlso _reportWriter IsNot Nothing Then
                 _reportWriter.GetFilePath()
                 _reportWriter.Close()
                 _reportWriter = Nothing

@@ -11,17 +11,20 @@ Public Class MaintenanceTests
 
     ''' <summary>
     ''' Opens Maintenance, presses one of its buttons, closes the window and returns the messages
-    ''' shown. The report, read into report, must be closed by then.
+    ''' shown; with no button, the window is disposed without being shown. The report, read into
+    ''' report, must be closed by then.
     ''' </summary>
     Private Function Press(ByVal button As Func(Of MainForm2, Button)) As List(Of String)
         Dim reportPath As String
         Using dialogs As New DialogDriver
             Using maintenance As New MainForm2
-                maintenance.Show()
                 Dim writer As ReportWriter = DirectCast(GetType(MainForm2).GetField("_reportWriter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(maintenance), ReportWriter)
                 reportPath = writer.GetFilePath()
-                button(maintenance).PerformClick()
-                maintenance.Close()
+                If button IsNot Nothing Then
+                    maintenance.Show()
+                    button(maintenance).PerformClick()
+                    maintenance.Close()
+                End If
             End Using
             Using closed As New FileStream(reportPath, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
                 report = New StreamReader(closed).ReadToEnd()
@@ -194,6 +197,11 @@ Public Class MaintenanceTests
         PressTwice(Function(f) f.ExtendedReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 2301)
         Assert.Equal({"0 -20 1200 2", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 20 1200 16"}, DocumentLines(DetailFile(), 2301))
         Assert.Equal({"0 0 ''"}, LineZeroRest(DetailFile(), 2301))
+    End Sub
+
+    <Fact>
+    Public Sub AWindowDisposedWithoutBeingShownClosesItsReport()
+        Assert.Empty(Press(Nothing))
     End Sub
 
     <Fact>
