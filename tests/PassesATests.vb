@@ -66,7 +66,7 @@ Public Class PassesATests
     Public Sub ReconcileOpenItemsSetsTheLedgerAmountToTheNegatedAnalysis()
         Assert.Equal({2, 2, 0}, CheckRepairCheck(AddressOf ReconciliationModule.ReconcileOpenItems))
         Assert.Contains("Journal Nr: 2902", Report())
-        ' Journal 2902 has two ledger rows: its first takes the difference (-250 - 10).
+        ' Journal 2902 has two ledger rows: its first takes the difference (-250 + 10).
         Assert.Equal(-240.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2902, Function(r) r.Balance))
         Assert.Equal(0.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2903, Function(r) r.Balance))
         Assert.Equal(60.0, Header(SampleCompany.NamedFile(names.GetTransFileName()), 2904, Function(r) r.Balance))
