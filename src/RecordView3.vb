@@ -5,30 +5,30 @@
 <ComClass("F354ABBD-584A-4b54-B5D8-4F9C670C0978", "44C280A7-94EF-468d-8721-60BAF44280ED", "A6E548C8-A3CB-48b5-BE1B-5B6728B564AB")>
 Public NotInheritable Class RecordView3 : Inherits RecordBase
 
-    Private FilePosition As Short
+    Private fileNumber As Short
     Private version As Double
-    Private fiCLDataFile As Short
-    Private fiCLClientNo As Short
-    Private fiCLServerName As Short
-    Private fiCLCoName As Short
-    Private fiCLCoAddr As Short
-    Private fiCLCoCity As Short
-    Private fiCLCoState As Short
-    Private fiCLCoPhoneNo As Short
-    Private fiCLAdmCommentExists As Short
-    Private fiCLUseFiscalYear As Short
-    Private fiCLDateEnd As Short
-    Private fiCLRestoreNo As Short
-    Private fiCLCoInvNo As Short
-    Private fiCLCoLogon As Short
-    Private fiCLRequestMgr As Short
-    Private fiCLDefaultCmd As Short
-    Private fiCLCoGLFiscalYear As Short
-    Private fiCLCoAcctNoUsed As Short
-    Private fiCLProvNum As Short
-    Private fiCLContact As Short
-    Private fiCLCoPostal As Short
-    Private fiCLCoPhoneNo2 As Short
+    Private flagsPosition As Short
+    Private titlePosition As Short
+    Private priorityPosition As Short
+    Private descriptionPosition As Short
+    Private codePosition As Short
+    Private labelPosition As Short
+    Private rankPosition As Short
+    Private aliasPosition As Short
+    Private visiblePosition As Short
+    Private enabledPosition As Short
+    Private tagPosition As Short
+    Private timestampPosition As Short
+    Private widthPosition As Short
+    Private unitPosition As Short
+    Private levelPosition As Short
+    Private pathPosition As Short
+    Private suffixPosition As Short
+    Private prefixPosition As Short
+    Private offsetPosition As Short
+    Private ownerPosition As Short
+    Private notePosition As Short
+    Private remarkPosition As Short
 
     Public Sub New()
         MyBase.New()
@@ -36,15 +36,15 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
     End Sub
 
     Public Function Activate(ByVal index As Short) As Boolean
-        FilePosition = index
+        fileNumber = index
         ' A negative index returns False before any field positions are set. Properties must only
         ' be used after a call that returns True.
-        If FilePosition < 0 Then
+        If fileNumber < 0 Then
             Return False
         End If
         ' The version must be read before SetFieldPositions, because the position of one field
         ' depends on it.
-        version = RecordStore.rDefn(FilePosition).version
+        version = RecordStore.rDefn(fileNumber).version
 
         SetFieldPositions()
 
@@ -53,124 +53,124 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
 
     Public Function OpenCheckIndex() As Short
         ' This always returns 0, whatever CheckIndex finds.
-        RecordStore.CheckIndex(FilePosition)
+        RecordStore.CheckIndex(fileNumber)
         Return 0
     End Function
 
     Public Property Flags() As Integer
         Get
-            Return RecordStore.GetLong(FilePosition, fiCLDataFile)
+            Return RecordStore.GetLong(fileNumber, flagsPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(FilePosition, fiCLDataFile, Value)
+            RecordStore.Put(fileNumber, flagsPosition, Value)
         End Set
     End Property
 
     Public Property Title() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLClientNo, 40)
+            Return RecordStore.GetString(fileNumber, titlePosition, 40)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLClientNo, Value, 40)
+            RecordStore.PutString(fileNumber, titlePosition, Value, 40)
         End Set
     End Property
 
     Public Property Priority() As Integer
         Get
-            Return RecordStore.GetLong(FilePosition, fiCLServerName)
+            Return RecordStore.GetLong(fileNumber, priorityPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(FilePosition, fiCLServerName, Value)
+            RecordStore.Put(fileNumber, priorityPosition, Value)
         End Set
     End Property
 
     Public Property Description() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoName, 65)
+            Return RecordStore.GetString(fileNumber, descriptionPosition, 65)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoName, Value, 65)
+            RecordStore.PutString(fileNumber, descriptionPosition, Value, 65)
         End Set
     End Property
 
     Public Property Code() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoAddr, 21)
+            Return RecordStore.GetString(fileNumber, codePosition, 21)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoAddr, Value, 21)
+            RecordStore.PutString(fileNumber, codePosition, Value, 21)
         End Set
     End Property
 
     Public Property Label() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoCity, 16)
+            Return RecordStore.GetString(fileNumber, labelPosition, 16)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoCity, Value, 16)
+            RecordStore.PutString(fileNumber, labelPosition, Value, 16)
         End Set
     End Property
 
     Public Property Rank() As Short
         Get
-            Return RecordStore.GetShort(FilePosition, fiCLCoState)
+            Return RecordStore.GetShort(fileNumber, rankPosition)
         End Get
 
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FilePosition, fiCLCoState, Value)
+            RecordStore.PutShort(fileNumber, rankPosition, Value)
         End Set
     End Property
 
     Public Property [Alias]() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoPhoneNo)
+            Return RecordStore.GetString(fileNumber, aliasPosition)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoPhoneNo, Value)
+            RecordStore.PutString(fileNumber, aliasPosition, Value)
         End Set
     End Property
 
     Public Property Visible() As Boolean
         Get
-            Return RecordStore.ValueIsValid(FilePosition, fiCLAdmCommentExists)
+            Return RecordStore.ValueIsValid(fileNumber, visiblePosition)
         End Get
 
         Set(ByVal Value As Boolean)
-            RecordStore.PutValue(FilePosition, fiCLAdmCommentExists, Value)
+            RecordStore.PutValue(fileNumber, visiblePosition, Value)
         End Set
     End Property
 
     Public Property Enabled() As Boolean
         Get
-            Return RecordStore.ValueIsValid(FilePosition, fiCLUseFiscalYear)
+            Return RecordStore.ValueIsValid(fileNumber, enabledPosition)
         End Get
 
         Set(ByVal Value As Boolean)
-            RecordStore.PutValue(FilePosition, fiCLUseFiscalYear, Value)
+            RecordStore.PutValue(fileNumber, enabledPosition, Value)
         End Set
     End Property
 
     Public Property Tag() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLDateEnd, 21)
+            Return RecordStore.GetString(fileNumber, tagPosition, 21)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLDateEnd, Value, 21)
+            RecordStore.PutString(fileNumber, tagPosition, Value, 21)
         End Set
     End Property
 
     Public Property Timestamp() As String
         Get
             ' The position is -1 for files below version 25.
-            Return RecordStore.ConvertDateField(RecordStore.GetValue(FilePosition, fiCLRestoreNo))
+            Return RecordStore.ConvertDateField(RecordStore.GetValue(fileNumber, timestampPosition))
         End Get
 
         Set(ByVal Value As String)
@@ -178,107 +178,107 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
             ' ConvertDate fills val through its second argument. Only that converted number is
             ' stored, not the text.
             RecordStore.ConvertDate(Value, val)
-            RecordStore.PutValue(FilePosition, fiCLRestoreNo, val)
+            RecordStore.PutValue(fileNumber, timestampPosition, val)
         End Set
     End Property
 
     Public Property Width() As Integer
         Get
-            Return RecordStore.GetLong(FilePosition, fiCLCoInvNo)
+            Return RecordStore.GetLong(fileNumber, widthPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(FilePosition, fiCLCoInvNo, Value)
+            RecordStore.Put(fileNumber, widthPosition, Value)
         End Set
     End Property
 
     Public Property Unit() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoLogon, 2)
+            Return RecordStore.GetString(fileNumber, unitPosition, 2)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoLogon, Value, 2)
+            RecordStore.PutString(fileNumber, unitPosition, Value, 2)
         End Set
     End Property
 
     Public Property Level() As Short
         Get
-            Return RecordStore.GetShort(FilePosition, fiCLRequestMgr)
+            Return RecordStore.GetShort(fileNumber, levelPosition)
         End Get
 
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FilePosition, fiCLRequestMgr, Value)
+            RecordStore.PutShort(fileNumber, levelPosition, Value)
         End Set
     End Property
 
     Public Property Path() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLDefaultCmd, 256)
+            Return RecordStore.GetString(fileNumber, pathPosition, 256)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLDefaultCmd, Value, 256)
+            RecordStore.PutString(fileNumber, pathPosition, Value, 256)
         End Set
     End Property
 
     Public Property Suffix() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoGLFiscalYear, 5)
+            Return RecordStore.GetString(fileNumber, suffixPosition, 5)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoGLFiscalYear, Value, 5)
+            RecordStore.PutString(fileNumber, suffixPosition, Value, 5)
         End Set
     End Property
 
     Public Property Offset() As Integer
         Get
-            Return RecordStore.GetLong(FilePosition, fiCLProvNum)
+            Return RecordStore.GetLong(fileNumber, offsetPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(FilePosition, fiCLProvNum, Value)
+            RecordStore.Put(fileNumber, offsetPosition, Value)
         End Set
     End Property
 
     Public Property Prefix() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoAcctNoUsed, 5)
+            Return RecordStore.GetString(fileNumber, prefixPosition, 5)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoAcctNoUsed, Value, 5)
+            RecordStore.PutString(fileNumber, prefixPosition, Value, 5)
         End Set
     End Property
 
     Public Property Note() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoPostal, 21)
+            Return RecordStore.GetString(fileNumber, notePosition, 21)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoPostal, Value, 21)
+            RecordStore.PutString(fileNumber, notePosition, Value, 21)
         End Set
     End Property
 
     Public Property Remark() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLCoPhoneNo2, 21)
+            Return RecordStore.GetString(fileNumber, remarkPosition, 21)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLCoPhoneNo2, Value, 21)
+            RecordStore.PutString(fileNumber, remarkPosition, Value, 21)
         End Set
     End Property
 
     Public Property Owner() As String
         Get
-            Return RecordStore.GetString(FilePosition, fiCLContact, 31)
+            Return RecordStore.GetString(fileNumber, ownerPosition, 31)
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(FilePosition, fiCLContact, Value, 31)
+            RecordStore.PutString(fileNumber, ownerPosition, Value, 31)
         End Set
     End Property
 
@@ -291,39 +291,39 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         ' The version 25 layout adds one more field right after 540 + 2 = 542. Older files get -1
         ' for it.
         If Me.version >= 25 Then
-            fiCLRestoreNo = 542
+            timestampPosition = 542
         Else
-            fiCLRestoreNo = -1
+            timestampPosition = -1
         End If
 
         ' The field at 0 is read with GetLong, so the next field starts at 4.
-        fiCLProvNum = 0
+        offsetPosition = 0
         ' No length is passed for this field. Its room runs from 4 up to the next field at 20.
-        fiCLCoPhoneNo = 4
-        fiCLDateEnd = 20
-        fiCLCoCity = 41
-        fiCLCoLogon = 57
-        fiCLCoGLFiscalYear = 59
-        fiCLCoAcctNoUsed = 64
-        fiCLCoState = 69
-        fiCLContact = 71
+        aliasPosition = 4
+        tagPosition = 20
+        labelPosition = 41
+        unitPosition = 57
+        suffixPosition = 59
+        prefixPosition = 64
+        rankPosition = 69
+        ownerPosition = 71
 
 
-        fiCLClientNo = 102
-        fiCLCoPostal = 142
-        fiCLCoPhoneNo2 = 163
-        fiCLCoAddr = 184
-        fiCLCoName = 205
+        titlePosition = 102
+        notePosition = 142
+        remarkPosition = 163
+        codePosition = 184
+        descriptionPosition = 205
 
         ' 270 + 256 = 526. After that come three Long fields of 4 bytes each, at 526, 530 and 534.
-        fiCLDefaultCmd = 270
-        fiCLDataFile = 526
-        fiCLServerName = 530
-        fiCLCoInvNo = 534
+        pathPosition = 270
+        flagsPosition = 526
+        priorityPosition = 530
+        widthPosition = 534
         ' The two Boolean fields take one position each, at 538 and 539. The Short at 540 ends at
         ' 542.
-        fiCLUseFiscalYear = 538
-        fiCLAdmCommentExists = 539
-        fiCLRequestMgr = 540
+        enabledPosition = 538
+        visiblePosition = 539
+        levelPosition = 540
     End Sub
 End Class
