@@ -256,9 +256,9 @@ Public NotInheritable Class RecordView2
 #Region " Functions and Fields to Interact With All Data "
 
     ' Function to set the file number
-    Public Function SetFileNumber(ByVal lRecordNumber As Short) As Boolean
+    Public Function SetFileNumber(ByVal fileNumber As Short) As Boolean
         ' Set the file number 
-        Me.m_iFileNum = lRecordNumber
+        Me.m_iFileNum = fileNumber
 
         ' On a negative number the method returns False at once. The version is not read and the
         ' positions from the last successful call stay as they were.
