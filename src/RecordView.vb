@@ -144,7 +144,7 @@ Public NotInheritable Class RecordView
 
     Public Property StringField1 As String
         Get
-            Return String.Empty.ToString()
+            Return String.Empty
         End Get
         Set(value As String)
         End Set
@@ -561,7 +561,7 @@ Public NotInheritable Class RecordView
 
     Public Property StringField7 As String
         Get
-            Return String.Empty.ToString()
+            Return String.Empty
         End Get
         Set(value As String)
         End Set
@@ -569,7 +569,7 @@ Public NotInheritable Class RecordView
 
     Public Property StringField8 As String
         Get
-            Return String.Empty.ToString()
+            Return String.Empty
         End Get
         Set(value As String)
         End Set
@@ -884,7 +884,7 @@ Public NotInheritable Class RecordView
 
     Public Property StringField20 As String
         Get
-            Return String.Empty.ToString()
+            Return String.Empty
         End Get
         Set(value As String)
         End Set
@@ -892,7 +892,7 @@ Public NotInheritable Class RecordView
 
     Public Property StringField21 As String
         Get
-            Return String.Empty.ToString()
+            Return String.Empty
         End Get
         Set(value As String)
         End Set
