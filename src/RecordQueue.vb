@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Gives COM clients access to one form-data record, with two text fields and 56 amounts stored at
-''' fixed offsets inside it. SelectRow must be called first. It stores the record index, reads that
+''' fixed offsets inside it. SelectRow must be called first. It stores the file handle, reads that
 ''' record's period and chooses the offsets, and every other member uses this shared state. Title
 ''' and Note map to fixed text offsets, while Amount and FreeSpace work out each amount's position
 ''' as the start offset plus the index times the spacing.
@@ -25,22 +25,22 @@ Public NotInheritable Class RecordQueue
         MyBase.New()
     End Sub
 
-    Private llFormDataCode As Short
+    Private lsFileHandle As Short
     ''' <summary>
     ''' Period of the selected record, used only to choose the amount spacing.
     ''' </summary>
     Private lfPeriod As Double
-    Private lsDetail As Short
-    Private lsDivision As Short
-    Private lsStartPeriod As Short
+    Private lsTitleOffset As Short
+    Private lsNoteOffset As Short
+    Private lsAmountStart As Short
     Private lsAmountSpacing As Short
 
-    Public Function SelectRow(ByVal s As Short) As Boolean
-        llFormDataCode = s
-        ' For a negative index, False is returned before the period and spacing are read, but the
-        ' index is still stored.
-        If llFormDataCode < 0 Then Return False
-        lfPeriod = RecordStore.FormData(llFormDataCode).Period
+    Public Function SelectRow(ByVal handle As Short) As Boolean
+        lsFileHandle = handle
+        ' For a negative handle, False is returned before the period and spacing are read, but the
+        ' handle is still stored.
+        If lsFileHandle < 0 Then Return False
+        lfPeriod = RecordStore.FormData(lsFileHandle).Period
 
         _SetSpacingValues()
         Return True
@@ -48,32 +48,32 @@ Public NotInheritable Class RecordQueue
 
     Public Function FreeSpace() As Short
 
-        Dim lnFreeSpaceI As Short
-        Call ClearSpace(llFormDataCode)
+        Dim lnAmountIndex As Short
+        Call ClearSpace(lsFileHandle)
         ' All 56 amount slots are written with zero after ClearSpace. With spacing 12 they lie at
         ' offsets 32, 44, … up to 32+55*12=692. The function always returns 0.
-        For lnFreeSpaceI = 0 To 55
-            Call PutSpace(llFormDataCode, lsStartPeriod + lnFreeSpaceI * lsAmountSpacing, 0.0)
-        Next lnFreeSpaceI
+        For lnAmountIndex = 0 To 55
+            Call PutSpace(lsFileHandle, lsAmountStart + lnAmountIndex * lsAmountSpacing, 0.0)
+        Next lnAmountIndex
 
         Return 0
     End Function
 
     Public Property Title() As String
         Get
-            Return GetSpace(llFormDataCode, lsDetail)
+            Return GetSpace(lsFileHandle, lsTitleOffset)
         End Get
         Set(ByVal value As String)
-            Call PutSpace(llFormDataCode, lsDetail, value)
+            Call PutSpace(lsFileHandle, lsTitleOffset, value)
         End Set
     End Property
 
     Public Property Note() As String
         Get
-            Return GetSpace(llFormDataCode, lsDivision)
+            Return GetSpace(lsFileHandle, lsNoteOffset)
         End Get
         Set(ByVal value As String)
-            Call PutSpace(llFormDataCode, lsDivision, value)
+            Call PutSpace(lsFileHandle, lsNoteOffset, value)
         End Set
     End Property
 
@@ -82,20 +82,20 @@ Public NotInheritable Class RecordQueue
             Dim Idx As Short
             ' Item is checked against the range 0 to 55 before the offset is computed. For
             ' example, Item 3 with spacing 20 gives 32+3*20=92.
-            Idx = ValueChecking((0), (55), Item)
-            Return GetSpaceValue(llFormDataCode, lsStartPeriod + Idx * lsAmountSpacing)
+            Idx = ValueChecking(0, 55, Item)
+            Return GetSpaceValue(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing)
         End Get
         Set(value As Double)
             Dim Idx As Short
             Idx = ValueChecking(0, 55, Item)
-            Call PutSpace(llFormDataCode, lsStartPeriod + Idx * lsAmountSpacing, value)
+            Call PutSpace(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing, value)
         End Set
     End Property
 
     Private Sub _SetSpacingValues()
-        lsDivision = 0
-        lsDetail = 16
-        lsStartPeriod = 32
+        lsNoteOffset = 0
+        lsTitleOffset = 16
+        lsAmountStart = 32
         ' A period of 19 or more spaces the amounts 20 apart, and anything lower spaces them 12
         ' apart. For example, period 18.5 gives 12.
         If lfPeriod >= 19 Then
