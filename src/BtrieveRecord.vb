@@ -79,9 +79,9 @@ Public NotInheritable Class BtrieveRecord
     ''' Initialize must run before any property is used, since every offset is 0 until SetOffsets
     ''' runs. A negative file number returns False before the version and offsets are read.
     ''' </summary>
-    Public Function Initialize(ByVal e As Short) As Boolean
-        'Save the BusinessInterface File number
-        FileNumber = e
+    Public Function Initialize(ByVal handle As Short) As Boolean
+        'Save the file number
+        FileNumber = handle
         If FileNumber < 0 Then
             Return False
         End If
@@ -163,21 +163,21 @@ Public NotInheritable Class BtrieveRecord
     End Property
 
 
-    Public Property IndexedText(ByVal e As Short) As String
+    Public Property IndexedText(ByVal entryNumber As Short) As String
         Get
             Dim position As Short
 
-            ' The value from CheckIndex is used as a 1-based index, and each entry is 41 bytes. At
+            ' The value from Clamp is used as a 1-based index, and each entry is 41 bytes. At
             ' version 21, index 3 starts at 2017 + 2 * 41 = 2099, and the five entries end at
             ' 2222, where Subtitle begins.
-            position = RecordStore.Clamp(1, 5, e) - 1
+            position = RecordStore.Clamp(1, 5, entryNumber) - 1
             Return RecordStore.GetString(FileNumber, nIndexedText + CShort(position * 41), 41)
 
         End Get
         Set(ByVal Value As String)
             Dim position As Short
 
-            position = RecordStore.Clamp(1, 5, e) - 1
+            position = RecordStore.Clamp(1, 5, entryNumber) - 1
             RecordStore.SetString(FileNumber, nIndexedText + CShort(position * 41), Value, 41)
 
 
@@ -389,18 +389,18 @@ Public NotInheritable Class BtrieveRecord
     ''' The slot index runs from 0 to 41, and the offset is nSlotAmount + index * nSlotSize. At
     ''' version 13, slot 5 sits at 726 + 5 * 12 = 786.
     ''' </summary>
-    Public Property SetSlotAmount(ByVal e As Short) As Double
+    Public Property SetSlotAmount(ByVal slotIndex As Short) As Double
         Get
             Dim position As Short
 
-            position = RecordStore.Clamp(0, 41, e)
+            position = RecordStore.Clamp(0, 41, slotIndex)
 
             Return RecordStore.GetDouble(FileNumber, nSlotAmount + (position * nSlotSize))
         End Get
         Set(ByVal Value As Double)
             Dim position As Short
 
-            position = RecordStore.Clamp(0, 41, e)
+            position = RecordStore.Clamp(0, 41, slotIndex)
             RecordStore.SetDouble(FileNumber, nSlotAmount + (position * nSlotSize), Value)
         End Set
     End Property
@@ -451,18 +451,18 @@ Public NotInheritable Class BtrieveRecord
     ''' The offset is nSlotTotal + index * nSlotSize. At version 13, slot 5 sits at 222 + 5 * 12 =
     ''' 282.
     ''' </summary>
-    Public Property SetSlotTotal(ByVal e As Short) As Double
+    Public Property SetSlotTotal(ByVal slotIndex As Short) As Double
         Get
             Dim position As Short
 
-            position = RecordStore.Clamp(0, 41, e)
+            position = RecordStore.Clamp(0, 41, slotIndex)
 
             Return RecordStore.GetDouble(FileNumber, nSlotTotal + (position * nSlotSize))
         End Get
         Set(ByVal Value As Double)
             Dim position As Short
 
-            position = RecordStore.Clamp(0, 41, e)
+            position = RecordStore.Clamp(0, 41, slotIndex)
             RecordStore.SetDouble(FileNumber, nSlotTotal + (position * nSlotSize), Value)
         End Set
     End Property
@@ -531,12 +531,8 @@ Public NotInheritable Class BtrieveRecord
     ''' This property does not read the record. It maps codes 0 to 4 to fixed descriptions, each
     ''' ending in ° followed by the code digit. Negative or unlisted codes return an empty string.
     ''' </summary>
-    Public ReadOnly Property StatusText(ByVal e As Short) As String
+    Public ReadOnly Property StatusText(ByVal status As Short) As String
         Get
-            Dim status As Short
-
-            status = e
-
             If status < 0 Then
                 Return String.Empty
             End If
