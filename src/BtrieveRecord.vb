@@ -107,10 +107,8 @@ Public NotInheritable Class BtrieveRecord
         ' Slots 0 to 41, 42 in all, the same range SetSlotAmount and SetSlotTotal accept. For
         ' example, at version 21 the amount of slot 41 sits at 1070 + 41 * 20 = 1890.
         For slotIndex = 0 To 41
-            ' The offsets are Short, so the sum is converted back to Short. The largest, 1890,
-            ' fits.
-            RecordStore.SetDouble(FileNumber, CType(nSlotAmount + (slotIndex * nSlotSize), Short), 0.0)
-            RecordStore.SetDouble(FileNumber, CType(nSlotTotal + (slotIndex * nSlotSize), Short), 0.0)
+            RecordStore.SetDouble(FileNumber, nSlotAmount + (slotIndex * nSlotSize), 0.0)
+            RecordStore.SetDouble(FileNumber, nSlotTotal + (slotIndex * nSlotSize), 0.0)
         Next
 
         Return 0
