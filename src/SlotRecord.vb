@@ -345,9 +345,9 @@ Public NotInheritable Class SlotRecord
     ''' Maps a state number from 0 to 4 to a text from StringTable, and any other value gives an
     ''' empty string. It reads nothing from the record, so it does not depend on Open.
     ''' </summary>
-    Public ReadOnly Property Company_GetFirmStateDescription(ByVal values As Integer) As String
+    Public ReadOnly Property Company_GetFirmStateDescription(ByVal state As Integer) As String
         Get
-            Select Case values
+            Select Case state
                 Case 0
                     Return (StringTable.Lookup(1208419088))
                 Case 1
