@@ -30,13 +30,13 @@ Public NotInheritable Class MainForm
         Me.Show()
         'Updates screen
         Application.DoEvents()
-        Me.CompanyNameLabel.Text = SettingsModule.AppSettings.CompanyName
-        Me.CompanyPathLabel.Text = SettingsModule.AppSettings.CompanyPath
-        Me.VersionLabel.Text = SettingsModule.AppSettings.Version
+        Me.CompanyNameLabel.Text = My.Settings.CompanyName
+        Me.CompanyPathLabel.Text = My.Settings.CompanyPath
+        Me.VersionLabel.Text = My.Settings.Version
 
-        RecordStore.Company = SettingsModule.AppSettings.CompanyName
-        RecordStore.Path = SettingsModule.AppSettings.CompanyPath
-        RecordStore.Version = SettingsModule.AppSettings.Version
+        RecordStore.Company = My.Settings.CompanyName
+        RecordStore.Path = My.Settings.CompanyPath
+        RecordStore.Version = My.Settings.Version
         ' The data version, as the company browser reads it when a company is chosen.
         RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.Path & "\" & (New ComClassExports.SecondaryComServer).GetPathFileName())
 
@@ -95,7 +95,7 @@ Public NotInheritable Class MainForm
         ' A browse left without a company keeps the company displayed and its saved settings.
         If fBrowse.Title = String.Empty Then Exit Sub
 
-        SettingsModule.AppSettings.CompanyPath = fBrowse.DocumentFile
+        My.Settings.CompanyPath = fBrowse.DocumentFile
 
         'Assign User Globals
         RecordStore.Company = fBrowse.Title
@@ -109,11 +109,11 @@ Public NotInheritable Class MainForm
 
         'Save static user settings
 
-        SettingsModule.AppSettings.CompanyName = RecordStore.Company
-        SettingsModule.AppSettings.CompanyPath = RecordStore.Path
-        SettingsModule.AppSettings.Version = RecordStore.Version
+        My.Settings.CompanyName = RecordStore.Company
+        My.Settings.CompanyPath = RecordStore.Path
+        My.Settings.Version = RecordStore.Version
 
-        SettingsModule.AppSettings.Save()
+        My.Settings.Save()
 
         'Version to year in program
         Try

@@ -30,7 +30,7 @@ Public NotInheritable Class OptionsForm
     Public Sub New()
         InitializeComponent()
         ReportCheckBox.Checked = Options.WriteReport
-        MessagesCheckBox.Checked = SettingsModule.AppSettings.bDisplayMessages
+        MessagesCheckBox.Checked = My.Settings.bDisplayMessages
         LogFolderTextBox.Text = Options.LogFolder
         PassList.Items.AddRange(passes.Keys.ToArray())
         PassList.SelectedIndex = 0
@@ -39,8 +39,8 @@ Public NotInheritable Class OptionsForm
     Private Sub ApplyOptions()
         Options.WriteReport = ReportCheckBox.Checked
         Options.LogFolder = LogFolderTextBox.Text
-        SettingsModule.AppSettings.bDisplayMessages = MessagesCheckBox.Checked
-        SettingsModule.AppSettings.Save()
+        My.Settings.bDisplayMessages = MessagesCheckBox.Checked
+        My.Settings.Save()
     End Sub
 
     ''' <summary>

@@ -638,7 +638,7 @@ Module ReportGenerator
         slot = Nothing
       End If
     Catch ex As Exception
-      ru.WriteLogEntry("Error", ex.Message, SettingsModule.AppSettings.bDisplayMessages, "bjx-770525" & accountId, ex.ToString)
+      ru.WriteLogEntry("Error", ex.Message, My.Settings.bDisplayMessages, "bjx-770525" & accountId, ex.ToString)
     Finally
       ' slot doubles as a flag. It is set to Nothing right after the normal Close, so this Close
       ' runs only when that line was not reached.

@@ -9,9 +9,9 @@ Public MustInherit Class SampleCompanyTest
 
     Protected Sub New()
         SampleCompany.Make(company)
-        SettingsModule.AppSettings.CompanyName = SampleCompany.CompanyName
-        SettingsModule.AppSettings.CompanyPath = company
-        SettingsModule.AppSettings.Version = SampleCompany.VersionText
+        My.Settings.CompanyName = SampleCompany.CompanyName
+        My.Settings.CompanyPath = company
+        My.Settings.Version = SampleCompany.VersionText
         Options.WriteReport = False
         My.MyProject.Forms.MainForm.Show()
     End Sub

@@ -5,9 +5,9 @@
 Public Class StartTests
 
     Private Shared Sub SaveCompany(ByVal name As String, ByVal folder As String, ByVal version As String)
-        SettingsModule.AppSettings.CompanyName = name
-        SettingsModule.AppSettings.CompanyPath = folder
-        SettingsModule.AppSettings.Version = version
+        My.Settings.CompanyName = name
+        My.Settings.CompanyPath = folder
+        My.Settings.Version = version
     End Sub
 
     ''' <summary>
@@ -38,7 +38,7 @@ Public Class StartTests
                 main.RefreshMenuItem.PerformClick()
             End Using
             Assert.Equal("Saved Co", main.CompanyNameLabel.Text)
-            Assert.Equal("Saved Co", SettingsModule.AppSettings.CompanyName)
+            Assert.Equal("Saved Co", My.Settings.CompanyName)
         End Using
     End Sub
 
@@ -63,8 +63,8 @@ Public Class StartTests
         Assert.Equal(SampleCompany.CompanyName, RecordStore.Company)
         Assert.Equal(SampleCompany.VersionText, RecordStore.Version)
         Assert.Equal(2019S, RecordStore.RelYear)
-        SettingsModule.AppSettings.Reload()
-        Assert.Equal(parent & "company", SettingsModule.AppSettings.CompanyPath)
+        My.Settings.Reload()
+        Assert.Equal(parent & "company", My.Settings.CompanyPath)
     End Sub
 
     <Fact>

@@ -57,4 +57,19 @@ Namespace My
 
     End Class
 
+    <Global.Microsoft.VisualBasic.HideModuleName()> _
+    <Global.System.Diagnostics.DebuggerNonUserCode()> _
+    <Global.System.Runtime.CompilerServices.CompilerGenerated()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeyword("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.My.MySettings
+            Get
+                ' Every call returns the same shared default settings instance.
+                Return Global.My.MySettings.Default
+            End Get
+        End Property
+
+    End Module
+
 End Namespace
