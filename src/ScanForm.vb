@@ -197,7 +197,7 @@ Friend NotInheritable Class ScanForm
         Dim subkey As String
         Dim strPathData As String
         Dim i As Integer
-        Dim j As Integer
+        Dim rowCount As Integer
 
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -215,21 +215,21 @@ Friend NotInheritable Class ScanForm
             .Columns.Add("Company Data File Size", 104, HorizontalAlignment.Right)
         End With
 
-        Dim isMatch As Integer
-        Dim dataFileName As String
-        Dim dataSize As Double
-        Dim listSize As Double
-        Dim iniSize As Double
+        Dim status As Integer
+        Dim dbName As String
+        Dim dataVersion As Double
+        Dim listVersion As Double
+        Dim iniVersion As Double
 
         Dim companies() As String
         Dim lvi As ListViewItem
-        Dim RegistryLastSearchKey As RegistryKey
-        Dim RegistrysgdomeKey As RegistryKey
-        Dim NextKey As RegistryKey
-        Dim areSubkeyNames() As String
-        Dim subkeyName As String
+        Dim vendorKey As RegistryKey
+        Dim companyKey As RegistryKey
+        Dim companyTitleKey As RegistryKey
+        Dim valueNames() As String
+        Dim valueName As String
         Dim listRootPath As String
-        Dim SubKeyLast As RegistryKey
+        Dim listKey As RegistryKey
         Dim listNames() As String
         Dim listName As String
         Dim titlePath As String
@@ -237,36 +237,36 @@ Friend NotInheritable Class ScanForm
         Dim entryNames() As String
         Dim entryName As String
         Dim entryPath As String
-        Dim subkeyLastdome As RegistryKey
-        Dim subkeydome As String
-        Dim subkeyNamesdome() As String
+        Dim entryKey As RegistryKey
+        Dim companyKeyName As String
+        Dim companyKeyNames() As String
 
 
-        RegistryLastSearchKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit", False)
+        vendorKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit", False)
         'Get every company from the registry that Quickbooks has opened
-        If Not RegistryLastSearchKey Is Nothing Then
+        If Not vendorKey Is Nothing Then
 
-            companies = RegistryLastSearchKey.GetSubKeyNames
+            companies = vendorKey.GetSubKeyNames
             For Each subkey In companies
                 ' The length check keeps Substring(0, 9) from throwing on short key names.
                 If subkey.Length >= 9 Then
                     If subkey.Substring(0, 9) = "Company F" Then
                         Try
-                            RegistrysgdomeKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit\" & subkey, False)
-                            If Not RegistrysgdomeKey Is Nothing Then
-                                subkeyNamesdome = RegistrysgdomeKey.GetSubKeyNames
-                                For Each subkeydome In subkeyNamesdome
-                                    NextKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit\" & subkey & "\" & subkeydome & "\Title", False)
-                                    If Not NextKey Is Nothing Then
-                                        areSubkeyNames = NextKey.GetValueNames
-                                        For Each subkeyName In areSubkeyNames
-                                            Dim x As New CacheLookup
-                                            Dim row1 As New DetailRecord
+                            companyKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit\" & subkey, False)
+                            If Not companyKey Is Nothing Then
+                                companyKeyNames = companyKey.GetSubKeyNames
+                                For Each companyKeyName In companyKeyNames
+                                    companyTitleKey = Registry.CurrentUser.OpenSubKey("Software\Intuit\Intuit\" & subkey & "\" & companyKeyName & "\Title", False)
+                                    If Not companyTitleKey Is Nothing Then
+                                        valueNames = companyTitleKey.GetValueNames
+                                        For Each valueName In valueNames
+                                            Dim lookup As New CacheLookup
+                                            Dim row As New DetailRecord
 
-                                            companyDir = NextKey.GetValue(subkeyName).ToString
+                                            companyDir = companyTitleKey.GetValue(valueName).ToString
                                             Try
-                                                Dim ClsQBDataFile As New FileInfo(companyDir)
-                                                companyDir = ClsQBDataFile.FullName
+                                                Dim pathInfo As New FileInfo(companyDir)
+                                                companyDir = pathInfo.FullName
                                             Catch
                                                 ' A value that is not a valid path ends the loop
                                                 ' over this Title key, so its remaining values are
@@ -276,9 +276,9 @@ Friend NotInheritable Class ScanForm
 
                                             ' A row is added only when Open returns 0 for the folder
                                             ' joined with comServer.GetPathFileName.
-                                            isMatch = x.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
-                                            If isMatch = 0 Then
-                                                row1.Load(x.FileHandle)
+                                            status = lookup.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
+                                            If status = 0 Then
+                                                row.Load(lookup.FileHandle)
 
                                                 ' itemIndex counts only rows actually added, so it
                                                 ' stays equal to the new row's index in ResultsList;
@@ -286,26 +286,26 @@ Friend NotInheritable Class ScanForm
                                                 ' CShort overflows past 32767 rows.
                                                 itemIndex = CShort(itemIndex + 1)
 
-                                                Dim stc As String
+                                                Dim subkeySuffix As String
 
-                                                stc = subkey
-                                                isMatch = x.GetFirst(0)
-                                                If stc.Substring(0, 9) = "Company F" Then
+                                                subkeySuffix = subkey
+                                                status = lookup.GetFirst(0)
+                                                If subkeySuffix.Substring(0, 9) = "Company F" Then
                                                     ' Substring(10) throws when the name is exactly nine
                                                     ' characters long. The outer Try then drops the rest
                                                     ' of this subkey.
-                                                    stc = stc.Substring(10)
+                                                    subkeySuffix = subkeySuffix.Substring(10)
                                                 End If
 
                                                 'CLS check begin
-                                                dataFileName = String.Empty
-                                                FileInfoReader.sGetFpCo(companyDir, dataFileName, dataSize)
-                                                Dim FileTimeClsQB As New FileInfo(companyDir & "\" & comServer.GetCompanyFileName)
+                                                dbName = String.Empty
+                                                FileInfoReader.sGetFpCo(companyDir, dbName, dataVersion)
+                                                Dim companyFile As New FileInfo(companyDir & "\" & comServer.GetCompanyFileName)
 
-                                                lvi = New ListViewItem(row1.Location)
+                                                lvi = New ListViewItem(row.Location)
                                                 lvi.SubItems.Add(companyDir)
-                                                lvi.SubItems.Add(dataFileName)
-                                                dt = FileTimeClsQB.LastWriteTime
+                                                lvi.SubItems.Add(dbName)
+                                                dt = companyFile.LastWriteTime
                                                 ' When no folder was stored before, the row whose
                                                 ' comServer.GetCompanyFileName was written most recently is
                                                 ' preselected. Otherwise it is the row whose folder
@@ -330,10 +330,10 @@ Friend NotInheritable Class ScanForm
                                             End If
                                             ' Close runs for every lookup, matched or not, before the
                                             ' objects are released.
-                                            isMatch = x.Close
+                                            status = lookup.Close
 
-                                            x = Nothing
-                                            row1 = Nothing
+                                            lookup = Nothing
+                                            row = Nothing
                                         Next
                                     End If
                                 Next
@@ -346,10 +346,10 @@ Friend NotInheritable Class ScanForm
                         Try
                             listRootPath = "Software\Intuit\Intuit\Company File List"
 
-                            SubKeyLast = Registry.CurrentUser.OpenSubKey(listRootPath, False)
-                            If Not SubKeyLast Is Nothing Then
+                            listKey = Registry.CurrentUser.OpenSubKey(listRootPath, False)
+                            If Not listKey Is Nothing Then
 
-                                listNames = SubKeyLast.GetSubKeyNames
+                                listNames = listKey.GetSubKeyNames
                                 For Each listName In listNames
                                     titlePath = listRootPath & "\" & listName & "\Title"
                                     titleKey = Registry.CurrentUser.OpenSubKey(titlePath, False)
@@ -358,42 +358,42 @@ Friend NotInheritable Class ScanForm
                                         entryNames = titleKey.GetSubKeyNames
                                         For Each entryName In entryNames
                                             entryPath = titlePath & "\" & entryName
-                                            subkeyLastdome = Registry.CurrentUser.OpenSubKey(entryPath, False)
+                                            entryKey = Registry.CurrentUser.OpenSubKey(entryPath, False)
 
-                                            If Not subkeyLastdome Is Nothing Then
-                                                areSubkeyNames = subkeyLastdome.GetValueNames
-                                                For Each subkeyName In areSubkeyNames
-                                                    Dim x As New CacheLookup
-                                                    Dim row1 As New DetailRecord
-                                                    listedDir = subkeyLastdome.GetValue(subkeyName).ToString
+                                            If Not entryKey Is Nothing Then
+                                                valueNames = entryKey.GetValueNames
+                                                For Each valueName In valueNames
+                                                    Dim lookup As New CacheLookup
+                                                    Dim row As New DetailRecord
+                                                    listedDir = entryKey.GetValue(valueName).ToString
 
 
                                                     Try
-                                                        Dim ClsQBDataFile As New FileInfo(listedDir)
-                                                        listedDir = ClsQBDataFile.FullName
+                                                        Dim pathInfo As New FileInfo(listedDir)
+                                                        listedDir = pathInfo.FullName
                                                     Catch
                                                         Exit For
 
                                                     End Try
 
-                                                    isMatch = x.Open((listedDir + "\" + comServer.GetPathFileName).ToString, 0)
-                                                    If isMatch = 0 Then
-                                                        row1.Load(x.FileHandle)
+                                                    status = lookup.Open((listedDir + "\" + comServer.GetPathFileName).ToString, 0)
+                                                    If status = 0 Then
+                                                        row.Load(lookup.FileHandle)
 
                                                         itemIndex = CShort(itemIndex + 1)
 
 
-                                                        isMatch = x.GetFirst(0)
+                                                        status = lookup.GetFirst(0)
 
 
-                                                        dataFileName = String.Empty
-                                                        FileInfoReader.sGetFpCo(listedDir, dataFileName, listSize)
-                                                        Dim FileTimeClsQB As New FileInfo(listedDir & "\" & comServer.GetCompanyFileName)
+                                                        dbName = String.Empty
+                                                        FileInfoReader.sGetFpCo(listedDir, dbName, listVersion)
+                                                        Dim companyFile As New FileInfo(listedDir & "\" & comServer.GetCompanyFileName)
 
-                                                        lvi = New ListViewItem(row1.Location)
+                                                        lvi = New ListViewItem(row.Location)
                                                         lvi.SubItems.Add(listedDir)
-                                                        lvi.SubItems.Add(dataFileName)
-                                                        dt = FileTimeClsQB.LastWriteTime
+                                                        lvi.SubItems.Add(dbName)
+                                                        dt = companyFile.LastWriteTime
                                                         ' Same preselection rule as for the Company F
                                                         ' entries.
                                                         If RecordStore.DataPath = String.Empty Then
@@ -413,10 +413,10 @@ Friend NotInheritable Class ScanForm
                                                     End If
 
 
-                                                    isMatch = x.Close
+                                                    status = lookup.Close
 
-                                                    x = Nothing
-                                                    row1 = Nothing
+                                                    lookup = Nothing
+                                                    row = Nothing
                                                 Next
                                             End If
                                         Next
@@ -443,21 +443,21 @@ Friend NotInheritable Class ScanForm
                 For i = 0 To 9
                     strPathData = reader.ReadString("dbPath", "FileName" & i, String.Empty)
                     If strPathData = String.Empty Then Exit For
-                    Dim b As New CacheLookup
-                    Dim row1 As New DetailRecord
-                    isMatch = b.Open(strPathData + "\" + comServer.GetPathFileName, 0)
-                    If isMatch = 0 Then
-                        row1.Load(b.FileHandle)
+                    Dim lookup As New CacheLookup
+                    Dim row As New DetailRecord
+                    status = lookup.Open(strPathData + "\" + comServer.GetPathFileName, 0)
+                    If status = 0 Then
+                        row.Load(lookup.FileHandle)
                         itemIndex = CShort(itemIndex + 1)
-                        isMatch = b.GetFirst(0)
+                        status = lookup.GetFirst(0)
 
-                        dataFileName = String.Empty
-                        FileInfoReader.sGetFpCo(strPathData, dataFileName, iniSize)
-                        lvi = New ListViewItem(row1.Location)
+                        dbName = String.Empty
+                        FileInfoReader.sGetFpCo(strPathData, dbName, iniVersion)
+                        lvi = New ListViewItem(row.Location)
                         lvi.SubItems.Add(strPathData)
-                        lvi.SubItems.Add(dataFileName)
-                        Dim FileTimeClsQB As New FileInfo(strPathData & "\" & comServer.GetCompanyFileName)
-                        dt = FileTimeClsQB.LastWriteTime
+                        lvi.SubItems.Add(dbName)
+                        Dim companyFile As New FileInfo(strPathData & "\" & comServer.GetCompanyFileName)
+                        dt = companyFile.LastWriteTime
 
                         ' Same preselection rule as for the registry entries.
                         If RecordStore.DataPath = String.Empty Then
@@ -474,9 +474,9 @@ Friend NotInheritable Class ScanForm
                         'CLS check end
 
                     End If
-                    isMatch = b.Close
-                    b = Nothing
-                    row1 = Nothing
+                    status = lookup.Close
+                    lookup = Nothing
+                    row = Nothing
                 Next
             Next
         End If
@@ -491,15 +491,15 @@ Friend NotInheritable Class ScanForm
                 .Items(lastFileMatch).EnsureVisible()
                 .Select()
             End If
-            j = .Items.Count
+            rowCount = .Items.Count
         End With
 
         ' Picks the singular wording for exactly one row. Zero rows reads "0 NetworkQB files
         ' found."
-        If j = 1 Then
+        If rowCount = 1 Then
             CurrentPathLabel.Text = "1 NetworkQB file found."
         Else
-            CurrentPathLabel.Text = j & " NetworkQB files found."
+            CurrentPathLabel.Text = rowCount & " NetworkQB files found."
         End If
 
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -508,11 +508,11 @@ Friend NotInheritable Class ScanForm
     Private Sub StoreSelection()
 
         Dim lvi As ListViewItem
-        Dim lf As ListView.SelectedListViewItemCollection
-        lf = ResultsList.SelectedItems
+        Dim selectedItems As ListView.SelectedListViewItemCollection
+        selectedItems = ResultsList.SelectedItems
         ' MultiSelect is off, so at most one row is selected. With none selected, the RecordStore
         ' values keep their previous contents.
-        For Each lvi In lf
+        For Each lvi In selectedItems
             RecordStore.gdataDir = lvi.Text
             RecordStore.DataPath = lvi.SubItems(1).Text
             RecordStore.gDbName = lvi.SubItems(2).Text
@@ -559,36 +559,36 @@ Friend NotInheritable Class ScanForm
 
 
         Dim f As FileInfo
-        Dim s As String
-        Dim i As Integer
-        Dim dataFileName As String
-        Dim dataSize As Double
-        Dim j As Integer
-        Dim xc As Short
-        Dim fd As FileInfo
-        Dim ir As Integer
+        Dim folderPath As String
+        Dim rowCount As Integer
+        Dim dbName As String
+        Dim dataVersion As Double
+        Dim status As Integer
+        Dim markerCount As Short
+        Dim companyFile As FileInfo
+        Dim knownIndex As Integer
         Dim row As DetailRecord
-        Dim stn As CacheLookup
+        Dim lookup As CacheLookup
         Dim lvi As ListViewItem
-        Dim ffd As DateTime
+        Dim lastWrite As DateTime
         Try
-            s = String.Empty
-            xc = 0
-            s = folder.FullName
+            folderPath = String.Empty
+            markerCount = 0
+            folderPath = folder.FullName
 
 
             'If the path is in knownPaths() then don't add it. This specifically
             'covers the default directories but will also mean that if it can be
             'reached by another path, then find will stop there.
 
-            For ir = 1 To knownCount
+            For knownIndex = 1 To knownCount
                 ' A match only keeps this folder out of the list. SearchDirectory still descends
                 ' into its subfolders. Paths are compared upper-cased, so differences in case do
                 ' not count.
-                If knownPaths(ir).ToUpper = s.ToUpper Then Exit Sub
+                If knownPaths(knownIndex).ToUpper = folderPath.ToUpper Then Exit Sub
             Next
 
-            StatusLabel.Text = "Looking in: " & s
+            StatusLabel.Text = "Looking in: " & folderPath
             ' Pumping messages here is what lets a click on ToggleButton set cancelRequested while
             ' the recursive scan runs on the UI thread.
             Application.DoEvents()
@@ -600,11 +600,11 @@ Friend NotInheritable Class ScanForm
                 Try
                     If Len(f.Name) >= 7 Then
                         If f.Name.ToUpper = "MINIMUMATTEST.DAT" Then
-                            If f.Length <> 0 Then xc = CShort(xc + 1)
+                            If f.Length <> 0 Then markerCount = CShort(markerCount + 1)
                         ElseIf f.Name.ToUpper = "REGCODE.DAT" Then
-                            If f.Length <> 0 Then xc = CShort(xc + 1)
+                            If f.Length <> 0 Then markerCount = CShort(markerCount + 1)
                         ElseIf f.Name.ToUpper = "TMP.WRI" Then
-                            xc = CShort(xc + 1)
+                            markerCount = CShort(markerCount + 1)
                         End If
                     End If
                     If Len(f.Name) = 13 Then
@@ -617,40 +617,40 @@ Friend NotInheritable Class ScanForm
                         End If
                     End If
                     ' Stops reading files once the count is reached.
-                    If xc = 3 Then Exit For
+                    If markerCount = 3 Then Exit For
                 Catch
                 End Try
             Next
-            If xc = 3 Then
-                dataFileName = String.Empty
-                stn = New CacheLookup
+            If markerCount = 3 Then
+                dbName = String.Empty
+                lookup = New CacheLookup
                 row = New DetailRecord
-                j = stn.Open(s & "\" + comServer.GetPathFileName, 0)
+                status = lookup.Open(folderPath & "\" + comServer.GetPathFileName, 0)
 
-                If j = 0 Then
-                    row.Load(stn.FileHandle)
-                    j = stn.GetFirst(0)
-                    FileInfoReader.sGetFpCo(s, dataFileName, dataSize)
+                If status = 0 Then
+                    row.Load(lookup.FileHandle)
+                    status = lookup.GetFirst(0)
+                    FileInfoReader.sGetFpCo(folderPath, dbName, dataVersion)
 
-                    fd = New FileInfo(s & "\" & comServer.GetCompanyFileName)
+                    companyFile = New FileInfo(folderPath & "\" & comServer.GetCompanyFileName)
 
                     lvi = New ListViewItem(row.Location)
-                    lvi.SubItems.Add(s)
-                    lvi.SubItems.Add(dataFileName)
+                    lvi.SubItems.Add(folderPath)
+                    lvi.SubItems.Add(dbName)
                     lvi.ForeColor = Color.Blue
                     lvi.BackColor = Color.LightYellow
-                    ffd = fd.LastWriteTime
-                    lvi.SubItems.Add(ffd.ToString("MMMM/dd/yyyy"))
+                    lastWrite = companyFile.LastWriteTime
+                    lvi.SubItems.Add(lastWrite.ToString("MMMM/dd/yyyy"))
                     ResultsList.Items.Add(lvi)
                     ' foundCount is reset at the start of each scan. Once it is above zero, it
                     ' keeps the scan button disabled.
                     foundCount = CShort(foundCount + 1)
                     With ResultsList
-                        i = (.Items.Count)
+                        rowCount = (.Items.Count)
                         ' Count - 1 is the row just added. Focusing it keeps the newest find in
                         ' view as the scan runs.
-                        .Items(i - 1).Focused = True
-                        .Items(i - 1).EnsureVisible()
+                        .Items(rowCount - 1).Focused = True
+                        .Items(rowCount - 1).EnsureVisible()
                         .Select()
                     End With
 
@@ -661,11 +661,11 @@ Friend NotInheritable Class ScanForm
                     End If
                 End If
                 Application.DoEvents()
-                j = stn.Close
-                stn = Nothing
+                status = lookup.Close
+                lookup = Nothing
                 row = Nothing
 
-                searchLog = searchLog & vbCrLf & "- " & s
+                searchLog = searchLog & vbCrLf & "- " & folderPath
             End If
 
         Catch ex As Exception
