@@ -7,7 +7,7 @@ Friend Module FileInfoReader
     ''' Returns the long form of path, or path as it is when the system cannot give one (for
     ''' example when it does not exist).
     ''' </summary>
-    Friend Function ReturnPath2(ByVal path As String) As String
+    Friend Function GetLongPath(ByVal path As String) As String
         Dim longPath As New Text.StringBuilder(260)
         Dim length As Integer = NativeMethods.GetLongPathName(path, longPath, longPath.Capacity)
         If length > longPath.Capacity Then
@@ -22,7 +22,7 @@ Friend Module FileInfoReader
     ''' Reads the company name from the first record of the company file in folder, and that file's
     ''' data version. Both stay as passed when the file cannot be read.
     ''' </summary>
-    Friend Sub sGetFpCo(ByVal folder As String, ByRef companyName As String, ByRef version As Double)
+    Friend Sub GetCompanyNameAndVersion(ByVal folder As String, ByRef companyName As String, ByRef version As Double)
         Dim fileNames As New ComClassExports.SecondaryComServer
         Dim companyFile As New CacheLookup
         Dim company As New SlotRecord

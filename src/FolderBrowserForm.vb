@@ -45,7 +45,7 @@ Public Class FolderBrowserForm
     ''' Must be called before the form loads, because Load reads strCompanyPath.
     ''' </summary>
     Public Sub SetCompPath(ByVal sCoName As String)
-        strCompanyPath = FileInfoReader.ReturnPath2(sCoName)
+        strCompanyPath = FileInfoReader.GetLongPath(sCoName)
         strCompanyPath = strCompanyPath.Replace("/", "\")
     End Sub
 
@@ -301,7 +301,7 @@ Public Class FolderBrowserForm
                 oAtu = New IniFile(strGuid)
 
 
-                sGuid = FileInfoReader.ReturnPath2(oAtu.ReadString("Guid", "Select Guid from Login", String.Empty))
+                sGuid = FileInfoReader.GetLongPath(oAtu.ReadString("Guid", "Select Guid from Login", String.Empty))
                 If sGuid.Length <> 0 Then
                     strCompanyPath = sGuid
                 End If
@@ -583,7 +583,7 @@ Public Class FolderBrowserForm
 
                         Dim tcompanyPath As String = String.Empty
                         Dim nFiscalYear As Double = 0.0
-                        FileInfoReader.sGetFpCo(Directory.FullName, tcompanyPath, nFiscalYear)
+                        FileInfoReader.GetCompanyNameAndVersion(Directory.FullName, tcompanyPath, nFiscalYear)
                         lvBitem.SubItems.Add(tcompanyPath)
 
 

@@ -299,7 +299,7 @@ Friend NotInheritable Class ScanForm
 
                                                 'CLS check begin
                                                 dbName = String.Empty
-                                                FileInfoReader.sGetFpCo(companyDir, dbName, dataVersion)
+                                                FileInfoReader.GetCompanyNameAndVersion(companyDir, dbName, dataVersion)
                                                 Dim companyFile As New FileInfo(companyDir & "\" & comServer.GetCompanyFileName)
 
                                                 lvi = New ListViewItem(row.Location)
@@ -387,7 +387,7 @@ Friend NotInheritable Class ScanForm
 
 
                                                         dbName = String.Empty
-                                                        FileInfoReader.sGetFpCo(listedDir, dbName, listVersion)
+                                                        FileInfoReader.GetCompanyNameAndVersion(listedDir, dbName, listVersion)
                                                         Dim companyFile As New FileInfo(listedDir & "\" & comServer.GetCompanyFileName)
 
                                                         lvi = New ListViewItem(row.Location)
@@ -452,7 +452,7 @@ Friend NotInheritable Class ScanForm
                         status = lookup.GetFirst(0)
 
                         dbName = String.Empty
-                        FileInfoReader.sGetFpCo(strPathData, dbName, iniVersion)
+                        FileInfoReader.GetCompanyNameAndVersion(strPathData, dbName, iniVersion)
                         lvi = New ListViewItem(row.Location)
                         lvi.SubItems.Add(strPathData)
                         lvi.SubItems.Add(dbName)
@@ -630,7 +630,7 @@ Friend NotInheritable Class ScanForm
                 If status = 0 Then
                     row.Load(lookup.FileHandle)
                     status = lookup.GetFirst(0)
-                    FileInfoReader.sGetFpCo(folderPath, dbName, dataVersion)
+                    FileInfoReader.GetCompanyNameAndVersion(folderPath, dbName, dataVersion)
 
                     companyFile = New FileInfo(folderPath & "\" & comServer.GetCompanyFileName)
 
