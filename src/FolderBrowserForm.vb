@@ -6,7 +6,7 @@ Public Class FolderBrowserForm
 #Region "Class Level Variables declaration"
     Private strPathDrive As String = String.Empty
     Private strCompanyPath As String = String.Empty
-    Private strCoName As String = String.Empty
+    Private strDataDir As String = String.Empty
     Private strDbName As String = String.Empty
     Private strGuidOver As String = String.Empty
     Private strAccessDir As String = String.Empty
@@ -34,7 +34,7 @@ Public Class FolderBrowserForm
     ''' Returns the column 1 data-directory value; the folder path comes from GetCompPathDir.
     ''' </summary>
     Public Function GetCompPath() As String
-        Return strCoName
+        Return strDataDir
     End Function
 
     Public Function GetCompPathDir() As String
@@ -64,7 +64,7 @@ Public Class FolderBrowserForm
     ''' Sets the column 1 data-directory value that GetCompPath returns.
     ''' </summary>
     Public Sub SetLocation(ByVal sCoDir As String)
-        strCoName = sCoDir
+        strDataDir = sCoDir
     End Sub
 
     Public Sub SetLeftTop(ByVal Left As Integer, ByVal Top As Integer)
@@ -77,7 +77,7 @@ Public Class FolderBrowserForm
         ' The shared cancel flag is what bIsCancel reports. Load resets it on every showing.
         RecordStore.bCancel = True
         strCompanyPath = String.Empty
-        strCoName = String.Empty
+        strDataDir = String.Empty
         strDbName = String.Empty
         Me.Close()
     End Sub
@@ -85,14 +85,14 @@ Public Class FolderBrowserForm
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Dim objPaths As New ScanForm
         Dim sCohold As String = strCompanyPath
-        Dim sCoDirHold As String = strCoName
+        Dim sCoDirHold As String = strDataDir
 
         objPaths.ShowDialog()
 
         If objPaths.DialogResult = System.Windows.Forms.DialogResult.Cancel Then
             ' Cancelling ScanForm restores the values held before it opened.
             strCompanyPath = sCohold
-            strCoName = sCoDirHold
+            strDataDir = sCoDirHold
             If blDBMode Then
                 lvCompany.Focus()
             Else
@@ -101,7 +101,7 @@ Public Class FolderBrowserForm
         ElseIf objPaths.DialogResult = System.Windows.Forms.DialogResult.OK Then
             ' Mapped the same way as in SelectButtonProcedures.
             strCompanyPath = RecordStore.gCoName
-            strCoName = RecordStore.gdataDir
+            strDataDir = RecordStore.gdataDir
             strDbName = RecordStore.gDbName
             Me.Close()
 
@@ -227,7 +227,7 @@ Public Class FolderBrowserForm
                 'If the path has access file then save the company name which will be used as the 
                 'Guid Only in selection of Company.
                 If blDBMode = True Then
-                    ' In DB mode the last folder name is kept so showRVGFiles can preselect its
+                    ' In DB mode the last folder name is kept so ListCompanies can preselect its
                     ' row and fill the output values.
                     strGuidOver = sSubDir
                 Else
@@ -235,7 +235,7 @@ Public Class FolderBrowserForm
                     strAccessDir = FolderPath(tnCurParent)
                 End If
 
-                showRVGFiles()
+                ListCompanies()
 
                 Exit For
             End If
@@ -247,7 +247,7 @@ Public Class FolderBrowserForm
         Me.Cursor = Cursors.Default
         ' blAppStart stays True from Load until the first tree build ends. This makes
         ' tvFolders_AfterSelect ignore the selections made while expanding, so the company list is
-        ' only filled by the explicit showRVGFiles call.
+        ' only filled by the explicit ListCompanies call.
         blAppStart = False
     End Sub
 
@@ -445,7 +445,7 @@ Public Class FolderBrowserForm
         'set the text box with the company path.
         txtCurDir.Text = FolderPath(e.Node)
         strAccessDir = txtCurDir.Text
-        showRVGFiles()
+        ListCompanies()
     End Sub
 
     Private Sub tvFolders_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvFolders.BeforeExpand
@@ -460,7 +460,7 @@ Public Class FolderBrowserForm
                 PopulateChildLevels(DirToPopulate, e.Node)
                 ' Expanding a folder also lists the companies in its subfolders.
                 strAccessDir = DirToPopulate.FullName
-                showRVGFiles()
+                ListCompanies()
             End If
         End If
 
@@ -501,7 +501,7 @@ Public Class FolderBrowserForm
 
     End Sub
 
-    Private Sub showRVGFiles()
+    Private Sub ListCompanies()
         Dim Directory As DirectoryInfo
         Dim File As FileInfo
 
@@ -510,9 +510,9 @@ Public Class FolderBrowserForm
 
         Dim nFiles As Integer = 0
         Dim oDatasource As CacheLookup
-        Dim oCurDate As DetailRecord
+        Dim oPathRecord As DetailRecord
         Dim lvDir As ListView
-        Dim lvBitem As ListViewItem
+        Dim lvItem As ListViewItem
 
         Me.Cursor = Cursors.WaitCursor
         'clear the listview box
@@ -569,39 +569,39 @@ Public Class FolderBrowserForm
                 If nFiles = 3 Then
                     'get opendatasource class
                     oDatasource = New CacheLookup
-                    oCurDate = New DetailRecord
+                    oPathRecord = New DetailRecord
                     'open path file
                     RecordStore.gErrorCode = oDatasource.OpenDb(Directory.FullName & "\" & mSageData.GetPathFileName(), -2)
                     If RecordStore.gErrorCode = 0 Then
-                        oCurDate.Load(oDatasource.FileHandle())
+                        oPathRecord.Load(oDatasource.FileHandle())
                         oDatasource.GetFirst(0)
                         'add item to list box with company name and date
-                        lvBitem = New ListViewItem(Directory.FullName)
+                        lvItem = New ListViewItem(Directory.FullName)
 
-                        lvBitem.SubItems.Add(oCurDate.Location)
-                        Dim FpDirectoryFile As IO.FileInfo
+                        lvItem.SubItems.Add(oPathRecord.Location)
+                        Dim CompanyFile As IO.FileInfo
 
-                        Dim tcompanyPath As String = String.Empty
-                        Dim nFiscalYear As Double = 0.0
-                        FileInfoReader.GetCompanyNameAndVersion(Directory.FullName, tcompanyPath, nFiscalYear)
-                        lvBitem.SubItems.Add(tcompanyPath)
+                        Dim sDbName As String = String.Empty
+                        Dim nVersion As Double = 0.0
+                        FileInfoReader.GetCompanyNameAndVersion(Directory.FullName, sDbName, nVersion)
+                        lvItem.SubItems.Add(sDbName)
 
 
                         'Do all file system type stuff here
-                        FpDirectoryFile = New IO.FileInfo(Directory.FullName & "\" & mSageData.GetCompanyFileName())
+                        CompanyFile = New IO.FileInfo(Directory.FullName & "\" & mSageData.GetCompanyFileName())
                         ' The date column shows the company file's last write time as
                         ' month/day/year.
-                        Dim dtDateCoCreate As DateTime = FpDirectoryFile.LastWriteTime()
+                        Dim dtLastWrite As DateTime = CompanyFile.LastWriteTime()
 
-                        lvBitem.SubItems.Add(dtDateCoCreate.ToString("MM/dd/yyyy"))
+                        lvItem.SubItems.Add(dtLastWrite.ToString("MM/dd/yyyy"))
                         If Directory.Name.ToUpper() = strGuidOver.ToUpper() Then
-                            lvBitem.Selected = True
+                            lvItem.Selected = True
                         End If
 
                         'Add List Item to box
-                        lvDir.Items.Add(lvBitem)
+                        lvDir.Items.Add(lvItem)
                         'remove object
-                        oCurDate = Nothing
+                        oPathRecord = Nothing
                         'close the Rvg file
                         oDatasource.Close()
 
@@ -647,7 +647,7 @@ Public Class FolderBrowserForm
             RecordStore.gdataDir = lvItem.SubItems.Item(1).Text
             RecordStore.gDbName = lvItem.SubItems.Item(2).Text
             strCompanyPath = RecordStore.gCoName
-            strCoName = RecordStore.gdataDir
+            strDataDir = RecordStore.gdataDir
             strDbName = RecordStore.gDbName
             RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.gCoName & "\" & mSageData.GetPathFileName())
         Next
