@@ -28,7 +28,7 @@ Partial Class FolderBrowserForm
         Me.Label3 = New System.Windows.Forms.Label
         Me.btnSelect = New System.Windows.Forms.Button
         Me.btnBack = New System.Windows.Forms.Button
-        Me.btnCancel = New System.Windows.Forms.Button
+        Me.btnSearch = New System.Windows.Forms.Button
         Me.cbDrive = New System.Windows.Forms.ComboBox
         Me.tvFolders = New System.Windows.Forms.TreeView
         Me.lvCompany = New System.Windows.Forms.ListView
@@ -85,14 +85,14 @@ Partial Class FolderBrowserForm
         Me.btnBack.Text = "&Back"
         Me.btnBack.UseVisualStyleBackColor = True
         '
-        'btnCancel
+        'btnSearch
         '
-        Me.btnCancel.Location = New System.Drawing.Point(685, 257)
-        Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.Size = New System.Drawing.Size(88, 24)
-        Me.btnCancel.TabIndex = 8
-        Me.btnCancel.Text = "&Cancel"
-        Me.btnCancel.UseVisualStyleBackColor = True
+        Me.btnSearch.Location = New System.Drawing.Point(685, 257)
+        Me.btnSearch.Name = "btnSearch"
+        Me.btnSearch.Size = New System.Drawing.Size(88, 24)
+        Me.btnSearch.TabIndex = 8
+        Me.btnSearch.Text = "&Cancel"
+        Me.btnSearch.UseVisualStyleBackColor = True
         '
         'cbDrive
         '
@@ -172,7 +172,7 @@ Partial Class FolderBrowserForm
         Me.Controls.Add(Me.lvCompany)
         Me.Controls.Add(Me.tvFolders)
         Me.Controls.Add(Me.cbDrive)
-        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnSearch)
         Me.Controls.Add(Me.btnBack)
         Me.Controls.Add(Me.btnSelect)
         Me.Controls.Add(Me.Label3)
@@ -191,7 +191,7 @@ Partial Class FolderBrowserForm
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents btnSelect As System.Windows.Forms.Button
     Friend WithEvents btnBack As System.Windows.Forms.Button
-    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnSearch As System.Windows.Forms.Button
     Friend WithEvents cbDrive As System.Windows.Forms.ComboBox
     Friend WithEvents tvFolders As System.Windows.Forms.TreeView
     Friend WithEvents lvCompany As System.Windows.Forms.ListView

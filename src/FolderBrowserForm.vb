@@ -82,7 +82,7 @@ Public Class FolderBrowserForm
         Me.Close()
     End Sub
 
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim objPaths As New ScanForm
         Dim sCohold As String = strCompanyPath
         Dim sCoDirHold As String = strDataDir
