@@ -22,32 +22,32 @@ Partial Class DataTableForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.GetGrid = New System.Windows.Forms.DataGridView()
-        CType(Me.GetGrid, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TableGrid = New System.Windows.Forms.DataGridView()
+        CType(Me.TableGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'GetGrid
+        'TableGrid
         '
-        Me.GetGrid.AllowUserToAddRows = False
-        Me.GetGrid.AllowUserToDeleteRows = False
-        Me.GetGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.GetGrid.Location = New System.Drawing.Point(12, 12)
-        Me.GetGrid.Name = "dgvMain"
-        Me.GetGrid.ReadOnly = True
-        Me.GetGrid.Size = New System.Drawing.Size(1760, 855)
-        Me.GetGrid.TabIndex = 0
+        Me.TableGrid.AllowUserToAddRows = False
+        Me.TableGrid.AllowUserToDeleteRows = False
+        Me.TableGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.TableGrid.Location = New System.Drawing.Point(12, 12)
+        Me.TableGrid.Name = "dgvMain"
+        Me.TableGrid.ReadOnly = True
+        Me.TableGrid.Size = New System.Drawing.Size(1760, 855)
+        Me.TableGrid.TabIndex = 0
         '
         'DataTableForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1795, 885)
-        Me.Controls.Add(Me.GetGrid)
+        Me.Controls.Add(Me.TableGrid)
         Me.Name = "frmDisplayDataAnalysis"
         Me.Text = "frmDisplayDataAnalysis"
-        CType(Me.GetGrid, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.TableGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents GetGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents TableGrid As System.Windows.Forms.DataGridView
 End Class

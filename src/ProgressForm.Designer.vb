@@ -24,7 +24,7 @@ Partial Class ProgressForm
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ProgressForm))
         Me.ProgressBar = New System.Windows.Forms.ProgressBar()
-        Me.MessageBox = New System.Windows.Forms.TextBox()
+        Me.MessageTextBox = New System.Windows.Forms.TextBox()
         Me.SuspendLayout()
         '
         'ProgressBar
@@ -34,16 +34,16 @@ Partial Class ProgressForm
         Me.ProgressBar.Size = New System.Drawing.Size(474, 21)
         Me.ProgressBar.TabIndex = 0
         '
-        'MessageBox
+        'MessageTextBox
         '
-        Me.MessageBox.BackColor = System.Drawing.SystemColors.Control
-        Me.MessageBox.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.MessageBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MessageBox.Location = New System.Drawing.Point(12, 49)
-        Me.MessageBox.Name = "TextBox1"
-        Me.MessageBox.Size = New System.Drawing.Size(473, 14)
-        Me.MessageBox.TabIndex = 1
-        Me.MessageBox.Text = "Initializing..."
+        Me.MessageTextBox.BackColor = System.Drawing.SystemColors.Control
+        Me.MessageTextBox.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.MessageTextBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.MessageTextBox.Location = New System.Drawing.Point(12, 49)
+        Me.MessageTextBox.Name = "TextBox1"
+        Me.MessageTextBox.Size = New System.Drawing.Size(473, 14)
+        Me.MessageTextBox.TabIndex = 1
+        Me.MessageTextBox.Text = "Initializing..."
         '
         'ProgressForm
         '
@@ -51,7 +51,7 @@ Partial Class ProgressForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(498, 75)
         Me.ControlBox = False
-        Me.Controls.Add(Me.MessageBox)
+        Me.Controls.Add(Me.MessageTextBox)
         Me.Controls.Add(Me.ProgressBar)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "frmProgress"
@@ -61,5 +61,5 @@ Partial Class ProgressForm
 
     End Sub
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
-    Friend WithEvents MessageBox As System.Windows.Forms.TextBox
+    Friend WithEvents MessageTextBox As System.Windows.Forms.TextBox
 End Class

@@ -10,7 +10,7 @@ Public Class ProgressForm
         Me.Text = String.Empty
         Me.ProgressBar.Maximum = 100
         Me.ProgressBar.Value = 0
-        Me.MessageBox.Text = String.Empty
+        Me.MessageTextBox.Text = String.Empty
     End Sub
 
     Public Property Maximum() As Integer
@@ -35,10 +35,10 @@ Public Class ProgressForm
 
     Public Property MessageText() As String
         Get
-            Return Me.MessageBox.Text
+            Return Me.MessageTextBox.Text
         End Get
         Set(ByVal value As String)
-            Me.MessageBox.Text = value
+            Me.MessageTextBox.Text = value
         End Set
     End Property
 

@@ -23,7 +23,7 @@ Public Class MainFormJobsTests
             Assert.Single(dialogs.Messages)
         End Using
         Dim review As DataTableForm = Application.OpenForms.OfType(Of DataTableForm)().Single()
-        Dim table As DataTable = DirectCast(review.GetGrid.DataSource, DataTable)
+        Dim table As DataTable = DirectCast(review.TableGrid.DataSource, DataTable)
         review.Close()
         Return table
     End Function
