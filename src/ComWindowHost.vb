@@ -45,15 +45,15 @@ Public NotInheritable Class ComWindowHost
             Return m_oForm.GetCompPathDir
         End Get
         Set(ByVal Value As String)
-            Dim strCaption As String = Value
+            Dim strDocumentFile As String = Value
             ' Appends the first suffix unless the name already ends with either suffix. A Nothing
             ' value throws here.
-            If strCaption.EndsWith(StringTable.GetString(1208429051)) Or strCaption.EndsWith(StringTable.GetString(1208444872)) Then
+            If strDocumentFile.EndsWith(StringTable.GetString(1208429051)) Or strDocumentFile.EndsWith(StringTable.GetString(1208444872)) Then
                 'Do nothing
             Else
-                strCaption += StringTable.GetString(1208429051)
+                strDocumentFile += StringTable.GetString(1208429051)
             End If
-            m_oForm.SetCompPath(strCaption)
+            m_oForm.SetCompPath(strDocumentFile)
         End Set
     End Property
     Public Property Title() As String
