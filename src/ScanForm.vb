@@ -276,7 +276,7 @@ Friend NotInheritable Class ScanForm
 
                                             ' A row is added only when Open returns 0 for the folder
                                             ' joined with comServer.GetPathFileName.
-                                            status = lookup.Open((companyDir + "\" + comServer.GetPathFileName).ToString, 0)
+                                            status = lookup.Open(companyDir + "\" + comServer.GetPathFileName, 0)
                                             If status = 0 Then
                                                 row.Load(lookup.FileHandle)
 
@@ -376,7 +376,7 @@ Friend NotInheritable Class ScanForm
 
                                                     End Try
 
-                                                    status = lookup.Open((listedDir + "\" + comServer.GetPathFileName).ToString, 0)
+                                                    status = lookup.Open(listedDir + "\" + comServer.GetPathFileName, 0)
                                                     If status = 0 Then
                                                         row.Load(lookup.FileHandle)
 
