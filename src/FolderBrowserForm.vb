@@ -532,7 +532,7 @@ Public Class FolderBrowserForm
         End Try
 
         For Each Directory In dirs
-            'Find the Rvg file in the directory
+            'Find the path, company and system files in the directory
 
             nFiles = 0
             Try
@@ -602,7 +602,7 @@ Public Class FolderBrowserForm
                         lvDir.Items.Add(lvItem)
                         'remove object
                         oPathRecord = Nothing
-                        'close the Rvg file
+                        'close the path file
                         oDatasource.Close()
 
 
