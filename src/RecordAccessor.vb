@@ -190,8 +190,8 @@ Public NotInheritable Class RecordAccessor
     ''' its version. It returns False for a negative index. In that case recordIndex still takes the
     ''' negative value, while fileVersion and the offsets keep what the previous selection set.
     ''' </summary>
-    Public Function TrySelectRecord(ByVal lItemOrder As Short) As Boolean
-        recordIndex = lItemOrder
+    Public Function TrySelectRecord(ByVal handle As Short) As Boolean
+        recordIndex = handle
         If (recordIndex < 0) Then
             Return False
         End If
@@ -604,26 +604,26 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Name of line lIndex. The index is first passed through RecordStore.Clamp with the bounds 1 and
+    ''' Name of line index. The index is first passed through RecordStore.Clamp with the bounds 1 and
     ''' 4, and the result is used as a 1-based line number. The width is 18 bytes before version 26
     ''' and 49 from 26. The label then starts at 6 + 18 = 24 or 6 + 49 = 55 inside the line, which
     ''' is what posLineLabel holds.
     ''' </summary>
-    Public Property NameAtIndex(ByVal lIndex As Short) As String
+    Public Property NameAtIndex(ByVal index As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 18S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), 18S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), 49S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), 49S))
             End If
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 18S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), Value, 18S)
             Else
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineName), Value, 49S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), Value, 49S)
             End If
         End Set
     End Property
@@ -631,42 +631,42 @@ Public NotInheritable Class RecordAccessor
     ''' 4-byte integer at posLineInt: 66 inside the line below version 13, 74 from 13, 90 from 19
     ''' and 136 from 26.
     ''' </summary>
-    Public Property IntAtIndex(ByVal lIndex As Short) As Integer
+    Public Property IntAtIndex(ByVal index As Short) As Integer
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            Return (RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt)))
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            Return (RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineInt)))
         End Get
         Set(ByVal Value As Integer)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineInt), Value)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineInt), Value)
         End Set
     End Property
     ''' <summary>
     ''' Reset zeroes this value for all four lines. From version 26 it spans 116 to 136 inside the
     ''' line, 70 to 90 from 19, 62 to 74 from 13 and 58 to 66 below 13.
     ''' </summary>
-    Public Property DoubleAtIndex(ByVal lIndex As Short) As Double
+    Public Property DoubleAtIndex(ByVal index As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble)))
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineDouble)))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineDouble), Value)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineDouble), Value)
         End Set
     End Property
     ''' <summary>
     ''' Reset zeroes this value for all four lines. It sits directly before the double: 96 to 116
     ''' from version 26, 50 to 70 from 19, 50 to 62 from 13 and 50 to 58 below 13.
     ''' </summary>
-    Public Property AmountAtIndex(ByVal lIndex As Short) As Double
+    Public Property AmountAtIndex(ByVal index As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount)))
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineAmount)))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineAmount), Value)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineAmount), Value)
         End Set
     End Property
     ''' <summary>
@@ -709,14 +709,14 @@ Public NotInheritable Class RecordAccessor
     ''' Read through GetString without a width, like Text27. The slot is 16 bytes: 34 to 50 inside the
     ''' line before version 26, and 80 to 96 from 26.
     ''' </summary>
-    Public Property TextAtIndex(ByVal lIndex As Short) As String
+    Public Property TextAtIndex(ByVal index As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText)))
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineText)))
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineText), Value)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineText), Value)
         End Set
     End Property
     ''' <summary>
@@ -724,67 +724,67 @@ Public NotInheritable Class RecordAccessor
     ''' as True, so both the 1 written for older files and the -1 written for newer ones are
     ''' recognised.
     ''' </summary>
-    Public Property FlagAtIndex(ByVal lIndex As Short) As Boolean
+    Public Property FlagAtIndex(ByVal index As Short) As Boolean
         Get
-            Dim nTemp As Long
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            nTemp = RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag))
-            If nTemp = 0 Then
+            Dim stored As Long
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            stored = RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineFlag))
+            If stored = 0 Then
                 Return (False)
             Else
                 Return (True)
             End If
         End Get
         Set(ByVal Value As Boolean)
-            Dim nValue As Integer
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Dim stored As Integer
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             ' True is written as 1 in files before version 14 and as -1 from 14 on. False is
             ' always 0.
             If Value Then
                 If fileVersion < 14.0 Then
-                    nValue = 1
+                    stored = 1
                 Else
-                    nValue = -1
+                    stored = -1
                 End If
             Else
-                nValue = 0
+                stored = 0
             End If
-            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineFlag), nValue)
+            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineFlag), stored)
         End Set
     End Property
     ''' <summary>
     ''' 10 bytes before version 26 and 25 from 26. The label ends at posLineText: 24 + 10 = 34 and
     ''' 55 + 25 = 80.
     ''' </summary>
-    Public Property LabelAtIndex(ByVal lIndex As Short) As String
+    Public Property LabelAtIndex(ByVal index As Short) As String
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 10S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), 10S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), 25S))
+                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), 25S))
             End If
         End Get
         Set(ByVal Value As String)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 10S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), Value, 10S)
             Else
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineLabel), Value, 25S)
+                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), Value, 25S)
             End If
         End Set
     End Property
     ''' <summary>
     ''' 2 bytes at offset 4, between the 4-byte flag and the name at 6.
     ''' </summary>
-    Public Property ShortAtIndex(ByVal lIndex As Short) As Short
+    Public Property ShortAtIndex(ByVal index As Short) As Short
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            Return (RecordStore.GetShort(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort)))
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            Return (RecordStore.GetShort(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineShort)))
         End Get
         Set(ByVal Value As Short)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 4S, lIndex)
-            RecordStore.SetShort(CInt(recordIndex), CShort(posLineBase + (lLineIndex - 1) * lineStride + posLineShort), Value)
+            Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
+            RecordStore.SetShort(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineShort), Value)
         End Set
     End Property
     ''' <summary>
@@ -794,26 +794,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag03() As Boolean
         Get
-            Dim lValue As Integer = RecordStore.GetInteger(CInt(recordIndex), posFlag03)
-            If lValue = 0 Then
+            Dim stored As Integer = RecordStore.GetInteger(CInt(recordIndex), posFlag03)
+            If stored = 0 Then
                 Return (False)
             Else
                 Return (True)
             End If
         End Get
         Set(ByVal Value As Boolean)
-            Dim nValue As Integer
+            Dim stored As Integer
             ' Same 1 / -1 split at version 14 as FlagAtIndex.
             If Value Then
                 If fileVersion < 14.0 Then
-                    nValue = 1
+                    stored = 1
                 Else
-                    nValue = -1
+                    stored = -1
                 End If
             Else
-                nValue = 0
+                stored = 0
             End If
-            RecordStore.SetInteger(CInt(recordIndex), posFlag03, nValue)
+            RecordStore.SetInteger(CInt(recordIndex), posFlag03, stored)
         End Set
     End Property
     Public Property TaxAmount() As Double
@@ -838,8 +838,8 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag04() As Boolean
         Get
-            Dim nRet As Byte = RecordStore.GetByte(CInt(recordIndex), posFlag04)
-            If nRet = 1 Then
+            Dim stored As Byte = RecordStore.GetByte(CInt(recordIndex), posFlag04)
+            If stored = 1 Then
                 Return (True)
             Else
                 Return (False)
@@ -992,9 +992,9 @@ Public NotInheritable Class RecordAccessor
     ''' Fixed captions from StringTable for indices 0 to 12; any other index returns an empty
     ''' string. Each number is a StringTable key tied to its index.
     ''' </summary>
-    Public ReadOnly Property Caption1(ByVal lIndex As Short) As String
+    Public ReadOnly Property Caption1(ByVal index As Short) As String
         Get
-            Select Case lIndex
+            Select Case index
                 Case 0
                     Return (StringTable.GetString(1208449263))
                 Case 1
@@ -1030,9 +1030,9 @@ Public NotInheritable Class RecordAccessor
     ''' Same index range as Caption1, 0 to 12, with its own StringTable keys. Any other index
     ''' returns an empty string.
     ''' </summary>
-    Public ReadOnly Property Caption2(ByVal lIndex As Short) As String
+    Public ReadOnly Property Caption2(ByVal index As Short) As String
         Get
-            Select Case lIndex
+            Select Case index
                 Case 0
                     Return (StringTable.GetString(1208449958))
                 Case 1
@@ -1217,18 +1217,18 @@ Public NotInheritable Class RecordAccessor
         End Set
     End Property
     ''' <summary>
-    ''' Rate lIndex. The index is passed through RecordStore.Clamp with the bounds 1 and 20 and used
+    ''' Rate index. The index is passed through RecordStore.Clamp with the bounds 1 and 20 and used
     ''' 1-based. The 20 rates fill the space up to Text33: 854 + 20 * 20 = 1254 in versions 19 to
     ''' 25, 826 + 20 * 12 = 1066 in version 18, and 741 + 20 * 8 = 901 in versions 11 and 12.
     ''' </summary>
-    Public Property RateAtIndex(ByVal lIndex As Short) As Double
+    Public Property RateAtIndex(ByVal index As Short) As Double
         Get
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 20S, lIndex)
-            Return (RecordStore.GetDouble(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride))
+            Dim rateNumber As Short = RecordStore.Clamp(1S, 20S, index)
+            Return (RecordStore.GetDouble(CInt(recordIndex), posRateBase + (rateNumber - 1S) * rateStride))
         End Get
         Set(ByVal Value As Double)
-            Dim lLineIndex As Short = RecordStore.Clamp(1S, 20S, lIndex)
-            RecordStore.SetDouble(CInt(recordIndex), posRateBase + (lLineIndex - 1S) * rateStride, Value)
+            Dim rateNumber As Short = RecordStore.Clamp(1S, 20S, index)
+            RecordStore.SetDouble(CInt(recordIndex), posRateBase + (rateNumber - 1S) * rateStride, Value)
         End Set
     End Property
     Public Property DiscountDate() As Date
@@ -1353,11 +1353,11 @@ Public NotInheritable Class RecordAccessor
     End Property
     ''' <summary>
     ''' Raw byte at an absolute offset inside the record, independent of the version layout. CShort
-    ''' throws OverflowException when lIndex is outside -32768 to 32767.
+    ''' throws OverflowException when offset is outside -32768 to 32767.
     ''' </summary>
-    Public ReadOnly Property ByteAt(ByVal lIndex As Integer) As Byte
+    Public ReadOnly Property ByteAt(ByVal offset As Integer) As Byte
         Get
-            Return (RecordStore.GetByte(CInt(recordIndex), CShort(lIndex)))
+            Return (RecordStore.GetByte(CInt(recordIndex), CShort(offset)))
         End Get
     End Property
     Public Property AccountId() As Integer
@@ -1380,9 +1380,9 @@ Public NotInheritable Class RecordAccessor
     ''' Indices 1 to 8 only. Index 0 and any other value return an empty string, unlike Caption1 and
     ''' Caption2, which start at 0.
     ''' </summary>
-    Public ReadOnly Property Caption3(ByVal lIndex As Short) As String
+    Public ReadOnly Property Caption3(ByVal index As Short) As String
         Get
-            Select Case lIndex
+            Select Case index
                 Case 1
                     Return (StringTable.GetString(1208419475))
                 Case 2
@@ -1677,7 +1677,7 @@ Public NotInheritable Class RecordAccessor
     ''' <summary>
     ''' The slot holds a Long of 8 bytes (6283 up to Flag07 at 6291 in versions 19 to 25), not
     ''' characters. The getter reads the Long with GetValue and hands it to RecordStore.LongToText to get the
-    ''' string. The setter passes Value and l to RecordStore.TextToLong and then writes l. The field is
+    ''' string. The setter passes Value and number to RecordStore.TextToLong and then writes number. The field is
     ''' present from version 17.
     ''' </summary>
     Public Property Text60() As String
@@ -1685,9 +1685,9 @@ Public NotInheritable Class RecordAccessor
             Return (RecordStore.LongToText(RecordStore.GetValue(CInt(recordIndex), posText60)))
         End Get
         Set(ByVal Value As String)
-            Dim l As Long
-            RecordStore.TextToLong(Value, l)
-            RecordStore.PutValue(CInt(recordIndex), posText60, l)
+            Dim number As Long
+            RecordStore.TextToLong(Value, number)
+            RecordStore.PutValue(CInt(recordIndex), posText60, number)
         End Set
     End Property
     Public Property TransactionDate() As Date
