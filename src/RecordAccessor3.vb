@@ -53,7 +53,7 @@ Public NotInheritable Class RecordAccessor3
             Return False
         End If
         'Version of current
-        fileVersion = RecordStore.dbb_Base(recordIndex).dbb_BaseVersion
+        fileVersion = RecordStore.Files(recordIndex).Version
         'Variables setup
         SetOffsets()
         Return True
@@ -65,7 +65,7 @@ Public NotInheritable Class RecordAccessor3
     ''' ranges of the matching properties. Always returns 0.
     ''' </summary>
     Public Function ClearRecord() As Short
-        RecordStore.glb_GLTable(recordIndex)
+        RecordStore.ClearRecord(recordIndex)
         Dim i As Short
         For i = 0 To 41
             ' Each period is a block 3 * amountWidth wide, with columns A, B and C at 0, amountWidth and 2 *
