@@ -431,7 +431,7 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Text12() As String
         Get
-            Return (String.Empty.ToString)
+            Return (String.Empty)
         End Get
         Set(ByVal Value As String)
         End Set
@@ -847,9 +847,9 @@ Public NotInheritable Class RecordAccessor
         End Get
         Set(ByVal Value As Boolean)
             If Value Then
-                RecordStore.PutByte(CInt(recordIndex), CInt(posFlag04), CByte(1))
+                RecordStore.PutByte(CInt(recordIndex), posFlag04, 1)
             Else
-                RecordStore.PutByte(CInt(recordIndex), CInt(posFlag04), CByte(0))
+                RecordStore.PutByte(CInt(recordIndex), posFlag04, 0)
             End If
         End Set
     End Property
@@ -893,7 +893,7 @@ Public NotInheritable Class RecordAccessor
             Return (RecordStore.GetByte(CInt(recordIndex), posByte01))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), CInt(posByte01), Value)
+            RecordStore.PutByte(CInt(recordIndex), posByte01, Value)
         End Set
     End Property
     Public Property InvoiceDate() As Date
@@ -964,7 +964,7 @@ Public NotInheritable Class RecordAccessor
             Return (Chr(RecordStore.GetByte(CInt(recordIndex), posText29)).ToString)
         End Get
         Set(ByVal Value As String)
-            RecordStore.PutByte(CInt(recordIndex), CInt(posText29), CByte(Asc(Value)))
+            RecordStore.PutByte(CInt(recordIndex), posText29, CByte(Asc(Value)))
         End Set
     End Property
     ''' <summary>
@@ -1583,7 +1583,7 @@ Public NotInheritable Class RecordAccessor
             Return (RecordStore.GetByte(CInt(recordIndex), posByte02))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), CInt(posByte02), Value)
+            RecordStore.PutByte(CInt(recordIndex), posByte02, Value)
         End Set
     End Property
     Public Property Byte03() As Byte
@@ -1591,7 +1591,7 @@ Public NotInheritable Class RecordAccessor
             Return (RecordStore.GetByte(CInt(recordIndex), posByte03))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), CInt(posByte03), Value)
+            RecordStore.PutByte(CInt(recordIndex), posByte03, Value)
         End Set
     End Property
     Public Property Number16() As Integer
