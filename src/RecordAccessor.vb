@@ -21,13 +21,13 @@ Public NotInheritable Class RecordAccessor
     ''' byte position in the selected version's layout. Until TrySelectRecord succeeds, every offset
     ''' is 0.
     ''' </summary>
-    Private posText01 As Short
-    Private posText02 As Short
+    Private posReference As Short
+    Private posAccountName As Short
     Private posText03 As Short
-    Private posAmount01 As Short
-    Private posAmount02 As Short
-    Private posText04 As Short
-    Private posFlag01 As Short
+    Private posAmount As Short
+    Private posBalance As Short
+    Private posTerms As Short
+    Private posVoided As Short
     Private posText05 As Short
     Private posText06 As Short
     Private posText07 As Short
@@ -36,7 +36,7 @@ Public NotInheritable Class RecordAccessor
     Private posShort01 As Short
     Private posText09 As Short
     Private posText10 As Short
-    Private posText11 As Short
+    Private posKey As Short
     Private posReserved As Short
     Private posDate01 As Short
     Private posNumber01 As Short
@@ -44,16 +44,16 @@ Public NotInheritable Class RecordAccessor
     Private posText15 As Short
     Private posText16 As Short
     Private posText13 As Short
-    Private posText17 As Short
-    Private posFlag02 As Short
-    Private posText18 As Short
+    Private posLinkedReference As Short
+    Private posActive As Short
+    Private posCode As Short
     Private posText19 As Short
-    Private posText20 As Short
+    Private posCategory As Short
     Private posText21 As Short
     Private posDate02 As Short
-    Private posDate03 As Short
-    Private posDate04 As Short
-    Private posDate05 As Short
+    Private posEntryDate As Short
+    Private posPaidDate As Short
+    Private posDocumentDate As Short
     Private posText22 As Short
     Private posText23 As Short
     Private posText24 As Short
@@ -64,72 +64,72 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Private posLineBase As Short
     Private posFlag03 As Short
-    Private posAmount04 As Short
-    Private posDate06 As Short
+    Private posTaxAmount As Short
+    Private posPostDate As Short
     Private posFlag04 As Short
     Private posNumber02 As Short
     Private posNumber03 As Short
     Private posText26 As Short
-    Private posFlag05 As Short
+    Private posPaidInFull As Short
     Private posByte01 As Short
-    Private posDate07 As Short
+    Private posInvoiceDate As Short
     Private posText27 As Short
-    Private posFlag06 As Short
-    Private posNumber04 As Short
-    Private posText28 As Short
+    Private posReconciled As Short
+    Private posSequence As Short
+    Private posMemo As Short
     Private posFlag07 As Short
-    Private posText29 As Short
-    Private posShort03 As Short
+    Private posStatusText As Short
+    Private posJournalType As Short
     Private posShort02 As Short
     Private posNumber05 As Short
     Private posNumber06 As Short
-    Private posNumber07 As Short
-    Private posText31 As Short
+    Private posSourceCount As Short
+    Private posTermsCode As Short
     Private posNumber08 As Short
     Private posNumber09 As Short
-    Private posText30 As Short
-    Private posText32 As Short
+    Private posTitle As Short
+    Private posDescription As Short
     Private posText33 As Short
-    Private posFlag08 As Short
-    Private posNumber10 As Short
-    Private posShort04 As Short
-    Private posText34 As Short
-    Private posNumber11 As Short
-    Private posFlag09 As Short
-    Private posAmount05 As Short
+    Private posImported As Short
+    Private posDocumentKey As Short
+    Private posStatusCode As Short
+    Private posCaption As Short
+    Private posItemId As Short
+    Private posRecurring As Short
+    Private posTotal As Short
     Private posRateBase As Short
-    Private posDate08 As Short
-    Private posText35 As Short
-    Private posShort05 As Short
+    Private posDiscountDate As Short
+    Private posShipVia As Short
+    Private posPaymentMethod As Short
     Private posNumber12 As Short
-    Private posDate09 As Short
-    Private posShort06 As Short
-    Private posFlag10 As Short
-    Private posFlag11 As Short
-    Private posFlag12 As Short
-    Private posFlag13 As Short
-    Private posFlag14 As Short
-    Private posText36 As Short
+    Private posClosedDate As Short
+    Private posPeriod As Short
+    Private posPosted As Short
+    Private posPrinted As Short
+    Private posIsProcessed As Short
+    Private posCleared As Short
+    Private posMarkedForDeletion As Short
+    Private posSalesperson As Short
     Private posText37 As Short
     Private posDate10 As Short
     Private posText38 As Short
-    Private posNumber13 As Short
-    Private posShort07 As Short
-    Private posText39 As Short
-    Private posText40 As Short
-    Private posFlag15 As Short
-    Private posNumber14 As Short
+    Private posAccountId As Short
+    Private posEntryKind As Short
+    Private posSerialNumber As Short
+    Private posRemark As Short
+    Private posReversed As Short
+    Private posQuantity As Short
     Private posText41 As Short
     Private posDate11 As Short
-    Private posDate12 As Short
-    Private posNumber15 As Short
-    Private posText42 As Short
-    Private posText43 As Short
-    Private posText44 As Short
-    Private posText45 As Short
-    Private posText47 As Short
-    Private posText48 As Short
-    Private posText46 As Short
+    Private posDueDate As Short
+    Private posLinkNumber As Short
+    Private posAddressLine1 As Short
+    Private posAddressLine2 As Short
+    Private posCity As Short
+    Private posCountry As Short
+    Private posState As Short
+    Private posPostalCode As Short
+    Private posAddressName As Short
     Private posText49 As Short
     Private posText50 As Short
     Private posText51 As Short
@@ -144,15 +144,15 @@ Public NotInheritable Class RecordAccessor
     Private posText56 As Short
     Private posText57 As Short
     Private posText58 As Short
-    Private posText59 As Short
+    Private posComment As Short
     Private posText60 As Short
-    Private posDate13 As Short
-    Private posShort08 As Short
+    Private posTransactionDate As Short
+    Private posLinkType As Short
     Private posNumber18 As Short
     Private posNumber19 As Short
     Private posNumber20 As Short
-    Private posFlag16 As Short
-    Private posShort09 As Short
+    Private posExported As Short
+    Private posStatus As Short
     Private posText61 As Short
     ''' <summary>
     ''' Offsets inside one line slot, measured from the slot's start. The amount and double follow
@@ -208,9 +208,9 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Function Reset() As Short
         RecordStore.ClearRecord(CInt(recordIndex))
-        RecordStore.SetDouble(CInt(recordIndex), posAmount05, 0.0)
-        RecordStore.SetDouble(CInt(recordIndex), posAmount04, 0.0)
-        RecordStore.SetDouble(CInt(recordIndex), posAmount02, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posTotal, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posTaxAmount, 0.0)
+        RecordStore.SetDouble(CInt(recordIndex), posBalance, 0.0)
         RecordStore.SetDouble(CInt(recordIndex), posAmount03, 0.0)
         ' Twenty rates, the same count RateAtIndex accepts (1 to 20). The loop index here is
         ' 0-based, so the first rate is at posRateBase itself.
@@ -235,10 +235,10 @@ Public NotInheritable Class RecordAccessor
 
     Public Property Reference() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText01, 22S))
+            Return (RecordStore.GetString(CInt(recordIndex), posReference, 22S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText01, Value, 22S)
+            RecordStore.SetString(CInt(recordIndex), posReference, Value, 22S)
         End Set
     End Property
     ''' <summary>
@@ -250,16 +250,16 @@ Public NotInheritable Class RecordAccessor
     Public Property AccountName() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText02, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAccountName, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText02, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAccountName, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText02, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posAccountName, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText02, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posAccountName, Value, 51S)
             End If
         End Set
     End Property
@@ -290,18 +290,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Amount() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount01))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount01, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posAmount, Value)
         End Set
     End Property
     Public Property Balance() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount02))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posBalance))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount02, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posBalance, Value)
         End Set
     End Property
     ''' <summary>
@@ -310,10 +310,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Terms() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText04, 15S))
+            Return (RecordStore.GetString(CInt(recordIndex), posTerms, 15S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText04, Value, 15S)
+            RecordStore.SetString(CInt(recordIndex), posTerms, Value, 15S)
         End Set
     End Property
     ''' <summary>
@@ -322,10 +322,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Voided() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag01))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posVoided))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag01, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posVoided, Value)
         End Set
     End Property
     Public Property Text05() As String
@@ -423,10 +423,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Key() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText11, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posKey, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText11, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posKey, Value, 16S)
         End Set
     End Property
     Public Property Text12() As String
@@ -497,26 +497,26 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property LinkedReference() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText17, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posLinkedReference, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText17, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posLinkedReference, Value, 21S)
         End Set
     End Property
     Public Property Active() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag02))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posActive))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag02, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posActive, Value)
         End Set
     End Property
     Public Property Code() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText18, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posCode, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText18, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posCode, Value, 16S)
         End Set
     End Property
     Public Property Text19() As String
@@ -529,10 +529,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Category() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText20, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posCategory, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText20, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posCategory, Value, 21S)
         End Set
     End Property
     Public Property Text21() As String
@@ -553,26 +553,26 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property EntryDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate03))
+            Return (RecordStore.GetDate(CInt(recordIndex), posEntryDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate03, Value)
+            RecordStore.PutDate(CInt(recordIndex), posEntryDate, Value)
         End Set
     End Property
     Public Property PaidDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate04))
+            Return (RecordStore.GetDate(CInt(recordIndex), posPaidDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate04, Value)
+            RecordStore.PutDate(CInt(recordIndex), posPaidDate, Value)
         End Set
     End Property
     Public Property DocumentDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate05))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDocumentDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate05, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDocumentDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -818,18 +818,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property TaxAmount() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount04))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posTaxAmount))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount04, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posTaxAmount, Value)
         End Set
     End Property
     Public Property PostDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate06))
+            Return (RecordStore.GetDate(CInt(recordIndex), posPostDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate06, Value)
+            RecordStore.PutDate(CInt(recordIndex), posPostDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -879,10 +879,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property PaidInFull() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag05))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posPaidInFull))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag05, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posPaidInFull, Value)
         End Set
     End Property
     ''' <summary>
@@ -898,10 +898,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property InvoiceDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate07))
+            Return (RecordStore.GetDate(CInt(recordIndex), posInvoiceDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate07, Value)
+            RecordStore.PutDate(CInt(recordIndex), posInvoiceDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -919,18 +919,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Reconciled() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag06))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posReconciled))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag06, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posReconciled, Value)
         End Set
     End Property
     Public Property Sequence() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber04))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posSequence))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber04, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posSequence, Value)
         End Set
     End Property
     ''' <summary>
@@ -939,10 +939,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Memo() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText28, 2001S))
+            Return (RecordStore.GetString(CInt(recordIndex), posMemo, 2001S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText28, Value, 2001S)
+            RecordStore.SetString(CInt(recordIndex), posMemo, Value, 2001S)
         End Set
     End Property
     Public Property Flag07() As Boolean
@@ -961,10 +961,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property StatusText() As String
         Get
-            Return (Chr(RecordStore.GetByte(CInt(recordIndex), posText29)).ToString)
+            Return (Chr(RecordStore.GetByte(CInt(recordIndex), posStatusText)).ToString)
         End Get
         Set(ByVal Value As String)
-            RecordStore.PutByte(CInt(recordIndex), posText29, CByte(Asc(Value)))
+            RecordStore.PutByte(CInt(recordIndex), posStatusText, CByte(Asc(Value)))
         End Set
     End Property
     ''' <summary>
@@ -982,10 +982,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property JournalType() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort03))
+            Return (RecordStore.GetShort(CInt(recordIndex), posJournalType))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort03, Value)
+            RecordStore.SetShort(CInt(recordIndex), posJournalType, Value)
         End Set
     End Property
     ''' <summary>
@@ -1082,26 +1082,26 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property SourceCount() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber07))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posSourceCount))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber07, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posSourceCount, Value)
         End Set
     End Property
     Public Property Title() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText30, 31S))
+            Return (RecordStore.GetString(CInt(recordIndex), posTitle, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText30, Value, 31S)
+            RecordStore.SetString(CInt(recordIndex), posTitle, Value, 31S)
         End Set
     End Property
     Public Property TermsCode() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText31, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posTermsCode, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText31, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posTermsCode, Value, 21S)
         End Set
     End Property
     Public Property Number08() As Integer
@@ -1122,10 +1122,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Description() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText32, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posDescription, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText32, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posDescription, Value, 40S)
         End Set
     End Property
     Public Property Text33() As String
@@ -1138,18 +1138,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Imported() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag08))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posImported))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag08, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posImported, Value)
         End Set
     End Property
     Public Property DocumentKey() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber10))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posDocumentKey))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber10, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posDocumentKey, Value)
         End Set
     End Property
     ''' <summary>
@@ -1178,42 +1178,42 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property StatusCode() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort04))
+            Return (RecordStore.GetShort(CInt(recordIndex), posStatusCode))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort04, Value)
+            RecordStore.SetShort(CInt(recordIndex), posStatusCode, Value)
         End Set
     End Property
     Public Property Caption() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText34, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posCaption, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText34, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posCaption, Value, 21S)
         End Set
     End Property
     Public Property ItemId() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber11))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posItemId))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber11, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posItemId, Value)
         End Set
     End Property
     Public Property Recurring() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag09))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posRecurring))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag09, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posRecurring, Value)
         End Set
     End Property
     Public Property Total() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount05))
+            Return (RecordStore.GetDouble(CInt(recordIndex), posTotal))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount05, Value)
+            RecordStore.SetDouble(CInt(recordIndex), posTotal, Value)
         End Set
     End Property
     ''' <summary>
@@ -1233,26 +1233,26 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property DiscountDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate08))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDiscountDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate08, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDiscountDate, Value)
         End Set
     End Property
     Public Property ShipVia() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText35, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posShipVia, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText35, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posShipVia, Value, 21S)
         End Set
     End Property
     Public Property PaymentMethod() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort05))
+            Return (RecordStore.GetShort(CInt(recordIndex), posPaymentMethod))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort05, Value)
+            RecordStore.SetShort(CInt(recordIndex), posPaymentMethod, Value)
         End Set
     End Property
     Public Property Number12() As Integer
@@ -1265,66 +1265,66 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property ClosedDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate09))
+            Return (RecordStore.GetDate(CInt(recordIndex), posClosedDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate09, Value)
+            RecordStore.PutDate(CInt(recordIndex), posClosedDate, Value)
         End Set
     End Property
     Public Property Period() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort06))
+            Return (RecordStore.GetShort(CInt(recordIndex), posPeriod))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort06, Value)
+            RecordStore.SetShort(CInt(recordIndex), posPeriod, Value)
         End Set
     End Property
     Public Property Posted() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag10))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posPosted))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag10, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posPosted, Value)
         End Set
     End Property
     Public Property Printed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag11))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posPrinted))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag11, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posPrinted, Value)
         End Set
     End Property
     Public Property IsProcessed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag12))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posIsProcessed))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag12, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posIsProcessed, Value)
         End Set
     End Property
     Public Property Cleared() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag13))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posCleared))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag13, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posCleared, Value)
         End Set
     End Property
     Public Property MarkedForDeletion() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag14))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posMarkedForDeletion))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag14, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posMarkedForDeletion, Value)
         End Set
     End Property
     Public Property Salesperson() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText36, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posSalesperson, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText36, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posSalesperson, Value, 21S)
         End Set
     End Property
     Public Property Text37() As String
@@ -1362,18 +1362,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property AccountId() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber13))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posAccountId))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber13, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posAccountId, Value)
         End Set
     End Property
     Public Property EntryKind() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort07))
+            Return (RecordStore.GetShort(CInt(recordIndex), posEntryKind))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort07, Value)
+            RecordStore.SetShort(CInt(recordIndex), posEntryKind, Value)
         End Set
     End Property
     ''' <summary>
@@ -1406,34 +1406,34 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property SerialNumber() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText39, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posSerialNumber, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText39, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posSerialNumber, Value, 21S)
         End Set
     End Property
     Public Property Remark() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText40, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posRemark, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText40, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posRemark, Value, 21S)
         End Set
     End Property
     Public Property Reversed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag15))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posReversed))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag15, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posReversed, Value)
         End Set
     End Property
     Public Property Quantity() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber14))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posQuantity))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber14, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posQuantity, Value)
         End Set
     End Property
     Public Property Text41() As String
@@ -1454,18 +1454,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property DueDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate12))
+            Return (RecordStore.GetDate(CInt(recordIndex), posDueDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate12, Value)
+            RecordStore.PutDate(CInt(recordIndex), posDueDate, Value)
         End Set
     End Property
     Public Property LinkNumber() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber15))
+            Return (RecordStore.GetInteger(CInt(recordIndex), posLinkNumber))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber15, Value)
+            RecordStore.SetInteger(CInt(recordIndex), posLinkNumber, Value)
         End Set
     End Property
     ''' <summary>
@@ -1475,16 +1475,16 @@ Public NotInheritable Class RecordAccessor
     Public Property AddressLine1() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText42, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine1, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText42, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine1, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText42, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posAddressLine1, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText42, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posAddressLine1, Value, 51S)
             End If
         End Set
     End Property
@@ -1494,33 +1494,33 @@ Public NotInheritable Class RecordAccessor
     Public Property AddressLine2() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText43, 31S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine2, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText43, 51S))
+                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine2, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText43, Value, 31S)
+                RecordStore.SetString(CInt(recordIndex), posAddressLine2, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText43, Value, 51S)
+                RecordStore.SetString(CInt(recordIndex), posAddressLine2, Value, 51S)
             End If
         End Set
     End Property
     Public Property City() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText44, 21S))
+            Return (RecordStore.GetString(CInt(recordIndex), posCity, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText44, Value, 21S)
+            RecordStore.SetString(CInt(recordIndex), posCity, Value, 21S)
         End Set
     End Property
     Public Property Country() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText45, 16S))
+            Return (RecordStore.GetString(CInt(recordIndex), posCountry, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText45, Value, 16S)
+            RecordStore.SetString(CInt(recordIndex), posCountry, Value, 16S)
         End Set
     End Property
     ''' <summary>
@@ -1528,26 +1528,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property AddressName() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText46, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posAddressName, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText46, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posAddressName, Value, 40S)
         End Set
     End Property
     Public Property State() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText47, 3S))
+            Return (RecordStore.GetString(CInt(recordIndex), posState, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText47, Value, 3S)
+            RecordStore.SetString(CInt(recordIndex), posState, Value, 3S)
         End Set
     End Property
     Public Property PostalCode() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText48, 13S))
+            Return (RecordStore.GetString(CInt(recordIndex), posPostalCode, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText48, Value, 13S)
+            RecordStore.SetString(CInt(recordIndex), posPostalCode, Value, 13S)
         End Set
     End Property
     Public Property Text49() As String
@@ -1668,10 +1668,10 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Comment() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText59, 40S))
+            Return (RecordStore.GetString(CInt(recordIndex), posComment, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText59, Value, 40S)
+            RecordStore.SetString(CInt(recordIndex), posComment, Value, 40S)
         End Set
     End Property
     ''' <summary>
@@ -1692,18 +1692,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property TransactionDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate13))
+            Return (RecordStore.GetDate(CInt(recordIndex), posTransactionDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate13, Value)
+            RecordStore.PutDate(CInt(recordIndex), posTransactionDate, Value)
         End Set
     End Property
     Public Property LinkType() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort08))
+            Return (RecordStore.GetShort(CInt(recordIndex), posLinkType))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort08, Value)
+            RecordStore.SetShort(CInt(recordIndex), posLinkType, Value)
         End Set
     End Property
     Public Property Number18() As Integer
@@ -1732,18 +1732,18 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Exported() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag16))
+            Return (RecordStore.GetBoolean(CInt(recordIndex), posExported))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag16, Value)
+            RecordStore.SetBoolean(CInt(recordIndex), posExported, Value)
         End Set
     End Property
     Public Property Status() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort09))
+            Return (RecordStore.GetShort(CInt(recordIndex), posStatus))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort09, Value)
+            RecordStore.SetShort(CInt(recordIndex), posStatus, Value)
         End Set
     End Property
     Public Property Text61() As String
@@ -1761,90 +1761,90 @@ Public NotInheritable Class RecordAccessor
     ''' versions insert or widen fields, so most offsets shift between bands.
     ''' </summary>
     Private Sub InitOffsets()
-        ' From version 19, Date02 has no slot and amounts are 20 bytes wide. That is why Text39
+        ' From version 19, Date02 has no slot and amounts are 20 bytes wide. That is why SerialNumber
         ' moves from 84 in version 18 to 92 here.
         If fileVersion >= 19.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 5
-            posShort03 = 7
+            posPeriod = 5
+            posJournalType = 7
             posByte03 = 9
             posShort02 = 10
-            posText29 = 12
-            posNumber04 = 13
-            posDate13 = 17
+            posStatusText = 12
+            posSequence = 13
+            posTransactionDate = 17
             posText27 = 21
-            posNumber10 = 37
+            posDocumentKey = 37
             posText23 = 41
-            posAmount01 = 72
-            posText39 = 92
-            posFlag10 = 113
-            posFlag11 = 114
-            posFlag13 = 115
-            posFlag01 = 116
+            posAmount = 72
+            posSerialNumber = 92
+            posPosted = 113
+            posPrinted = 114
+            posCleared = 115
+            posVoided = 116
             posDate02 = -1
             posText41 = 117
-            posNumber13 = 126
-            posShort07 = 130
-            posNumber14 = 132
-            posFlag06 = 136
-            posShort08 = 137
-            posFlag15 = 139
-            posText30 = 140
+            posAccountId = 126
+            posEntryKind = 130
+            posQuantity = 132
+            posReconciled = 136
+            posLinkType = 137
+            posReversed = 139
+            posTitle = 140
             posText22 = 171
-            ' Version 26 widens several texts, so every offset from Date05 on differs between
-            ' these two branches. For example, Text22 grows from 9 to 21 bytes, which moves Date05
+            ' Version 26 widens several texts, so every offset from DocumentDate on differs between
+            ' these two branches. For example, Text22 grows from 9 to 21 bytes, which moves DocumentDate
             ' from 180 to 192.
             If fileVersion < 26.0 Then
-                posDate05 = 180
-                posNumber07 = 184
-                posText32 = 188
-                posText02 = 228
+                posDocumentDate = 180
+                posSourceCount = 184
+                posDescription = 188
+                posAccountName = 228
                 posText03 = 259
-                posText17 = 290
+                posLinkedReference = 290
                 posText50 = 311
                 posText61 = 314
-                posText18 = 327
-                posText35 = 343
-                posFlag09 = 364
-                posNumber11 = 366
-                posText36 = 370
-                posDate03 = 391
-                posDate06 = 395
-                posAmount04 = 399
-                posText59 = 419
-                posDate07 = 459
-                posFlag08 = 463
+                posCode = 327
+                posShipVia = 343
+                posRecurring = 364
+                posItemId = 366
+                posSalesperson = 370
+                posEntryDate = 391
+                posPostDate = 395
+                posTaxAmount = 399
+                posComment = 419
+                posInvoiceDate = 459
+                posImported = 463
                 posFlag04 = 464
-                posNumber15 = 465
-                posText46 = 469
-                posText42 = 509
-                posText43 = 540
-                posText44 = 571
-                posText47 = 592
-                posText48 = 595
-                posText45 = 608
+                posLinkNumber = 465
+                posAddressName = 469
+                posAddressLine1 = 509
+                posAddressLine2 = 540
+                posCity = 571
+                posState = 592
+                posPostalCode = 595
+                posCountry = 608
                 posText38 = 624
                 posText49 = 645
                 posText37 = 666
-                posDate12 = 687
-                posText31 = 691
+                posDueDate = 687
+                posTermsCode = 691
                 posNumber09 = 712
                 posNumber08 = 716
-                posText34 = 720
-                posFlag16 = 741
-                posText20 = 742
-                posDate08 = 763
-                posFlag02 = 767
-                posFlag05 = 768
-                posDate04 = 769
+                posCaption = 720
+                posExported = 741
+                posCategory = 742
+                posDiscountDate = 763
+                posActive = 767
+                posPaidInFull = 768
+                posPaidDate = 769
                 posText26 = 773
-                posText01 = 784
-                posShort04 = 806
-                posAmount05 = 808
-                posAmount02 = 828
-                posDate09 = 848
-                posShort09 = 852
+                posReference = 784
+                posStatusCode = 806
+                posTotal = 808
+                posBalance = 828
+                posClosedDate = 848
+                posStatus = 852
                 ' 20 rates of 20 bytes: 854 + 400 = 1254, where Text33 starts.
                 posRateBase = 854
                 ' Text33 is 2001 bytes: 1254 + 2001 = 3255, where Number19 starts.
@@ -1857,7 +1857,7 @@ Public NotInheritable Class RecordAccessor
                 posText09 = 3365
                 posText14 = 3386
                 posText16 = 3389
-                posText11 = 3402
+                posKey = 3402
                 posReserved = -1
                 posText15 = 3418
                 posText19 = 3434
@@ -1867,9 +1867,9 @@ Public NotInheritable Class RecordAccessor
                 posText10 = 3478
                 posDate10 = 3607
                 posAmount03 = 3611
-                posText28 = 3631
+                posMemo = 3631
                 posText51 = 5632
-                posFlag12 = 5793
+                posIsProcessed = 5793
                 posNumber03 = 5794
                 posNumber02 = -1
                 posText56 = -1
@@ -1881,7 +1881,7 @@ Public NotInheritable Class RecordAccessor
                 posText57 = -1
                 posText58 = -1
                 posDate11 = 5798
-                posText40 = 5802
+                posRemark = 5802
                 posFlag03 = 5823
                 posText24 = 5827
                 posText25 = 5845
@@ -1891,10 +1891,10 @@ Public NotInheritable Class RecordAccessor
                 posByte01 = 6235
                 posNumber16 = 6236
                 posText21 = 6240
-                posText04 = 6261
+                posTerms = 6261
                 posNumber20 = 6276
-                posFlag14 = 6280
-                posShort05 = 6281
+                posMarkedForDeletion = 6280
+                posPaymentMethod = 6281
                 posText60 = 6283
                 ' Fields added within the 19 to 25 range. Each is -1 in the versions before it
                 ' appeared; from 26 on, all of them are present.
@@ -1916,55 +1916,55 @@ Public NotInheritable Class RecordAccessor
                     posText05 = -1
                 End If
             Else
-                posDate05 = 192
-                posNumber07 = 196
-                posText32 = 200
-                posText02 = 240
+                posDocumentDate = 192
+                posSourceCount = 196
+                posDescription = 200
+                posAccountName = 240
                 posText03 = 291
-                posText17 = 342
+                posLinkedReference = 342
                 posText50 = 363
                 posText61 = 366
-                posText18 = 379
-                posText35 = 395
-                posFlag09 = 416
-                posNumber11 = 418
-                posText36 = 422
-                posDate03 = 443
-                posDate06 = 447
-                posAmount04 = 451
-                posText59 = 471
-                posDate07 = 511
-                posFlag08 = 515
+                posCode = 379
+                posShipVia = 395
+                posRecurring = 416
+                posItemId = 418
+                posSalesperson = 422
+                posEntryDate = 443
+                posPostDate = 447
+                posTaxAmount = 451
+                posComment = 471
+                posInvoiceDate = 511
+                posImported = 515
                 posFlag04 = 516
-                posNumber15 = 517
-                posText46 = 521
-                posText42 = 561
-                posText43 = 612
-                posText44 = 663
-                posText47 = 684
-                posText48 = 687
-                posText45 = 700
+                posLinkNumber = 517
+                posAddressName = 521
+                posAddressLine1 = 561
+                posAddressLine2 = 612
+                posCity = 663
+                posState = 684
+                posPostalCode = 687
+                posCountry = 700
                 posText38 = 716
                 posText49 = 737
                 posText37 = 758
-                posDate12 = 779
-                posText31 = 783
+                posDueDate = 779
+                posTermsCode = 783
                 posNumber09 = 804
                 posNumber08 = 808
-                posText34 = 812
-                posFlag16 = 833
-                posText20 = 834
-                posDate08 = 855
-                posFlag02 = 859
-                posFlag05 = 860
-                posDate04 = 861
+                posCaption = 812
+                posExported = 833
+                posCategory = 834
+                posDiscountDate = 855
+                posActive = 859
+                posPaidInFull = 860
+                posPaidDate = 861
                 posText26 = 865
-                posText01 = 876
-                posShort04 = 898
-                posAmount05 = 900
-                posAmount02 = 920
-                posDate09 = 940
-                posShort09 = 944
+                posReference = 876
+                posStatusCode = 898
+                posTotal = 900
+                posBalance = 920
+                posClosedDate = 940
+                posStatus = 944
                 posRateBase = 946
                 posText33 = 1346
                 posNumber19 = 3347
@@ -1975,7 +1975,7 @@ Public NotInheritable Class RecordAccessor
                 posText09 = 3497
                 posText14 = 3518
                 posText16 = 3521
-                posText11 = 3534
+                posKey = 3534
                 posText15 = 3550
                 posText19 = 3566
                 posDate01 = 3597
@@ -1984,12 +1984,12 @@ Public NotInheritable Class RecordAccessor
                 posText10 = 3610
                 posDate10 = 3739
                 posAmount03 = 3743
-                posText28 = 3763
+                posMemo = 3763
                 posText51 = 5764
-                posFlag12 = 5925
+                posIsProcessed = 5925
                 posNumber03 = 5926
                 posDate11 = 5930
-                posText40 = 5934
+                posRemark = 5934
                 posFlag03 = 5955
                 posText24 = 5959
                 posText25 = 6008
@@ -1998,9 +1998,9 @@ Public NotInheritable Class RecordAccessor
                 posByte01 = 6597
                 posNumber16 = 6598
                 posText21 = 6602
-                posText04 = 6623
-                posFlag14 = 6638
-                posShort05 = 6639
+                posTerms = 6623
+                posMarkedForDeletion = 6638
+                posPaymentMethod = 6639
                 posText60 = 6641
                 posFlag07 = 6649
                 posNumber12 = 6650
@@ -2021,81 +2021,81 @@ Public NotInheritable Class RecordAccessor
         ElseIf fileVersion >= 18.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 5
-            posShort03 = 7
+            posPeriod = 5
+            posJournalType = 7
             posByte03 = 9
             posShort02 = 10
-            posText29 = 12
-            posNumber04 = 13
-            posDate13 = 17
+            posStatusText = 12
+            posSequence = 13
+            posTransactionDate = 17
             posText27 = 21
-            posNumber10 = 37
+            posDocumentKey = 37
             posText23 = 41
-            posAmount01 = 72
-            posText39 = 84
-            posFlag10 = 105
-            posFlag11 = 106
-            posFlag13 = 107
-            posFlag01 = 108
+            posAmount = 72
+            posSerialNumber = 84
+            posPosted = 105
+            posPrinted = 106
+            posCleared = 107
+            posVoided = 108
             posDate02 = 109
             posText41 = 113
-            posNumber13 = 122
-            posShort07 = 126
-            posNumber14 = 128
-            posFlag06 = 132
-            posShort08 = 133
-            posFlag15 = 135
-            posText30 = 136
+            posAccountId = 122
+            posEntryKind = 126
+            posQuantity = 128
+            posReconciled = 132
+            posLinkType = 133
+            posReversed = 135
+            posTitle = 136
             posText22 = 167
-            posDate05 = 176
-            posNumber07 = 180
-            posText32 = 184
-            posText02 = 224
+            posDocumentDate = 176
+            posSourceCount = 180
+            posDescription = 184
+            posAccountName = 224
             posText03 = 255
-            posText17 = 286
+            posLinkedReference = 286
             posText50 = 307
             posText61 = 310
-            posText18 = 323
-            posText35 = 339
-            posFlag09 = 360
-            posNumber11 = 362
-            posText36 = 366
-            posDate03 = 387
-            posDate06 = 391
-            posAmount04 = 395
-            posText59 = 407
-            posDate07 = 447
-            posFlag08 = 451
+            posCode = 323
+            posShipVia = 339
+            posRecurring = 360
+            posItemId = 362
+            posSalesperson = 366
+            posEntryDate = 387
+            posPostDate = 391
+            posTaxAmount = 395
+            posComment = 407
+            posInvoiceDate = 447
+            posImported = 451
             posFlag04 = 452
-            posNumber15 = 453
-            posText46 = 457
-            posText42 = 497
-            posText43 = 528
-            posText44 = 559
-            posText47 = 580
-            posText48 = 583
-            posText45 = 596
+            posLinkNumber = 453
+            posAddressName = 457
+            posAddressLine1 = 497
+            posAddressLine2 = 528
+            posCity = 559
+            posState = 580
+            posPostalCode = 583
+            posCountry = 596
             posText38 = 612
             posText49 = 633
             posText37 = 654
-            posDate12 = 675
-            posText31 = 679
+            posDueDate = 675
+            posTermsCode = 679
             posNumber09 = 700
             posNumber08 = 704
-            posText34 = 708
-            posFlag16 = 729
-            posText20 = 730
-            posDate08 = 751
-            posFlag02 = 755
-            posFlag05 = 756
-            posDate04 = 757
+            posCaption = 708
+            posExported = 729
+            posCategory = 730
+            posDiscountDate = 751
+            posActive = 755
+            posPaidInFull = 756
+            posPaidDate = 757
             posText26 = 761
-            posText01 = 772
-            posShort04 = 794
-            posAmount05 = 796
-            posAmount02 = 808
-            posDate09 = 820
-            posShort09 = 824
+            posReference = 772
+            posStatusCode = 794
+            posTotal = 796
+            posBalance = 808
+            posClosedDate = 820
+            posStatus = 824
             posRateBase = 826
             posText33 = 1066
             posNumber19 = 3067
@@ -2106,7 +2106,7 @@ Public NotInheritable Class RecordAccessor
             posText09 = 3177
             posText14 = 3198
             posText16 = 3201
-            posText11 = 3214
+            posKey = 3214
             posReserved = -1
             posText15 = 3230
             posText19 = 3246
@@ -2116,9 +2116,9 @@ Public NotInheritable Class RecordAccessor
             posText10 = 3290
             posDate10 = 3419
             posAmount03 = 3423
-            posText28 = 3435
+            posMemo = 3435
             posText51 = 5436
-            posFlag12 = 5597
+            posIsProcessed = 5597
             posNumber03 = 5598
             posNumber02 = 5602
             posText56 = 5606
@@ -2130,7 +2130,7 @@ Public NotInheritable Class RecordAccessor
             posText57 = 5710
             posText58 = 5775
             posDate11 = 5796
-            posText40 = 5800
+            posRemark = 5800
             posFlag03 = 5821
             posText24 = 5825
             posText25 = 5843
@@ -2139,89 +2139,89 @@ Public NotInheritable Class RecordAccessor
             posByte01 = 6169
             posNumber16 = 6170
             posText21 = 6174
-            posText04 = 6195
+            posTerms = 6195
             posNumber20 = 6210
-            posFlag14 = 6214
-            posShort05 = 6215
+            posMarkedForDeletion = 6214
+            posPaymentMethod = 6215
             posText60 = 6217
         ElseIf fileVersion >= 13.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 5
-            posShort03 = 7
+            posPeriod = 5
+            posJournalType = 7
             posByte03 = 9
             posShort02 = -1
-            posText29 = 10
-            posNumber04 = 11
-            posDate13 = 15
+            posStatusText = 10
+            posSequence = 11
+            posTransactionDate = 15
             posText27 = 19
-            posNumber10 = 35
+            posDocumentKey = 35
             posText23 = 39
-            posAmount01 = 70
-            posText39 = 82
-            posFlag10 = 103
-            posFlag11 = 104
-            posFlag13 = 105
-            posFlag01 = 106
+            posAmount = 70
+            posSerialNumber = 82
+            posPosted = 103
+            posPrinted = 104
+            posCleared = 105
+            posVoided = 106
             posDate02 = 107
             posText41 = 111
-            posNumber13 = 120
-            posShort07 = 124
-            posNumber14 = 126
-            posFlag06 = 130
-            posShort08 = 131
-            posFlag15 = 133
-            posText30 = 134
+            posAccountId = 120
+            posEntryKind = 124
+            posQuantity = 126
+            posReconciled = 130
+            posLinkType = 131
+            posReversed = 133
+            posTitle = 134
             posText22 = 165
-            posDate05 = 174
-            posNumber07 = 178
-            posText32 = 182
-            posText02 = 222
+            posDocumentDate = 174
+            posSourceCount = 178
+            posDescription = 182
+            posAccountName = 222
             posText03 = 253
-            posText17 = 284
+            posLinkedReference = 284
             posText50 = 305
             posText61 = 308
-            posText18 = 321
-            posText35 = 337
-            posFlag09 = 358
-            posNumber11 = 360
-            posText36 = 364
-            posDate03 = 385
-            posDate06 = 389
-            posAmount04 = 393
-            posText59 = 405
-            posDate07 = 445
-            posFlag08 = 449
+            posCode = 321
+            posShipVia = 337
+            posRecurring = 358
+            posItemId = 360
+            posSalesperson = 364
+            posEntryDate = 385
+            posPostDate = 389
+            posTaxAmount = 393
+            posComment = 405
+            posInvoiceDate = 445
+            posImported = 449
             posFlag04 = 450
-            posNumber15 = 451
-            posText46 = 455
-            posText42 = 495
-            posText43 = 526
-            posText44 = 557
-            posText47 = 578
-            posText48 = 581
-            posText45 = 594
+            posLinkNumber = 451
+            posAddressName = 455
+            posAddressLine1 = 495
+            posAddressLine2 = 526
+            posCity = 557
+            posState = 578
+            posPostalCode = 581
+            posCountry = 594
             posText38 = 610
             posText49 = 631
             posText37 = 652
-            posDate12 = 673
-            posText31 = 677
+            posDueDate = 673
+            posTermsCode = 677
             posNumber09 = 698
             posNumber08 = 702
-            posText34 = 706
-            posFlag16 = 727
-            posText20 = 728
-            posDate08 = 749
-            posFlag02 = 753
-            posFlag05 = 754
-            posDate04 = 755
+            posCaption = 706
+            posExported = 727
+            posCategory = 728
+            posDiscountDate = 749
+            posActive = 753
+            posPaidInFull = 754
+            posPaidDate = 755
             posText26 = 759
-            posText01 = 770
-            posShort04 = 792
-            posAmount05 = 794
-            posAmount02 = 806
-            posDate09 = 818
-            posShort09 = 822
+            posReference = 770
+            posStatusCode = 792
+            posTotal = 794
+            posBalance = 806
+            posClosedDate = 818
+            posStatus = 822
             posRateBase = 824
             posText33 = 1064
             posNumber19 = 3065
@@ -2232,7 +2232,7 @@ Public NotInheritable Class RecordAccessor
             posText09 = 3175
             posText14 = 3196
             posText16 = 3199
-            posText11 = 3212
+            posKey = 3212
             posReserved = 3228
             posText15 = -1
             posText19 = -1
@@ -2242,9 +2242,9 @@ Public NotInheritable Class RecordAccessor
             posText10 = 3272
             posDate10 = 3401
             posAmount03 = 3405
-            posText28 = 3417
+            posMemo = 3417
             posText51 = 5418
-            posFlag12 = 5579
+            posIsProcessed = 5579
             posNumber03 = 5580
             posNumber02 = 5584
             posText56 = 5588
@@ -2256,7 +2256,7 @@ Public NotInheritable Class RecordAccessor
             posText57 = 5692
             posText58 = 5757
             posDate11 = 5778
-            posText40 = 5782
+            posRemark = 5782
             posFlag03 = 5803
             posText24 = 5807
             posText25 = 5825
@@ -2265,14 +2265,14 @@ Public NotInheritable Class RecordAccessor
             posByte01 = 6151
             posNumber16 = 6152
             posText21 = 6156
-            posText04 = 6177
+            posTerms = 6177
             posNumber20 = 6192
-            posFlag14 = 6196
-            ' Short05 appears at version 16 and Text60 at 17; both are -1 earlier.
+            posMarkedForDeletion = 6196
+            ' PaymentMethod appears at version 16 and Text60 at 17; both are -1 earlier.
             If fileVersion >= 16.0 Then
-                posShort05 = 6197
+                posPaymentMethod = 6197
             Else
-                posShort05 = -1
+                posPaymentMethod = -1
             End If
             If fileVersion >= 17.0 Then
                 posText60 = 6199
@@ -2282,81 +2282,81 @@ Public NotInheritable Class RecordAccessor
         ElseIf fileVersion >= 11.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 5
-            posShort03 = 7
+            posPeriod = 5
+            posJournalType = 7
             posByte03 = 9
             posShort02 = -1
-            posText29 = 10
-            posNumber04 = 11
-            posDate13 = 15
+            posStatusText = 10
+            posSequence = 11
+            posTransactionDate = 15
             posText27 = 19
-            posNumber10 = 35
+            posDocumentKey = 35
             posText23 = 39
-            posAmount01 = 70
-            posText39 = 78
-            posFlag10 = 99
-            posFlag11 = 100
-            posFlag13 = 101
-            posFlag01 = 102
+            posAmount = 70
+            posSerialNumber = 78
+            posPosted = 99
+            posPrinted = 100
+            posCleared = 101
+            posVoided = 102
             posDate02 = 103
             posText41 = 107
-            posNumber13 = 116
-            posShort07 = 120
-            posNumber14 = 122
-            posFlag06 = 126
-            posShort08 = 127
-            posFlag15 = 129
-            posText30 = 130
+            posAccountId = 116
+            posEntryKind = 120
+            posQuantity = 122
+            posReconciled = 126
+            posLinkType = 127
+            posReversed = 129
+            posTitle = 130
             posText22 = 161
-            posDate05 = 170
-            posNumber07 = 174
-            posText32 = 178
-            posText02 = 218
+            posDocumentDate = 170
+            posSourceCount = 174
+            posDescription = 178
+            posAccountName = 218
             posText03 = 249
-            posText17 = 280
+            posLinkedReference = 280
             posText50 = 301
             posText61 = 304
-            posText18 = 317
-            posText35 = 333
-            posFlag09 = 354
-            posNumber11 = 356
-            posText36 = 360
-            posDate03 = 381
-            posDate06 = 385
-            posAmount04 = 389
-            posText59 = 397
-            posDate07 = 437
-            posFlag08 = 441
+            posCode = 317
+            posShipVia = 333
+            posRecurring = 354
+            posItemId = 356
+            posSalesperson = 360
+            posEntryDate = 381
+            posPostDate = 385
+            posTaxAmount = 389
+            posComment = 397
+            posInvoiceDate = 437
+            posImported = 441
             posFlag04 = 442
-            posNumber15 = 443
-            posText46 = 447
-            posText42 = 487
-            posText43 = 518
-            posText44 = 549
-            posText47 = 570
-            posText48 = 573
-            posText45 = 586
+            posLinkNumber = 443
+            posAddressName = 447
+            posAddressLine1 = 487
+            posAddressLine2 = 518
+            posCity = 549
+            posState = 570
+            posPostalCode = 573
+            posCountry = 586
             posText38 = 602
             posText49 = 623
             posText37 = 644
-            posDate12 = 665
-            posText31 = -1
+            posDueDate = 665
+            posTermsCode = -1
             posNumber09 = -1
             posNumber08 = -1
-            posText34 = 669
-            posFlag16 = 690
-            posText20 = 691
-            posDate08 = 712
-            posFlag02 = 716
-            posFlag05 = -1
-            posDate04 = -1
+            posCaption = 669
+            posExported = 690
+            posCategory = 691
+            posDiscountDate = 712
+            posActive = 716
+            posPaidInFull = -1
+            posPaidDate = -1
             posText26 = -1
-            posText01 = -1
-            posShort04 = 717
-            posAmount05 = 719
-            posAmount02 = 727
-            posDate09 = 735
-            posShort09 = 739
+            posReference = -1
+            posStatusCode = 717
+            posTotal = 719
+            posBalance = 727
+            posClosedDate = 735
+            posStatus = 739
             posRateBase = 741
             posText33 = 901
             posNumber19 = 2902
@@ -2367,7 +2367,7 @@ Public NotInheritable Class RecordAccessor
             posText09 = 3012
             posText14 = 3033
             posText16 = 3036
-            posText11 = 3049
+            posKey = 3049
             posReserved = 3065
             posText15 = -1
             posText19 = -1
@@ -2377,9 +2377,9 @@ Public NotInheritable Class RecordAccessor
             posText10 = 3109
             posDate10 = 3238
             posAmount03 = 3242
-            posText28 = 3250
+            posMemo = 3250
             posText51 = 5251
-            posFlag12 = 5412
+            posIsProcessed = 5412
             posNumber03 = -1
             posNumber02 = -1
             posText56 = -1
@@ -2391,14 +2391,14 @@ Public NotInheritable Class RecordAccessor
             posText57 = -1
             posText58 = -1
             posDate11 = 5608
-            posText40 = 5612
+            posRemark = 5612
             posFlag03 = 5633
             posText24 = 5637
             posText25 = 5655
             posLineBase = 5665
             posNumber06 = 5945
             posByte01 = 5949
-            ' Number16 is present from 11.5. Text21, Text04 and Number20 are present from 12.
+            ' Number16 is present from 11.5. Text21, Terms and Number20 are present from 12.
             If fileVersion >= 11.5 Then
                 posNumber16 = 5950
             Else
@@ -2406,93 +2406,93 @@ Public NotInheritable Class RecordAccessor
             End If
             If fileVersion >= 12.0 Then
                 posText21 = 5954
-                posText04 = 5975
+                posTerms = 5975
                 posNumber20 = 5990
             Else
                 posText21 = -1
-                posText04 = -1
+                posTerms = -1
                 posNumber20 = -1
             End If
-            posShort05 = -1
+            posPaymentMethod = -1
             posText60 = -1
         ElseIf fileVersion >= 10.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 5
-            posShort03 = 7
+            posPeriod = 5
+            posJournalType = 7
             posByte03 = 9
             posShort02 = -1
-            posText29 = 10
-            posNumber04 = 11
-            posDate13 = 32
+            posStatusText = 10
+            posSequence = 11
+            posTransactionDate = 32
             posText27 = 5642
-            posNumber10 = 36
+            posDocumentKey = 36
             posText23 = 40
-            posAmount01 = 71
-            posText39 = 79
-            posFlag10 = 100
-            posFlag11 = 101
-            posFlag13 = 102
-            posFlag01 = 103
+            posAmount = 71
+            posSerialNumber = 79
+            posPosted = 100
+            posPrinted = 101
+            posCleared = 102
+            posVoided = 103
             posDate02 = 104
             posText41 = 108
-            posNumber13 = 117
-            posShort07 = 121
-            posNumber14 = -1
-            posFlag06 = 144
-            posShort08 = 145
-            posFlag15 = 147
-            posText30 = 148
+            posAccountId = 117
+            posEntryKind = 121
+            posQuantity = -1
+            posReconciled = 144
+            posLinkType = 145
+            posReversed = 147
+            posTitle = 148
             posText22 = 179
-            posDate05 = 188
-            posNumber07 = -1
-            posText32 = 208
-            posText02 = 248
+            posDocumentDate = 188
+            posSourceCount = -1
+            posDescription = 208
+            posAccountName = 248
             posText03 = 279
-            posText17 = 310
+            posLinkedReference = 310
             posText50 = 331
             posText61 = 334
-            posText18 = 347
-            posText35 = 363
-            posFlag09 = 384
-            posNumber11 = 386
-            posText36 = 390
-            posDate03 = 411
-            posDate06 = 415
-            posAmount04 = 419
-            posText59 = 427
-            posDate07 = 467
-            posFlag08 = 471
+            posCode = 347
+            posShipVia = 363
+            posRecurring = 384
+            posItemId = 386
+            posSalesperson = 390
+            posEntryDate = 411
+            posPostDate = 415
+            posTaxAmount = 419
+            posComment = 427
+            posInvoiceDate = 467
+            posImported = 471
             posFlag04 = 472
-            posNumber15 = 473
-            posText46 = 477
-            posText42 = 517
-            posText43 = 548
-            posText44 = 579
-            posText47 = 600
-            posText48 = 603
-            posText45 = 616
+            posLinkNumber = 473
+            posAddressName = 477
+            posAddressLine1 = 517
+            posAddressLine2 = 548
+            posCity = 579
+            posState = 600
+            posPostalCode = 603
+            posCountry = 616
             posText38 = 632
             posText49 = 653
             posText37 = 674
-            posDate12 = 695
-            posText31 = -1
+            posDueDate = 695
+            posTermsCode = -1
             posNumber09 = -1
             posNumber08 = -1
-            posText34 = 699
-            posFlag16 = 720
-            posText20 = 721
-            posDate08 = 742
-            posFlag02 = 746
-            posFlag05 = -1
-            posDate04 = -1
+            posCaption = 699
+            posExported = 720
+            posCategory = 721
+            posDiscountDate = 742
+            posActive = 746
+            posPaidInFull = -1
+            posPaidDate = -1
             posText26 = -1
-            posText01 = -1
-            posShort04 = 747
-            posAmount05 = 749
-            posAmount02 = 757
-            posDate09 = 765
-            posShort09 = 769
+            posReference = -1
+            posStatusCode = 747
+            posTotal = 749
+            posBalance = 757
+            posClosedDate = 765
+            posStatus = 769
             posRateBase = 771
             posText33 = 931
             posNumber19 = 2932
@@ -2503,7 +2503,7 @@ Public NotInheritable Class RecordAccessor
             posText09 = 3042
             posText14 = 3063
             posText16 = 3066
-            posText11 = 3079
+            posKey = 3079
             posReserved = 3095
             posText15 = -1
             posText19 = -1
@@ -2513,9 +2513,9 @@ Public NotInheritable Class RecordAccessor
             posText10 = 3139
             posDate10 = 3268
             posAmount03 = 3272
-            posText28 = 3280
+            posMemo = 3280
             posText51 = 5281
-            posFlag12 = 5442
+            posIsProcessed = 5442
             posNumber03 = -1
             posNumber02 = -1
             posText56 = -1
@@ -2527,7 +2527,7 @@ Public NotInheritable Class RecordAccessor
             posText57 = -1
             posText58 = -1
             posDate11 = 5638
-            posText40 = 5658
+            posRemark = 5658
             posFlag03 = -1
             posText24 = -1
             posText25 = -1
@@ -2539,88 +2539,88 @@ Public NotInheritable Class RecordAccessor
             posByte01 = -1
             posNumber16 = -1
             posText21 = -1
-            posText04 = -1
+            posTerms = -1
             posNumber20 = -1
-            posShort05 = -1
+            posPaymentMethod = -1
             posText60 = -1
         ElseIf fileVersion >= 9.0 Then
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 3
-            posShort03 = 5
+            posPeriod = 3
+            posJournalType = 5
             posByte03 = 7
             posShort02 = -1
-            posText29 = 8
-            posNumber04 = 13
-            posDate13 = 30
+            posStatusText = 8
+            posSequence = 13
+            posTransactionDate = 30
             posText27 = -1
-            posNumber10 = 34
+            posDocumentKey = 34
             posText23 = 38
-            posAmount01 = 69
-            posText39 = 77
-            posFlag10 = 98
-            posFlag11 = 99
-            posFlag13 = 100
-            posFlag01 = 101
+            posAmount = 69
+            posSerialNumber = 77
+            posPosted = 98
+            posPrinted = 99
+            posCleared = 100
+            posVoided = 101
             posDate02 = 102
             posText41 = 106
-            posNumber13 = 115
-            posShort07 = 119
-            posNumber14 = -1
-            posFlag06 = 142
-            posShort08 = 143
-            posFlag15 = 145
-            posText30 = 146
+            posAccountId = 115
+            posEntryKind = 119
+            posQuantity = -1
+            posReconciled = 142
+            posLinkType = 143
+            posReversed = 145
+            posTitle = 146
             posText22 = 177
-            posDate05 = 186
-            posNumber07 = -1
-            posText32 = 206
-            posText02 = 246
+            posDocumentDate = 186
+            posSourceCount = -1
+            posDescription = 206
+            posAccountName = 246
             posText03 = 277
-            posText17 = 308
+            posLinkedReference = 308
             posText50 = 329
             posText61 = 332
-            posText18 = 345
-            posText35 = 361
-            posFlag09 = 382
-            posNumber11 = 384
-            posText36 = 388
-            posDate03 = 409
-            posDate06 = 413
-            posAmount04 = 417
-            posText59 = 425
-            posDate07 = 465
-            posFlag08 = 469
+            posCode = 345
+            posShipVia = 361
+            posRecurring = 382
+            posItemId = 384
+            posSalesperson = 388
+            posEntryDate = 409
+            posPostDate = 413
+            posTaxAmount = 417
+            posComment = 425
+            posInvoiceDate = 465
+            posImported = 469
             posFlag04 = 470
-            posNumber15 = 471
-            posText46 = 475
-            posText42 = 515
-            posText43 = 546
-            posText44 = 577
-            posText47 = 598
-            posText48 = 601
-            posText45 = 614
+            posLinkNumber = 471
+            posAddressName = 475
+            posAddressLine1 = 515
+            posAddressLine2 = 546
+            posCity = 577
+            posState = 598
+            posPostalCode = 601
+            posCountry = 614
             posText38 = 630
             posText49 = 651
             posText37 = 672
-            posDate12 = 693
-            posText31 = -1
+            posDueDate = 693
+            posTermsCode = -1
             posNumber09 = -1
             posNumber08 = -1
-            posText34 = 697
-            posFlag16 = 718
-            posText20 = 719
-            posDate08 = 740
-            posFlag02 = 744
-            posFlag05 = -1
-            posDate04 = -1
+            posCaption = 697
+            posExported = 718
+            posCategory = 719
+            posDiscountDate = 740
+            posActive = 744
+            posPaidInFull = -1
+            posPaidDate = -1
             posText26 = -1
-            posText01 = -1
-            posShort04 = 745
-            posAmount05 = 747
-            posAmount02 = 755
-            posDate09 = 763
-            posShort09 = 767
+            posReference = -1
+            posStatusCode = 745
+            posTotal = 747
+            posBalance = 755
+            posClosedDate = 763
+            posStatus = 767
             posRateBase = 769
             posText33 = 929
             posNumber19 = 2930
@@ -2631,7 +2631,7 @@ Public NotInheritable Class RecordAccessor
             posText09 = 3040
             posText14 = 3061
             posText16 = 3064
-            posText11 = 3077
+            posKey = 3077
             posReserved = 3093
             posText15 = -1
             posText19 = -1
@@ -2641,9 +2641,9 @@ Public NotInheritable Class RecordAccessor
             posText10 = 3137
             posDate10 = 3266
             posAmount03 = 3270
-            posText28 = 3278
+            posMemo = 3278
             posText51 = -1
-            posFlag12 = -1
+            posIsProcessed = -1
             posNumber03 = -1
             posNumber02 = -1
             posText56 = -1
@@ -2655,7 +2655,7 @@ Public NotInheritable Class RecordAccessor
             posText57 = -1
             posText58 = -1
             posDate11 = 5638
-            posText40 = 5658
+            posRemark = 5658
             posFlag03 = -1
             posText24 = -1
             posText25 = -1
@@ -2665,88 +2665,88 @@ Public NotInheritable Class RecordAccessor
             posByte01 = -1
             posNumber16 = -1
             posText21 = -1
-            posText04 = -1
+            posTerms = -1
             posNumber20 = -1
-            posShort05 = -1
+            posPaymentMethod = -1
             posText60 = -1
         Else
             posByte02 = 0
             posNumber18 = 1
-            posShort06 = 3
-            posShort03 = 5
+            posPeriod = 3
+            posJournalType = 5
             posByte03 = 7
             posShort02 = -1
-            posText29 = 8
-            posNumber04 = 13
-            posDate13 = 30
+            posStatusText = 8
+            posSequence = 13
+            posTransactionDate = 30
             posText27 = -1
-            posNumber10 = 34
+            posDocumentKey = 34
             posText23 = 38
-            posAmount01 = 69
-            posText39 = 77
-            posFlag10 = 98
-            posFlag11 = 99
-            posFlag13 = 100
-            posFlag01 = 101
+            posAmount = 69
+            posSerialNumber = 77
+            posPosted = 98
+            posPrinted = 99
+            posCleared = 100
+            posVoided = 101
             posDate02 = 102
             posText41 = 106
-            posNumber13 = 115
-            posShort07 = 119
-            posNumber14 = -1
-            posFlag06 = 142
-            posShort08 = 143
-            posFlag15 = 145
-            posText30 = 146
+            posAccountId = 115
+            posEntryKind = 119
+            posQuantity = -1
+            posReconciled = 142
+            posLinkType = 143
+            posReversed = 145
+            posTitle = 146
             posText22 = 177
-            posDate05 = -1
-            posNumber07 = -1
-            posText32 = 186
-            posText02 = 217
+            posDocumentDate = -1
+            posSourceCount = -1
+            posDescription = 186
+            posAccountName = 217
             posText03 = 248
-            posText17 = 279
+            posLinkedReference = 279
             posText50 = 300
             posText61 = 303
-            posText18 = 316
-            posText35 = 332
-            posFlag09 = 353
-            posNumber11 = 355
-            posText36 = 359
-            posDate03 = 380
-            posDate06 = 384
-            posAmount04 = 388
-            posText59 = 396
-            posDate07 = 436
-            posFlag08 = 440
+            posCode = 316
+            posShipVia = 332
+            posRecurring = 353
+            posItemId = 355
+            posSalesperson = 359
+            posEntryDate = 380
+            posPostDate = 384
+            posTaxAmount = 388
+            posComment = 396
+            posInvoiceDate = 436
+            posImported = 440
             posFlag04 = 441
-            posNumber15 = 442
-            posText46 = 446
-            posText42 = 477
-            posText43 = 508
-            posText44 = 539
-            posText47 = 560
-            posText48 = 563
-            posText45 = 576
+            posLinkNumber = 442
+            posAddressName = 446
+            posAddressLine1 = 477
+            posAddressLine2 = 508
+            posCity = 539
+            posState = 560
+            posPostalCode = 563
+            posCountry = 576
             posText38 = -1
             posText49 = 592
             posText37 = 613
-            posDate12 = 634
-            posText31 = -1
+            posDueDate = 634
+            posTermsCode = -1
             posNumber09 = -1
             posNumber08 = -1
-            posText34 = 638
-            posFlag16 = 659
-            posText20 = 660
-            posDate08 = 681
-            posFlag02 = 685
-            posFlag05 = -1
-            posDate04 = -1
+            posCaption = 638
+            posExported = 659
+            posCategory = 660
+            posDiscountDate = 681
+            posActive = 685
+            posPaidInFull = -1
+            posPaidDate = -1
             posText26 = -1
-            posText01 = -1
-            posShort04 = 686
-            posAmount05 = 688
-            posAmount02 = 696
-            posDate09 = 704
-            posShort09 = 708
+            posReference = -1
+            posStatusCode = 686
+            posTotal = 688
+            posBalance = 696
+            posClosedDate = 704
+            posStatus = 708
             posRateBase = 710
             posText33 = 870
             posNumber19 = 2871
@@ -2760,7 +2760,7 @@ Public NotInheritable Class RecordAccessor
                 posText09 = 2981
                 posText14 = 3004
                 posText16 = 3007
-                posText11 = 3020
+                posKey = 3020
                 posReserved = 3036
                 posText15 = -1
                 posText19 = -1
@@ -2776,7 +2776,7 @@ Public NotInheritable Class RecordAccessor
                 posText09 = -1
                 posText14 = -1
                 posText16 = -1
-                posText11 = -1
+                posKey = -1
                 posReserved = -1
                 posText15 = -1
                 posText19 = -1
@@ -2787,9 +2787,9 @@ Public NotInheritable Class RecordAccessor
                 posDate10 = -1
             End If
             posAmount03 = -1
-            posText28 = -1
+            posMemo = -1
             posText51 = -1
-            posFlag12 = -1
+            posIsProcessed = -1
             posNumber03 = -1
             posNumber02 = -1
             posText56 = -1
@@ -2801,7 +2801,7 @@ Public NotInheritable Class RecordAccessor
             posText57 = -1
             posText58 = -1
             posDate11 = 5638
-            posText40 = 5658
+            posRemark = 5658
             posFlag03 = -1
             posText24 = -1
             posText25 = -1
@@ -2810,9 +2810,9 @@ Public NotInheritable Class RecordAccessor
             posByte01 = -1
             posNumber16 = -1
             posText21 = -1
-            posText04 = -1
+            posTerms = -1
             posNumber20 = -1
-            posShort05 = -1
+            posPaymentMethod = -1
             posText60 = -1
         End If
         ' Inside a line, the flag takes 4 bytes at 0, the short 2 bytes at 4, and the name starts
