@@ -28,32 +28,32 @@ Partial Class MainForm2
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MainForm2))
-        Me.RegisterButton = New System.Windows.Forms.Button()
+        Me.RebuildAccountBalancesButton = New System.Windows.Forms.Button()
         Me.IntroLabel = New System.Windows.Forms.Label()
         Me.NoteLabel = New System.Windows.Forms.Label()
-        Me.StandardReportButton = New System.Windows.Forms.Button()
-        Me.SummaryReportButton = New System.Windows.Forms.Button()
+        Me.RemoveFinanceChargesButton = New System.Windows.Forms.Button()
+        Me.ApplyDiscountsPerDocumentButton = New System.Windows.Forms.Button()
         Me.MainStatusStrip = New System.Windows.Forms.StatusStrip()
         Me.MainStatusLabel = New System.Windows.Forms.ToolStripStatusLabel()
-        Me.ExtendedReportButton = New System.Windows.Forms.Button()
-        Me.AuditReportButton = New System.Windows.Forms.Button()
-        Me.ExportButton = New System.Windows.Forms.Button()
-        Me.DetailReportButton = New System.Windows.Forms.Button()
-        Me.ResetButton = New System.Windows.Forms.Button()
-        Me.HelpButton = New System.Windows.Forms.Button()
-        Me.AboutButton = New System.Windows.Forms.Button()
-        Me.SettingsButton = New System.Windows.Forms.Button()
+        Me.RecalculateItemServiceCostsButton = New System.Windows.Forms.Button()
+        Me.ApplyDiscountsPerItemButton = New System.Windows.Forms.Button()
+        Me.RemoveFixedFrtTaxExemptButton = New System.Windows.Forms.Button()
+        Me.RemoveFrtOnAllLinesButton = New System.Windows.Forms.Button()
+        Me.RemovePrepaymentsButton = New System.Windows.Forms.Button()
+        Me.ReverseCostAdjustmentsButton = New System.Windows.Forms.Button()
+        Me.CleanupLastYearCostsButton = New System.Windows.Forms.Button()
+        Me.CleanupPreviousYearTaxButton = New System.Windows.Forms.Button()
         Me.MainStatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
-        'RegisterButton
+        'RebuildAccountBalancesButton
         '
-        Me.RegisterButton.Location = New System.Drawing.Point(144, 73)
-        Me.RegisterButton.Name = "Button1"
-        Me.RegisterButton.Size = New System.Drawing.Size(200, 29)
-        Me.RegisterButton.TabIndex = 0
-        Me.RegisterButton.Text = "Rebuild Account Balances"
-        Me.RegisterButton.UseVisualStyleBackColor = True
+        Me.RebuildAccountBalancesButton.Location = New System.Drawing.Point(144, 73)
+        Me.RebuildAccountBalancesButton.Name = "Button1"
+        Me.RebuildAccountBalancesButton.Size = New System.Drawing.Size(200, 29)
+        Me.RebuildAccountBalancesButton.TabIndex = 0
+        Me.RebuildAccountBalancesButton.Text = "Rebuild Account Balances"
+        Me.RebuildAccountBalancesButton.UseVisualStyleBackColor = True
         '
         'IntroLabel
         '
@@ -71,23 +71,23 @@ Partial Class MainForm2
         Me.NoteLabel.TabIndex = 2
         Me.NoteLabel.Text = "Custom Functions"
         '
-        'StandardReportButton
+        'RemoveFinanceChargesButton
         '
-        Me.StandardReportButton.Location = New System.Drawing.Point(144, 283)
-        Me.StandardReportButton.Name = "Button2"
-        Me.StandardReportButton.Size = New System.Drawing.Size(200, 29)
-        Me.StandardReportButton.TabIndex = 4
-        Me.StandardReportButton.Text = "Remove Finance Charges"
-        Me.StandardReportButton.UseVisualStyleBackColor = True
+        Me.RemoveFinanceChargesButton.Location = New System.Drawing.Point(144, 283)
+        Me.RemoveFinanceChargesButton.Name = "Button2"
+        Me.RemoveFinanceChargesButton.Size = New System.Drawing.Size(200, 29)
+        Me.RemoveFinanceChargesButton.TabIndex = 4
+        Me.RemoveFinanceChargesButton.Text = "Remove Finance Charges"
+        Me.RemoveFinanceChargesButton.UseVisualStyleBackColor = True
         '
-        'SummaryReportButton
+        'ApplyDiscountsPerDocumentButton
         '
-        Me.SummaryReportButton.Location = New System.Drawing.Point(144, 213)
-        Me.SummaryReportButton.Name = "Button3"
-        Me.SummaryReportButton.Size = New System.Drawing.Size(200, 29)
-        Me.SummaryReportButton.TabIndex = 2
-        Me.SummaryReportButton.Text = "Apply Discounts - Per Document"
-        Me.SummaryReportButton.UseVisualStyleBackColor = True
+        Me.ApplyDiscountsPerDocumentButton.Location = New System.Drawing.Point(144, 213)
+        Me.ApplyDiscountsPerDocumentButton.Name = "Button3"
+        Me.ApplyDiscountsPerDocumentButton.Size = New System.Drawing.Size(200, 29)
+        Me.ApplyDiscountsPerDocumentButton.TabIndex = 2
+        Me.ApplyDiscountsPerDocumentButton.Text = "Apply Discounts - Per Document"
+        Me.ApplyDiscountsPerDocumentButton.UseVisualStyleBackColor = True
         '
         'MainStatusStrip
         '
@@ -104,97 +104,97 @@ Partial Class MainForm2
         Me.MainStatusLabel.Size = New System.Drawing.Size(146, 18)
         Me.MainStatusLabel.Text = "ToolStripStatusLabel1"
         '
-        'ExtendedReportButton
+        'RecalculateItemServiceCostsButton
         '
-        Me.ExtendedReportButton.Location = New System.Drawing.Point(144, 353)
-        Me.ExtendedReportButton.Name = "Button4"
-        Me.ExtendedReportButton.Size = New System.Drawing.Size(200, 29)
-        Me.ExtendedReportButton.TabIndex = 6
-        Me.ExtendedReportButton.Text = "Recalculate Item/Service Costs"
-        Me.ExtendedReportButton.UseVisualStyleBackColor = True
+        Me.RecalculateItemServiceCostsButton.Location = New System.Drawing.Point(144, 353)
+        Me.RecalculateItemServiceCostsButton.Name = "Button4"
+        Me.RecalculateItemServiceCostsButton.Size = New System.Drawing.Size(200, 29)
+        Me.RecalculateItemServiceCostsButton.TabIndex = 6
+        Me.RecalculateItemServiceCostsButton.Text = "Recalculate Item/Service Costs"
+        Me.RecalculateItemServiceCostsButton.UseVisualStyleBackColor = True
         '
-        'AuditReportButton
+        'ApplyDiscountsPerItemButton
         '
-        Me.AuditReportButton.Location = New System.Drawing.Point(144, 248)
-        Me.AuditReportButton.Name = "Button5"
-        Me.AuditReportButton.Size = New System.Drawing.Size(200, 29)
-        Me.AuditReportButton.TabIndex = 3
-        Me.AuditReportButton.Text = "Apply Discounts - Per Item"
-        Me.AuditReportButton.UseVisualStyleBackColor = True
+        Me.ApplyDiscountsPerItemButton.Location = New System.Drawing.Point(144, 248)
+        Me.ApplyDiscountsPerItemButton.Name = "Button5"
+        Me.ApplyDiscountsPerItemButton.Size = New System.Drawing.Size(200, 29)
+        Me.ApplyDiscountsPerItemButton.TabIndex = 3
+        Me.ApplyDiscountsPerItemButton.Text = "Apply Discounts - Per Item"
+        Me.ApplyDiscountsPerItemButton.UseVisualStyleBackColor = True
         '
-        'ExportButton
+        'RemoveFixedFrtTaxExemptButton
         '
-        Me.ExportButton.Location = New System.Drawing.Point(144, 318)
-        Me.ExportButton.Name = "Button6"
-        Me.ExportButton.Size = New System.Drawing.Size(200, 29)
-        Me.ExportButton.TabIndex = 5
-        Me.ExportButton.Text = "Remove Fixed Frt - Tax Exempt"
-        Me.ExportButton.UseVisualStyleBackColor = True
+        Me.RemoveFixedFrtTaxExemptButton.Location = New System.Drawing.Point(144, 318)
+        Me.RemoveFixedFrtTaxExemptButton.Name = "Button6"
+        Me.RemoveFixedFrtTaxExemptButton.Size = New System.Drawing.Size(200, 29)
+        Me.RemoveFixedFrtTaxExemptButton.TabIndex = 5
+        Me.RemoveFixedFrtTaxExemptButton.Text = "Remove Fixed Frt - Tax Exempt"
+        Me.RemoveFixedFrtTaxExemptButton.UseVisualStyleBackColor = True
         '
-        'DetailReportButton
+        'RemoveFrtOnAllLinesButton
         '
-        Me.DetailReportButton.Location = New System.Drawing.Point(144, 388)
-        Me.DetailReportButton.Name = "Button7"
-        Me.DetailReportButton.Size = New System.Drawing.Size(200, 29)
-        Me.DetailReportButton.TabIndex = 7
-        Me.DetailReportButton.Text = "Remove Frt - On All Lines"
-        Me.DetailReportButton.UseVisualStyleBackColor = True
+        Me.RemoveFrtOnAllLinesButton.Location = New System.Drawing.Point(144, 388)
+        Me.RemoveFrtOnAllLinesButton.Name = "Button7"
+        Me.RemoveFrtOnAllLinesButton.Size = New System.Drawing.Size(200, 29)
+        Me.RemoveFrtOnAllLinesButton.TabIndex = 7
+        Me.RemoveFrtOnAllLinesButton.Text = "Remove Frt - On All Lines"
+        Me.RemoveFrtOnAllLinesButton.UseVisualStyleBackColor = True
         '
-        'ResetButton
+        'RemovePrepaymentsButton
         '
-        Me.ResetButton.Location = New System.Drawing.Point(144, 143)
-        Me.ResetButton.Name = "Button8"
-        Me.ResetButton.Size = New System.Drawing.Size(200, 29)
-        Me.ResetButton.TabIndex = 8
-        Me.ResetButton.Text = "Remove Prepayments"
-        Me.ResetButton.UseVisualStyleBackColor = True
+        Me.RemovePrepaymentsButton.Location = New System.Drawing.Point(144, 143)
+        Me.RemovePrepaymentsButton.Name = "Button8"
+        Me.RemovePrepaymentsButton.Size = New System.Drawing.Size(200, 29)
+        Me.RemovePrepaymentsButton.TabIndex = 8
+        Me.RemovePrepaymentsButton.Text = "Remove Prepayments"
+        Me.RemovePrepaymentsButton.UseVisualStyleBackColor = True
         '
-        'HelpButton
+        'ReverseCostAdjustmentsButton
         '
-        Me.HelpButton.Location = New System.Drawing.Point(144, 178)
-        Me.HelpButton.Name = "Button9"
-        Me.HelpButton.Size = New System.Drawing.Size(200, 29)
-        Me.HelpButton.TabIndex = 9
-        Me.HelpButton.Text = "Reverse Cost Adjustmts"
-        Me.HelpButton.UseVisualStyleBackColor = True
+        Me.ReverseCostAdjustmentsButton.Location = New System.Drawing.Point(144, 178)
+        Me.ReverseCostAdjustmentsButton.Name = "Button9"
+        Me.ReverseCostAdjustmentsButton.Size = New System.Drawing.Size(200, 29)
+        Me.ReverseCostAdjustmentsButton.TabIndex = 9
+        Me.ReverseCostAdjustmentsButton.Text = "Reverse Cost Adjustmts"
+        Me.ReverseCostAdjustmentsButton.UseVisualStyleBackColor = True
         '
-        'AboutButton
+        'CleanupLastYearCostsButton
         '
-        Me.AboutButton.Location = New System.Drawing.Point(144, 423)
-        Me.AboutButton.Name = "Button10"
-        Me.AboutButton.Size = New System.Drawing.Size(200, 29)
-        Me.AboutButton.TabIndex = 10
-        Me.AboutButton.Text = "Cleanup Last Year Costs"
-        Me.AboutButton.UseVisualStyleBackColor = True
+        Me.CleanupLastYearCostsButton.Location = New System.Drawing.Point(144, 423)
+        Me.CleanupLastYearCostsButton.Name = "Button10"
+        Me.CleanupLastYearCostsButton.Size = New System.Drawing.Size(200, 29)
+        Me.CleanupLastYearCostsButton.TabIndex = 10
+        Me.CleanupLastYearCostsButton.Text = "Cleanup Last Year Costs"
+        Me.CleanupLastYearCostsButton.UseVisualStyleBackColor = True
         '
-        'SettingsButton
+        'CleanupPreviousYearTaxButton
         '
-        Me.SettingsButton.Location = New System.Drawing.Point(144, 458)
-        Me.SettingsButton.Name = "Button11"
-        Me.SettingsButton.Size = New System.Drawing.Size(200, 29)
-        Me.SettingsButton.TabIndex = 11
-        Me.SettingsButton.Text = "Cleanup Previous Year Tax"
-        Me.SettingsButton.UseVisualStyleBackColor = True
+        Me.CleanupPreviousYearTaxButton.Location = New System.Drawing.Point(144, 458)
+        Me.CleanupPreviousYearTaxButton.Name = "Button11"
+        Me.CleanupPreviousYearTaxButton.Size = New System.Drawing.Size(200, 29)
+        Me.CleanupPreviousYearTaxButton.TabIndex = 11
+        Me.CleanupPreviousYearTaxButton.Text = "Cleanup Previous Year Tax"
+        Me.CleanupPreviousYearTaxButton.UseVisualStyleBackColor = True
         '
         'MainForm2
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(507, 535)
-        Me.Controls.Add(Me.SettingsButton)
-        Me.Controls.Add(Me.AboutButton)
-        Me.Controls.Add(Me.HelpButton)
-        Me.Controls.Add(Me.ResetButton)
-        Me.Controls.Add(Me.DetailReportButton)
-        Me.Controls.Add(Me.ExportButton)
-        Me.Controls.Add(Me.AuditReportButton)
-        Me.Controls.Add(Me.ExtendedReportButton)
+        Me.Controls.Add(Me.CleanupPreviousYearTaxButton)
+        Me.Controls.Add(Me.CleanupLastYearCostsButton)
+        Me.Controls.Add(Me.ReverseCostAdjustmentsButton)
+        Me.Controls.Add(Me.RemovePrepaymentsButton)
+        Me.Controls.Add(Me.RemoveFrtOnAllLinesButton)
+        Me.Controls.Add(Me.RemoveFixedFrtTaxExemptButton)
+        Me.Controls.Add(Me.ApplyDiscountsPerItemButton)
+        Me.Controls.Add(Me.RecalculateItemServiceCostsButton)
         Me.Controls.Add(Me.MainStatusStrip)
-        Me.Controls.Add(Me.SummaryReportButton)
-        Me.Controls.Add(Me.StandardReportButton)
+        Me.Controls.Add(Me.ApplyDiscountsPerDocumentButton)
+        Me.Controls.Add(Me.RemoveFinanceChargesButton)
         Me.Controls.Add(Me.NoteLabel)
         Me.Controls.Add(Me.IntroLabel)
-        Me.Controls.Add(Me.RegisterButton)
+        Me.Controls.Add(Me.RebuildAccountBalancesButton)
         Me.Name = "t"
         Me.Text = "Maintenance"
         Me.MainStatusStrip.ResumeLayout(False)
@@ -203,19 +203,19 @@ Partial Class MainForm2
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents RegisterButton As System.Windows.Forms.Button
+    Friend WithEvents RebuildAccountBalancesButton As System.Windows.Forms.Button
     Friend WithEvents IntroLabel As System.Windows.Forms.Label
     Friend WithEvents NoteLabel As System.Windows.Forms.Label
-    Friend WithEvents StandardReportButton As System.Windows.Forms.Button
-    Friend WithEvents SummaryReportButton As System.Windows.Forms.Button
+    Friend WithEvents RemoveFinanceChargesButton As System.Windows.Forms.Button
+    Friend WithEvents ApplyDiscountsPerDocumentButton As System.Windows.Forms.Button
     Friend WithEvents MainStatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents MainStatusLabel As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents ExtendedReportButton As System.Windows.Forms.Button
-    Friend WithEvents AuditReportButton As System.Windows.Forms.Button
-    Friend WithEvents ExportButton As System.Windows.Forms.Button
-    Friend WithEvents DetailReportButton As System.Windows.Forms.Button
-    Friend WithEvents ResetButton As System.Windows.Forms.Button
-    Friend WithEvents HelpButton As System.Windows.Forms.Button
-    Friend WithEvents AboutButton As System.Windows.Forms.Button
-    Friend WithEvents SettingsButton As System.Windows.Forms.Button
+    Friend WithEvents RecalculateItemServiceCostsButton As System.Windows.Forms.Button
+    Friend WithEvents ApplyDiscountsPerItemButton As System.Windows.Forms.Button
+    Friend WithEvents RemoveFixedFrtTaxExemptButton As System.Windows.Forms.Button
+    Friend WithEvents RemoveFrtOnAllLinesButton As System.Windows.Forms.Button
+    Friend WithEvents RemovePrepaymentsButton As System.Windows.Forms.Button
+    Friend WithEvents ReverseCostAdjustmentsButton As System.Windows.Forms.Button
+    Friend WithEvents CleanupLastYearCostsButton As System.Windows.Forms.Button
+    Friend WithEvents CleanupPreviousYearTaxButton As System.Windows.Forms.Button
 End Class

@@ -41,7 +41,7 @@ Public NotInheritable Class MainForm2
     ''' Creates the setup record when it is missing. It seeks by key and inserts only when the seek
     ''' fails, so running it twice never writes a second record.
     ''' </summary>
-    Private Sub RegisterButton_Click(sender As Object, e As EventArgs) Handles RegisterButton.Click
+    Private Sub RebuildAccountBalancesButton_Click(sender As Object, e As EventArgs) Handles RebuildAccountBalancesButton.Click
         Dim lookup As New CacheLookup
         Dim okStatus As ComClassExports.PrimaryComServer
         Dim record As New RecordAccessor3
@@ -95,11 +95,11 @@ Public NotInheritable Class MainForm2
     ''' <summary>
     ''' Shows a fixed message only and changes no data.
     ''' </summary>
-    Private Sub AboutButton_Click(sender As Object, e As EventArgs) Handles AboutButton.Click
+    Private Sub CleanupLastYearCostsButton_Click(sender As Object, e As EventArgs) Handles CleanupLastYearCostsButton.Click
         MsgBox(StringTable.GetText(1208464682), , Nothing)
     End Sub
 
-    Private Sub DetailReportButton_Click(sender As Object, e As EventArgs) Handles DetailReportButton.Click
+    Private Sub RemoveFrtOnAllLinesButton_Click(sender As Object, e As EventArgs) Handles RemoveFrtOnAllLinesButton.Click
         Dim entry As EntryReader
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
@@ -300,7 +300,7 @@ Public NotInheritable Class MainForm2
 
     End Sub
 
-    Private Sub StandardReportButton_Click(sender As Object, e As EventArgs) Handles StandardReportButton.Click
+    Private Sub RemoveFinanceChargesButton_Click(sender As Object, e As EventArgs) Handles RemoveFinanceChargesButton.Click
         Dim entry As EntryReader
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
@@ -495,7 +495,7 @@ Public NotInheritable Class MainForm2
 
     End Sub
 
-    Private Sub PostOffsetEntries(sender As Object, e As EventArgs) Handles ResetButton.Click
+    Private Sub PostOffsetEntries(sender As Object, e As EventArgs) Handles RemovePrepaymentsButton.Click
         Dim entry As EntryReader
         Dim detailFile As CacheLookup
         Dim header As RecordAccessor
@@ -590,11 +590,11 @@ Public NotInheritable Class MainForm2
         End If
     End Sub
 
-    Private Sub SettingsButton_Click(sender As Object, e As EventArgs) Handles SettingsButton.Click
+    Private Sub CleanupPreviousYearTaxButton_Click(sender As Object, e As EventArgs) Handles CleanupPreviousYearTaxButton.Click
         MsgBox(StringTable.GetText(1208464682))
     End Sub
 
-    Private Sub ExportButton_Click(sender As Object, e As EventArgs) Handles ExportButton.Click
+    Private Sub RemoveFixedFrtTaxExemptButton_Click(sender As Object, e As EventArgs) Handles RemoveFixedFrtTaxExemptButton.Click
         Dim entry As EntryReader
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
@@ -747,7 +747,7 @@ Public NotInheritable Class MainForm2
         End If
     End Sub
 
-    Private Sub ExtendedReportButton_Click(sender As Object, e As EventArgs) Handles ExtendedReportButton.Click
+    Private Sub RecalculateItemServiceCostsButton_Click(sender As Object, e As EventArgs) Handles RecalculateItemServiceCostsButton.Click
         Dim entry, lineEntry As EntryReader
         Dim status As Short
         Dim header As RecordAccessor
@@ -1342,11 +1342,11 @@ Public NotInheritable Class MainForm2
 
     End Sub
 
-    Private Sub HelpButton_Click(sender As Object, e As EventArgs) Handles HelpButton.Click
+    Private Sub ReverseCostAdjustmentsButton_Click(sender As Object, e As EventArgs) Handles ReverseCostAdjustmentsButton.Click
         MsgBox(StringTable.GetText(1208464682))
     End Sub
 
-    Private Sub SummaryReportButton_Click(sender As Object, e As EventArgs) Handles SummaryReportButton.Click
+    Private Sub ApplyDiscountsPerDocumentButton_Click(sender As Object, e As EventArgs) Handles ApplyDiscountsPerDocumentButton.Click
         Dim entry As EntryReader
         Dim header As RecordAccessor
         Dim status As Short
@@ -1543,7 +1543,7 @@ Public NotInheritable Class MainForm2
     ''' document in journal type 11. Type 6 lines there count as their own groups, and the rebuilt
     ''' amounts are taken off the total.
     ''' </summary>
-    Private Sub AuditReportButton_Click(sender As Object, e As EventArgs) Handles AuditReportButton.Click
+    Private Sub ApplyDiscountsPerItemButton_Click(sender As Object, e As EventArgs) Handles ApplyDiscountsPerItemButton.Click
         Dim entry, lineEntry As EntryReader
         Dim status As Short
         Dim header As RecordAccessor
@@ -2140,28 +2140,28 @@ Public NotInheritable Class MainForm2
     End Sub
 
     ''' <summary>
-    ''' This switches every action button on or off. HelpButton is not in the list; its handler only
-    ''' shows a message.
+    ''' This switches every action button on or off. ReverseCostAdjustmentsButton is not in the
+    ''' list; its handler only shows a message.
     ''' </summary>
     Private Sub SetButtonsEnabled(ByVal active As Boolean)
 
-        RegisterButton.Enabled = active
-        ResetButton.Enabled = active
-        StandardReportButton.Enabled = active
-        SummaryReportButton.Enabled = active
-        ExtendedReportButton.Enabled = active
-        AuditReportButton.Enabled = active
-        ExportButton.Enabled = active
-        DetailReportButton.Enabled = active
-        AboutButton.Enabled = active
-        SettingsButton.Enabled = active
+        RebuildAccountBalancesButton.Enabled = active
+        RemovePrepaymentsButton.Enabled = active
+        RemoveFinanceChargesButton.Enabled = active
+        ApplyDiscountsPerDocumentButton.Enabled = active
+        RecalculateItemServiceCostsButton.Enabled = active
+        ApplyDiscountsPerItemButton.Enabled = active
+        RemoveFixedFrtTaxExemptButton.Enabled = active
+        RemoveFrtOnAllLinesButton.Enabled = active
+        CleanupLastYearCostsButton.Enabled = active
+        CleanupPreviousYearTaxButton.Enabled = active
 
     End Sub
 
     ''' <summary>
     ''' Reads the account from the setup record. It returns 0 unless the seek finds the record, and
     ''' every pass treats 0 as not set up and stops. The key text and length match those
-    ''' RegisterButton uses.
+    ''' RebuildAccountBalancesButton_Click uses.
     ''' </summary>
     Private Function GetDefaultAccount() As Integer
 

@@ -109,7 +109,7 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub RebuildAccountBalancesCreatesTheSetupRecord()
-        Assert.Equal({StringTable.GetText(1208464863)}, Press(Function(f) f.RegisterButton))
+        Assert.Equal({StringTable.GetText(1208464863)}, Press(Function(f) f.RebuildAccountBalancesButton))
         Dim file As New CacheLookup
         Assert.Equal(0S, file.Open(SampleCompany.TableFile(1208424694), -2))
         Dim record As New RecordAccessor3
@@ -132,13 +132,13 @@ Public Class MaintenanceTests
         Assert.Equal(0S, file.SeekEqual(0))
         Assert.Equal(0S, file.Delete())
         file.Close()
-        Assert.Equal({Message(1208464656)}, Press(Function(f) f.StandardReportButton))
+        Assert.Equal({Message(1208464656)}, Press(Function(f) f.RemoveFinanceChargesButton))
         Assert.Equal(2, DocumentLines(DetailFile(), 1001).Count)
     End Sub
 
     <Fact>
     Public Sub RemoveFinanceChargesAddsLineZeroAndBalancesToTheSetupAccount()
-        PressTwice(Function(f) f.StandardReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 1001, 1002, 1003, 1004)
+        PressTwice(Function(f) f.RemoveFinanceChargesButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 1001, 1002, 1003, 1004)
         Assert.Equal({"0 100 1100 2", "1 -60 4000 0", "2 -25 4000 0", "3 -15 1900 0"}, DocumentLines(DetailFile(), 1001))
         Assert.Equal({"0 50 1100 0", "1 -50 4000 0"}, DocumentLines(DetailFile(), 1002))
         Assert.Equal({"0 40 1100 0", "1 -30 4000 0", "2 -10 1900 0"}, DocumentLines(DetailFile(), 1003))
@@ -149,7 +149,7 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub RemoveFrtOnAllLinesAddsLineZeroAndBalancesToTheSetupAccount()
-        PressTwice(Function(f) f.DetailReportButton, {Message(1208464400, 2)}, {Message(1208464442)}, DetailFile(), 1101, 1102)
+        PressTwice(Function(f) f.RemoveFrtOnAllLinesButton, {Message(1208464400, 2)}, {Message(1208464442)}, DetailFile(), 1101, 1102)
         Assert.Equal({"0 80 1100 5", "1 -70 4000 0", "2 -5 4000 0", "3 -5 1900 0"}, DocumentLines(DetailFile(), 1101))
         Assert.Equal({"0 30 1100 0", "1 -30 4000 0"}, DocumentLines(DetailFile(), 1102))
         Assert.Equal({"0 0 ''"}, LineZeroRest(DetailFile(), 1101))
@@ -157,14 +157,14 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub RemovePrepaymentsBalancesEachDocumentByItsOwnLines()
-        PressTwice(Function(f) f.ResetButton, {Message(1208465285, 1)}, {Message(1208464442)}, TableLines(), 1201, 1202)
+        PressTwice(Function(f) f.RemovePrepaymentsButton, {Message(1208465285, 1)}, {Message(1208464442)}, TableLines(), 1201, 1202)
         Assert.Equal({"1 100 4000 0", "2 -100 4000 0"}, DocumentLines(TableLines(), 1201))
         Assert.Equal({"0 200 1100 0", "1 -150 4000 0", "2 -50 1900 2"}, DocumentLines(TableLines(), 1202))
     End Sub
 
     <Fact>
     Public Sub ApplyDiscountsPerDocumentAddsLinesOrMendsLineZeroAndTheHeader()
-        PressTwice(Function(f) f.SummaryReportButton, {Message(1208465285, 3), Message(1208465120, 1)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2001, 2002, 2003)
+        PressTwice(Function(f) f.ApplyDiscountsPerDocumentButton, {Message(1208465285, 3), Message(1208465120, 1)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2001, 2002, 2003)
         Assert.Equal({"0 -80 1200 27", "1 100 4000 0", "2 0 4000 0", "3 -12.5 1900 27"}, DocumentLines(TableLines(), 2001))
         Assert.Equal({"0 -50 1200 28", "1 50 4000 0"}, DocumentLines(TableLines(), 2002))
         Assert.Equal({"0 -105.3 1200 0", "1 100.1 4000 0", "2 0.2 4000 0", "3 5 4050 0"}, DocumentLines(TableLines(), 2003))
@@ -180,7 +180,7 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub ApplyDiscountsPerItemCompletesEachGroupAndBalancesTheDocument()
-        PressTwice(Function(f) f.AuditReportButton, {Message(1208464400, 8)}, {Message(1208464442)}, DetailFile(), 2201, 2202)
+        PressTwice(Function(f) f.ApplyDiscountsPerItemButton, {Message(1208464400, 8)}, {Message(1208464442)}, DetailFile(), 2201, 2202)
         Assert.Equal({"0 -50 1200 9", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 50 1200 9"}, DocumentLines(DetailFile(), 2201))
         Assert.Equal({"0 -4 1200 9", "1 -20 5100 0", "1 10 4310 10", "1 -20 4310 0", "2 34 1200 9"}, DocumentLines(DetailFile(), 2202))
         Assert.Equal({"0 0 ''", "0 0 ''"}, LineZeroRest(DetailFile(), 2201, 2202))
@@ -188,13 +188,13 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub RemoveFixedFrtTaxExemptAddsLineZeroAndAnInactiveBalancingLine()
-        PressTwice(Function(f) f.ExportButton, {Message(1208465285, 2), Message(1208465172)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2101)
+        PressTwice(Function(f) f.RemoveFixedFrtTaxExemptButton, {Message(1208465285, 2), Message(1208465172)}, {Message(1208464442), Message(1208465172)}, TableLines(), 2101)
         Assert.Equal({"0 -30 1200 26", "1 40 4400 0", "2 -10 1900 26"}, DocumentLines(TableLines(), 2101))
     End Sub
 
     <Fact>
     Public Sub RecalculateItemServiceCostsCompletesTheGroupAndBalancesTheDocument()
-        PressTwice(Function(f) f.ExtendedReportButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 2301)
+        PressTwice(Function(f) f.RecalculateItemServiceCostsButton, {Message(1208464400, 4)}, {Message(1208464442)}, DetailFile(), 2301)
         Assert.Equal({"0 -20 1200 2", "1 0 5000 0", "1 0 4200 0", "1 0 5000 0", "2 20 1200 16"}, DocumentLines(DetailFile(), 2301))
         Assert.Equal({"0 0 ''"}, LineZeroRest(DetailFile(), 2301))
     End Sub
@@ -206,17 +206,17 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub ReverseCostAdjustmentsShowsItsMessage()
-        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.HelpButton))
+        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.ReverseCostAdjustmentsButton))
     End Sub
 
     <Fact>
     Public Sub CleanupLastYearCostsShowsItsMessage()
-        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.AboutButton))
+        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.CleanupLastYearCostsButton))
     End Sub
 
     <Fact>
     Public Sub CleanupPreviousYearTaxShowsItsMessage()
-        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.SettingsButton))
+        Assert.Equal({StringTable.GetText(1208464682)}, Press(Function(f) f.CleanupPreviousYearTaxButton))
     End Sub
 
 End Class
