@@ -25,7 +25,7 @@ Partial Class MainForm
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MainForm))
         Me.MainMenu = New System.Windows.Forms.MenuStrip()
-        Me.RefreshMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SelectCompanyMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ExitMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NameCaptionLabel = New System.Windows.Forms.Label()
         Me.PathCaptionLabel = New System.Windows.Forms.Label()
@@ -38,11 +38,11 @@ Partial Class MainForm
         Me.PathTextBox = New System.Windows.Forms.ToolStripTextBox()
         Me.NameTextBox = New System.Windows.Forms.ToolStripTextBox()
         Me.ProgressBar = New System.Windows.Forms.ToolStripProgressBar()
-        Me.RunButton = New System.Windows.Forms.Button()
+        Me.LoadDataButton = New System.Windows.Forms.Button()
         Me.ToolTip = New System.Windows.Forms.ToolTip(Me.components)
-        Me.ToggleButton = New System.Windows.Forms.Button()
-        Me.OptionCheckBox = New System.Windows.Forms.CheckBox()
-        Me.SettingsButton = New System.Windows.Forms.Button()
+        Me.DirectoryReportButton = New System.Windows.Forms.Button()
+        Me.ShowDetailsCheckBox = New System.Windows.Forms.CheckBox()
+        Me.OptionsButton = New System.Windows.Forms.Button()
         Me.AboutButton = New System.Windows.Forms.Button()
         Me.MainMenu.SuspendLayout()
         Me.BottomToolStrip.SuspendLayout()
@@ -51,7 +51,7 @@ Partial Class MainForm
         'MainMenu
         '
         Me.MainMenu.BackColor = System.Drawing.SystemColors.GradientActiveCaption
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RefreshMenuItem, Me.ExitMenuItem})
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SelectCompanyMenuItem, Me.ExitMenuItem})
         Me.MainMenu.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu.Name = "MainMenu"
         Me.MainMenu.RenderMode = System.Windows.Forms.ToolStripRenderMode.System
@@ -59,13 +59,13 @@ Partial Class MainForm
         Me.MainMenu.TabIndex = 0
         Me.MainMenu.Text = "MainMenu"
         '
-        'RefreshMenuItem
+        'SelectCompanyMenuItem
         '
-        Me.RefreshMenuItem.BackColor = System.Drawing.SystemColors.GradientActiveCaption
-        Me.RefreshMenuItem.Name = "RefreshMenuItem"
-        Me.RefreshMenuItem.Size = New System.Drawing.Size(96, 20)
-        Me.RefreshMenuItem.Text = "Select Company"
-        Me.RefreshMenuItem.ToolTipText = "Select the company data file"
+        Me.SelectCompanyMenuItem.BackColor = System.Drawing.SystemColors.GradientActiveCaption
+        Me.SelectCompanyMenuItem.Name = "SelectCompanyMenuItem"
+        Me.SelectCompanyMenuItem.Size = New System.Drawing.Size(96, 20)
+        Me.SelectCompanyMenuItem.Text = "Select Company"
+        Me.SelectCompanyMenuItem.ToolTipText = "Select the company data file"
         '
         'ExitMenuItem
         '
@@ -155,49 +155,49 @@ Partial Class MainForm
         Me.ProgressBar.Name = "ProgressBar"
         Me.ProgressBar.Size = New System.Drawing.Size(150, 22)
         '
-        'RunButton
+        'LoadDataButton
         '
-        Me.RunButton.Location = New System.Drawing.Point(63, 132)
-        Me.RunButton.Name = "RunButton"
-        Me.RunButton.Size = New System.Drawing.Size(140, 24)
-        Me.RunButton.TabIndex = 11
-        Me.RunButton.Tag = ""
-        Me.RunButton.Text = "Load Data"
-        Me.ToolTip.SetToolTip(Me.RunButton, "Click to continue")
-        Me.RunButton.UseVisualStyleBackColor = True
+        Me.LoadDataButton.Location = New System.Drawing.Point(63, 132)
+        Me.LoadDataButton.Name = "LoadDataButton"
+        Me.LoadDataButton.Size = New System.Drawing.Size(140, 24)
+        Me.LoadDataButton.TabIndex = 11
+        Me.LoadDataButton.Tag = ""
+        Me.LoadDataButton.Text = "Load Data"
+        Me.ToolTip.SetToolTip(Me.LoadDataButton, "Click to continue")
+        Me.LoadDataButton.UseVisualStyleBackColor = True
         '
-        'ToggleButton
+        'DirectoryReportButton
         '
-        Me.ToggleButton.Location = New System.Drawing.Point(63, 88)
-        Me.ToggleButton.Name = "ToggleButton"
-        Me.ToggleButton.Size = New System.Drawing.Size(140, 24)
-        Me.ToggleButton.TabIndex = 13
-        Me.ToggleButton.Tag = ""
-        Me.ToggleButton.Text = "Directory Report"
-        Me.ToolTip.SetToolTip(Me.ToggleButton, "Create a report of the company data directory")
-        Me.ToggleButton.UseVisualStyleBackColor = True
+        Me.DirectoryReportButton.Location = New System.Drawing.Point(63, 88)
+        Me.DirectoryReportButton.Name = "DirectoryReportButton"
+        Me.DirectoryReportButton.Size = New System.Drawing.Size(140, 24)
+        Me.DirectoryReportButton.TabIndex = 13
+        Me.DirectoryReportButton.Tag = ""
+        Me.DirectoryReportButton.Text = "Directory Report"
+        Me.ToolTip.SetToolTip(Me.DirectoryReportButton, "Create a report of the company data directory")
+        Me.DirectoryReportButton.UseVisualStyleBackColor = True
         '
-        'OptionCheckBox
+        'ShowDetailsCheckBox
         '
-        Me.OptionCheckBox.AutoSize = True
-        Me.OptionCheckBox.Location = New System.Drawing.Point(218, 93)
-        Me.OptionCheckBox.Name = "OptionCheckBox"
-        Me.OptionCheckBox.Size = New System.Drawing.Size(82, 17)
-        Me.OptionCheckBox.TabIndex = 14
-        Me.OptionCheckBox.Text = "Show Details"
-        Me.ToolTip.SetToolTip(Me.OptionCheckBox, resources.GetString("CheckBox1.ToolTip"))
-        Me.OptionCheckBox.UseVisualStyleBackColor = True
+        Me.ShowDetailsCheckBox.AutoSize = True
+        Me.ShowDetailsCheckBox.Location = New System.Drawing.Point(218, 93)
+        Me.ShowDetailsCheckBox.Name = "ShowDetailsCheckBox"
+        Me.ShowDetailsCheckBox.Size = New System.Drawing.Size(82, 17)
+        Me.ShowDetailsCheckBox.TabIndex = 14
+        Me.ShowDetailsCheckBox.Text = "Show Details"
+        Me.ToolTip.SetToolTip(Me.ShowDetailsCheckBox, resources.GetString("CheckBox1.ToolTip"))
+        Me.ShowDetailsCheckBox.UseVisualStyleBackColor = True
         '
-        'SettingsButton
+        'OptionsButton
         '
-        Me.SettingsButton.Location = New System.Drawing.Point(65, 176)
-        Me.SettingsButton.Name = "SettingsButton"
-        Me.SettingsButton.Size = New System.Drawing.Size(140, 24)
-        Me.SettingsButton.TabIndex = 24
-        Me.SettingsButton.Tag = ""
-        Me.SettingsButton.Text = "Options"
-        Me.ToolTip.SetToolTip(Me.SettingsButton, "Click to continue")
-        Me.SettingsButton.UseVisualStyleBackColor = True
+        Me.OptionsButton.Location = New System.Drawing.Point(65, 176)
+        Me.OptionsButton.Name = "OptionsButton"
+        Me.OptionsButton.Size = New System.Drawing.Size(140, 24)
+        Me.OptionsButton.TabIndex = 24
+        Me.OptionsButton.Tag = ""
+        Me.OptionsButton.Text = "Options"
+        Me.ToolTip.SetToolTip(Me.OptionsButton, "Click to continue")
+        Me.OptionsButton.UseVisualStyleBackColor = True
         '
         'AboutButton
         '
@@ -216,10 +216,10 @@ Partial Class MainForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(572, 360)
         Me.Controls.Add(Me.AboutButton)
-        Me.Controls.Add(Me.SettingsButton)
-        Me.Controls.Add(Me.OptionCheckBox)
-        Me.Controls.Add(Me.ToggleButton)
-        Me.Controls.Add(Me.RunButton)
+        Me.Controls.Add(Me.OptionsButton)
+        Me.Controls.Add(Me.ShowDetailsCheckBox)
+        Me.Controls.Add(Me.DirectoryReportButton)
+        Me.Controls.Add(Me.LoadDataButton)
         Me.Controls.Add(Me.BottomToolStrip)
         Me.Controls.Add(Me.StatusLabel)
         Me.Controls.Add(Me.VersionLabel)
@@ -243,7 +243,7 @@ Partial Class MainForm
 
     End Sub
     Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents RefreshMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectCompanyMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NameCaptionLabel As System.Windows.Forms.Label
     Friend WithEvents PathCaptionLabel As System.Windows.Forms.Label
     Friend WithEvents VersionCaptionLabel As System.Windows.Forms.Label
@@ -254,12 +254,12 @@ Partial Class MainForm
     Friend WithEvents ExitMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BottomToolStrip As System.Windows.Forms.ToolStrip
     Friend WithEvents ProgressBar As System.Windows.Forms.ToolStripProgressBar
-    Friend WithEvents RunButton As System.Windows.Forms.Button
+    Friend WithEvents LoadDataButton As System.Windows.Forms.Button
     Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
-    Friend WithEvents ToggleButton As System.Windows.Forms.Button
+    Friend WithEvents DirectoryReportButton As System.Windows.Forms.Button
     Friend WithEvents PathTextBox As System.Windows.Forms.ToolStripTextBox
     Friend WithEvents NameTextBox As System.Windows.Forms.ToolStripTextBox
-    Friend WithEvents OptionCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents SettingsButton As System.Windows.Forms.Button
+    Friend WithEvents ShowDetailsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents OptionsButton As System.Windows.Forms.Button
     Friend WithEvents AboutButton As System.Windows.Forms.Button
 End Class

@@ -17,7 +17,7 @@ Public NotInheritable Class MainForm
         Me.VersionLabel.Text = String.Empty
         Me.StatusLabel.Text = String.Empty
         Me.BottomToolStrip.Visible = False
-        Me.OptionCheckBox.Checked = False
+        Me.ShowDetailsCheckBox.Checked = False
         Me.StatusLabel.ForeColor = System.Drawing.Color.MediumBlue
 
         Me.Text = "Sage50 DataAnalysis 3 - " & AppVersionString.ToString
@@ -61,7 +61,7 @@ Public NotInheritable Class MainForm
 
 #Region "MenuEvents"
 
-    Private Sub mnubrowse_Click(sender As Object, e As EventArgs) Handles RefreshMenuItem.Click
+    Private Sub mnubrowse_Click(sender As Object, e As EventArgs) Handles SelectCompanyMenuItem.Click
 
         Me.StatusLabel.Text = String.Empty
         SelectSageData()
@@ -131,7 +131,7 @@ Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub CmdCreateTablesClick(ByVal sender As Object, ByVal e As EventArgs) Handles RunButton.Click
+    Private Sub LoadDataButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles LoadDataButton.Click
 
         Dim iError As Integer ' error count
         Dim lError As Integer ' line number
@@ -175,19 +175,19 @@ Public NotInheritable Class MainForm
     End Sub
 
     Private Sub UserButton(ByVal enable As Boolean)
-        Me.ToggleButton.Enabled = enable
-        Me.OptionCheckBox.Enabled = enable
-        Me.RunButton.Enabled = enable
-        Me.SettingsButton.Enabled = enable
+        Me.DirectoryReportButton.Enabled = enable
+        Me.ShowDetailsCheckBox.Enabled = enable
+        Me.LoadDataButton.Enabled = enable
+        Me.OptionsButton.Enabled = enable
         Me.AboutButton.Enabled = enable
     End Sub
 
-    Private Sub ToggleButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles ToggleButton.Click
+    Private Sub DirectoryReportButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles DirectoryReportButton.Click
 
         ' The button caption is the only record that a report is running, so captions set here and
         ' below must match this literal exactly.
-        If Me.ToggleButton.Text = "Cancel Report" Then
-            Me.ToggleButton.Text = "Directory Report"
+        If Me.DirectoryReportButton.Text = "Cancel Report" Then
+            Me.DirectoryReportButton.Text = "Directory Report"
             Options.CancelRequested = True
         Else
             Me.StatusLabel.Text = String.Empty
@@ -197,22 +197,22 @@ Public NotInheritable Class MainForm
             Me.ProgressBar.Visible = False
             Me.PathTextBox.Visible = True
             Me.NameTextBox.Visible = True
-            Me.ToggleButton.Text = "Cancel Report"
+            Me.DirectoryReportButton.Text = "Cancel Report"
             ' Re-enabled after UserButton(False) so the same button can be clicked to request
             ' cancellation.
-            Me.ToggleButton.Enabled = True
+            Me.DirectoryReportButton.Enabled = True
             ' Cleared before each run so an earlier cancel does not stop the new report.
             Options.CancelRequested = False
             ReportGenerator.GenerateReport()
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Me.BottomToolStrip.Visible = False
             Call UserButton(True)
-            Me.ToggleButton.Text = "Directory Report"
+            Me.DirectoryReportButton.Text = "Directory Report"
         End If
 
     End Sub
 
-    Private Sub SettingsButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles SettingsButton.Click
+    Private Sub OptionsButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles OptionsButton.Click
 
         Dim frmOptions As New OptionsForm
         frmOptions.ShowDialog()

@@ -19,7 +19,7 @@ Public Class MainFormJobsTests
     ''' </summary>
     Private Shared Function ReviewedTable() As DataTable
         Using dialogs As New DialogDriver With {.MessageAnswer = DialogResult.Yes}
-            My.MyProject.Forms.MainForm.ToggleButton.PerformClick()
+            My.MyProject.Forms.MainForm.DirectoryReportButton.PerformClick()
             Assert.Single(dialogs.Messages)
         End Using
         Dim review As DataTableForm = Application.OpenForms.OfType(Of DataTableForm)().Single()
@@ -42,15 +42,15 @@ Public Class MainFormJobsTests
     Public Sub LoadDataCountsTheEntriesOutsideTheirPeriod()
         Dim main As MainForm = My.MyProject.Forms.MainForm
         Using dialogs As New DialogDriver
-            main.RunButton.PerformClick()
+            main.LoadDataButton.PerformClick()
             Assert.Empty(dialogs.Messages)
         End Using
         Assert.StartsWith(SampleJournalData.OutOfPeriodCount & " Warning(s)", main.StatusLabel.Text)
-        Assert.True(main.RunButton.Enabled)
+        Assert.True(main.LoadDataButton.Enabled)
         ' Without the journal file the load shows its error and does not report success.
         File.Delete(SampleCompany.NamedFile(New ComClassExports.SecondaryComServer().JournalFileName()))
         Using dialogs As New DialogDriver
-            main.RunButton.PerformClick()
+            main.LoadDataButton.PerformClick()
             Assert.Single(dialogs.Messages)
         End Using
         Assert.NotEqual("Job Completed successfully", main.StatusLabel.Text)
@@ -70,7 +70,7 @@ Public Class MainFormJobsTests
         Assert.True(CBool(rows(600)("Son Sold To")))
         Assert.False(CBool(rows(700)("Son Sold To")))
         Assert.Equal(1, JournalCount())
-        Assert.Equal("Directory Report", My.MyProject.Forms.MainForm.ToggleButton.Text)
+        Assert.Equal("Directory Report", My.MyProject.Forms.MainForm.DirectoryReportButton.Text)
     End Sub
 
     <Fact>

@@ -31,11 +31,11 @@ Public Class StartTests
             Assert.Equal("/data/saved", main.CompanyPathLabel.Text)
             Assert.Equal("Accounts 2019", main.VersionLabel.Text)
             Assert.Equal("/data/saved", RecordStore.Path)
-            Assert.True(main.RunButton.Enabled)
+            Assert.True(main.LoadDataButton.Enabled)
             ' Leaving the browse of Select Company keeps the company shown and saved.
             Using dialogs As New DialogDriver
                 dialogs.Answer(Of FolderBrowserForm)(Sub(browser) browser.btnBack.PerformClick())
-                main.RefreshMenuItem.PerformClick()
+                main.SelectCompanyMenuItem.PerformClick()
             End Using
             Assert.Equal("Saved Co", main.CompanyNameLabel.Text)
             Assert.Equal("Saved Co", My.Settings.CompanyName)
@@ -56,7 +56,7 @@ Public Class StartTests
                 End Sub)
             Using main As New MainForm
                 Assert.Equal(SampleCompany.CompanyName, main.CompanyNameLabel.Text)
-                Assert.True(main.RunButton.Enabled)
+                Assert.True(main.LoadDataButton.Enabled)
             End Using
         End Using
         Assert.Equal(parent & "company", RecordStore.Path)
@@ -141,8 +141,8 @@ Public Class StartTests
         Using dialogs As New DialogDriver
             dialogs.Answer(Of FolderBrowserForm)(Sub(browser) browser.btnBack.PerformClick())
             Using main As New MainForm
-                Assert.False(main.RunButton.Enabled)
-                Assert.False(main.SettingsButton.Enabled)
+                Assert.False(main.LoadDataButton.Enabled)
+                Assert.False(main.OptionsButton.Enabled)
             End Using
             Assert.Equal("No Company Selected; Program Aborted", dialogs.Messages.Single())
         End Using
