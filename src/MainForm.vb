@@ -24,7 +24,7 @@ Public NotInheritable Class MainForm
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         ' Buttons stay disabled until a company path is known.
-        Call UserButton(False)
+        Call SetButtonsEnabled(False)
         ' Shown and pumped before loading settings so the window is drawn before any browse dialog
         ' opens.
         Me.Show()
@@ -48,7 +48,7 @@ Public NotInheritable Class MainForm
         ' stay disabled.
         If RecordStore.Path <> String.Empty Then
 
-            Call UserButton(True)
+            Call SetButtonsEnabled(True)
 
         End If
 
@@ -88,7 +88,7 @@ Public NotInheritable Class MainForm
         'If no company returned and none displayed
         If fBrowse.Title = String.Empty And Me.CompanyNameLabel.Text = String.Empty Then
             MsgBox("No Company Selected; Program Aborted", MsgBoxStyle.OkOnly)
-            Call UserButton(False)
+            Call SetButtonsEnabled(False)
             fBrowse = Nothing
             Exit Sub
         End If
@@ -133,12 +133,12 @@ Public NotInheritable Class MainForm
 
     Private Sub LoadDataButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles LoadDataButton.Click
 
-        Dim iError As Integer ' error count
-        Dim lError As Integer ' line number
+        Dim outOfPeriodCount As Integer
+        Dim recordCount As Integer
 
 
         Me.StatusLabel.Text = String.Empty
-        Call UserButton(False)
+        Call SetButtonsEnabled(False)
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
         Me.BottomToolStrip.Visible = True
@@ -149,16 +149,16 @@ Public NotInheritable Class MainForm
 
         Try
 
-            Dim loaded As Boolean = RecordLoader.LoadRecords(lError, iError)
+            Dim loaded As Boolean = RecordLoader.LoadRecords(recordCount, outOfPeriodCount)
 
             ' A load that did not fail and counted no warnings succeeded.
-            If loaded And iError = 0 Then
+            If loaded And outOfPeriodCount = 0 Then
                 Me.StatusLabel.ForeColor = System.Drawing.Color.DarkGreen
                 Me.StatusLabel.Text = "Job Completed successfully"
 
             Else
                 Me.StatusLabel.ForeColor = System.Drawing.Color.DarkRed
-                Me.StatusLabel.Text = iError & " Warning(s), or Errors Occurred on Line: " & lError & " Last Line Ran "
+                Me.StatusLabel.Text = outOfPeriodCount & " Warning(s), or Errors Occurred on Line: " & recordCount & " Last Line Ran "
 
 
             End If
@@ -169,12 +169,12 @@ Public NotInheritable Class MainForm
             ' restored.
             Me.BottomToolStrip.Visible = False
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            Call UserButton(True)
+            Call SetButtonsEnabled(True)
         End Try
 
     End Sub
 
-    Private Sub UserButton(ByVal enable As Boolean)
+    Private Sub SetButtonsEnabled(ByVal enable As Boolean)
         Me.DirectoryReportButton.Enabled = enable
         Me.ShowDetailsCheckBox.Enabled = enable
         Me.LoadDataButton.Enabled = enable
@@ -191,14 +191,14 @@ Public NotInheritable Class MainForm
             Options.CancelRequested = True
         Else
             Me.StatusLabel.Text = String.Empty
-            Call UserButton(False)
+            Call SetButtonsEnabled(False)
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Me.BottomToolStrip.Visible = True
             Me.ProgressBar.Visible = False
             Me.PathTextBox.Visible = True
             Me.NameTextBox.Visible = True
             Me.DirectoryReportButton.Text = "Cancel Report"
-            ' Re-enabled after UserButton(False) so the same button can be clicked to request
+            ' Re-enabled after SetButtonsEnabled(False) so the same button can be clicked to request
             ' cancellation.
             Me.DirectoryReportButton.Enabled = True
             ' Cleared before each run so an earlier cancel does not stop the new report.
@@ -206,7 +206,7 @@ Public NotInheritable Class MainForm
             ReportGenerator.GenerateReport()
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Me.BottomToolStrip.Visible = False
-            Call UserButton(True)
+            Call SetButtonsEnabled(True)
             Me.DirectoryReportButton.Text = "Directory Report"
         End If
 
