@@ -43,13 +43,13 @@ Public NotInheritable Class MainForm2
     ''' </summary>
     Private Sub RebuildAccountBalancesButton_Click(sender As Object, e As EventArgs) Handles RebuildAccountBalancesButton.Click
         Dim lookup As New CacheLookup
-        Dim okStatus As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim record As New RecordAccessor3
 
-        okStatus = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
         RecordStore.LastStatus = lookup.Open(RecordStore.DataPath & StringTable.GetText(1208424694), 0S)
         ' Any status other than StatusOk shows the code and stops before the buffer is used.
-        If RecordStore.LastStatus <> okStatus.StatusOk() Then
+        If RecordStore.LastStatus <> statusCodes.StatusOk() Then
             MsgBox(StringTable.GetText(1208463990) & CStr(RecordStore.LastStatus), , Nothing)
             lookup = Nothing
             Exit Sub
@@ -64,7 +64,7 @@ Public NotInheritable Class MainForm2
 
         ' Success here means the record already exists, and only a message is shown.
         RecordStore.LastStatus = lookup.SeekEqual(0S, 0S)
-        If RecordStore.LastStatus = okStatus.StatusOk() Then
+        If RecordStore.LastStatus = statusCodes.StatusOk() Then
             MsgBox(StringTable.GetText(1208463910), , Nothing)
         Else
             record.Name = StringTable.GetText(1208464891)
@@ -74,7 +74,7 @@ Public NotInheritable Class MainForm2
             record.Text = lookup.GetStamp()
 
             RecordStore.LastStatus = lookup.Insert(0S)
-            If RecordStore.LastStatus = okStatus.StatusOk() Then
+            If RecordStore.LastStatus = statusCodes.StatusOk() Then
                 MsgBox(StringTable.GetText(1208464863), , Nothing)
                 _reportWriter.WriteLine(String.Empty)
                 _reportWriter.WriteLine(StringTable.GetText(1208464795))
@@ -110,7 +110,7 @@ Public NotInheritable Class MainForm2
         entry = New EntryReader
         Dim doc_count As Integer
         Dim tot_cost As Double
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         Dim calc_field As Integer
         Dim arr_changed() As Integer
         Dim process As Short
@@ -152,7 +152,7 @@ Public NotInheritable Class MainForm2
         _reportWriter.WriteLine(String.Empty)
         _reportWriter.WriteLine(StringTable.GetText(1208464795))
         _reportWriter.WriteLine(StringTable.GetText(1208464592))
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
 
             ' The seek lands on the first header at or after this journal type, and the loop stops
             ' at the first header of another type.
@@ -169,7 +169,7 @@ Public NotInheritable Class MainForm2
             _resultsTable.Rows.Clear()
 
             ' process transactions
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -185,7 +185,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(0S, 4S)
             ' The same seek again, so the second loop starts from the document's first line.
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 ' Each pass of the For reads the current line and moves to the next. One sweep
                 ' therefore walks as many lines as the first loop copied into the table. Status
@@ -232,7 +232,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
 
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                     tot_cost += header.Amount
                     _reportWriter.WriteLine(StringTable.GetText(1208425594) & CStr(header.DocumentKey) & StringTable.GetText(1208464512) & CStr(header.Amount))
@@ -259,7 +259,7 @@ Public NotInheritable Class MainForm2
                 entry.IsHidden = False
                 entry.TransactionKind = 0
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
 
@@ -311,7 +311,7 @@ Public NotInheritable Class MainForm2
         entry = New EntryReader
         Dim doc_count As Integer
         Dim tot_cost As Double
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         Dim calc_field As Integer
         Dim arr_changed() As Integer
         Dim process As Short
@@ -353,7 +353,7 @@ Public NotInheritable Class MainForm2
         _reportWriter.WriteLine(String.Empty)
         _reportWriter.WriteLine(StringTable.GetText(1208464795))
         _reportWriter.WriteLine(StringTable.GetText(1208465394))
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
 
             ' The seek lands on the first header at or after this journal type, and the loop stops
             ' at the first header of another type.
@@ -367,7 +367,7 @@ Public NotInheritable Class MainForm2
             _resultsTable.Rows.Clear()
 
             ' process transactions
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -382,7 +382,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 ' Each pass of the For reads the current line and moves to the next. One sweep
                 ' therefore walks as many lines as the first loop copied into the table. Status
@@ -429,7 +429,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
 
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                     tot_cost += header.Amount
                     _reportWriter.WriteLine(StringTable.GetText(1208425594) & CStr(header.DocumentKey) & StringTable.GetText(1208464512) & CStr(header.Amount))
@@ -456,7 +456,7 @@ Public NotInheritable Class MainForm2
                 entry.IsHidden = False
                 entry.TransactionKind = 0
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
 
@@ -507,7 +507,7 @@ Public NotInheritable Class MainForm2
         Dim total As Double
         Dim rowIndex, doc_count As Integer
         Dim journalType As Short
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         doc_count = 0
         journalType = 0
         Dim record_count As Integer = 0
@@ -527,7 +527,7 @@ Public NotInheritable Class MainForm2
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
             MainStatusLabel.Text = StringTable.GetText(1208465319) & CStr(record_count)
@@ -536,7 +536,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -567,7 +567,7 @@ Public NotInheritable Class MainForm2
                 entry.UserStamp = detailFile.GetStamp()
                 entry.TransactionKind = 2
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -605,7 +605,7 @@ Public NotInheritable Class MainForm2
         header = New RecordAccessor
         entry = New EntryReader
         Dim rowIndex, doc_count As Integer
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         doc_count = 0
         Dim journalType As Short
         Dim record_count As Integer
@@ -638,7 +638,7 @@ Public NotInheritable Class MainForm2
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
             MainStatusLabel.Text = StringTable.GetText(1208465225) & CStr(record_count)
@@ -647,7 +647,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -690,7 +690,7 @@ Public NotInheritable Class MainForm2
                 entry.UserStamp = detailFile.GetStamp()
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -719,7 +719,7 @@ Public NotInheritable Class MainForm2
                 entry.UserStamp = detailFile.GetStamp()
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -753,7 +753,7 @@ Public NotInheritable Class MainForm2
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
         Dim doc_count As Integer
-        Dim okStatus As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim usedLineMax As Short
         Dim lineFile As CacheLookup
         Dim tot_cost As Double
@@ -773,7 +773,7 @@ Public NotInheritable Class MainForm2
         Dim lineHeader As New RecordAccessor
         lineFile = New CacheLookup
         lineEntry = New EntryReader
-        okStatus = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
         Dim itemRow, taxRow As Integer
         Dim freeLine, slot, slot2 As Short
         Dim calc_field As Integer
@@ -822,7 +822,7 @@ Public NotInheritable Class MainForm2
         headerFile.SetKey(0, 6S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
 
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
 
             If header.JournalType <> journalType Then Exit While
             record_count += 1
@@ -834,7 +834,7 @@ Public NotInheritable Class MainForm2
             _resultsTable.Rows.Clear()
 
             ' process transactions
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -852,7 +852,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
 
                 ' total the costs
@@ -913,7 +913,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
 
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                     tot_cost += header.Amount
                 End If
@@ -951,11 +951,11 @@ Public NotInheritable Class MainForm2
                 ' reference length plus one.
                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
                 status = lineHeaderFile.SeekEqual(9S, 0S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                     lineFile.SetKey(0S, 4S)
                     status = lineFile.SeekGreaterOrEqual(1S, 0S)
-                    While status = okStatus.StatusOk()
+                    While status = statusCodes.StatusOk()
                         If lineEntry.DocumentKey <> lineHeader.DocumentKey Then Exit While
                         linkLine = lineEntry.LinkNumber
                         ' A linked line extends the group list only when its link number is beyond
@@ -1014,7 +1014,7 @@ Public NotInheritable Class MainForm2
                                         entry.UserStamp = detailFile.GetStamp()
                                         entry.AccountId = FindAccount(lineFile, lineEntry, itemRow, 1)
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                     End If
@@ -1025,7 +1025,7 @@ Public NotInheritable Class MainForm2
                                         ' itself, not one found by FindAccount.
                                         entry.AccountId = CInt(_resultsTable.Rows(itemRow)(StringTable.GetText(1208464963)))
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                     End If
@@ -1041,7 +1041,7 @@ Public NotInheritable Class MainForm2
                                 entry.TransactionKind = 17
                                 entry.Subtype = 26
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                     ' The rebuilt amount is added to the running total only when
                                     ' the insert succeeded.
@@ -1056,7 +1056,7 @@ Public NotInheritable Class MainForm2
                                     entry.UserStamp = detailFile.GetStamp()
                                     entry.AccountId = savedAccount
                                     status = detailFile.Insert(1S)
-                                    If status = okStatus.StatusOk() Then
+                                    If status = statusCodes.StatusOk() Then
                                         doc_count += 1
                                     End If
                                 End If
@@ -1069,7 +1069,7 @@ Public NotInheritable Class MainForm2
                                 entry.TransactionKind = 17
                                 entry.Subtype = 26
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                     tot_cost += entry.Amount
                                 End If
@@ -1077,7 +1077,7 @@ Public NotInheritable Class MainForm2
                                 entry.UserStamp = detailFile.GetStamp()
                                 entry.AccountId = FindAccount(lineFile, lineEntry, taxRow, 1)
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                 End If
                             Else
@@ -1087,11 +1087,11 @@ Public NotInheritable Class MainForm2
                                 lineHeaderFile.SetKey(10S, 0S)
                                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
                                 status = lineHeaderFile.SeekEqual(9S, 0S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                                     lineFile.SetKey(groupLine(groupIndex), 4S)
                                     status = lineFile.SeekGreaterOrEqual(1S, 0S)
-                                    While status = okStatus.StatusOk()
+                                    While status = statusCodes.StatusOk()
                                         If lineEntry.DocumentKey <> lineHeader.DocumentKey OrElse lineEntry.LineNumber <> groupLine(groupIndex) Then Exit While
 
                                         ' The search runs all the way to usedLineMax without
@@ -1150,7 +1150,7 @@ Public NotInheritable Class MainForm2
                                         entry.TransactionKind = 17
                                         entry.Subtype = 26
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                         ' The copied amount is added to the total outside the
@@ -1160,7 +1160,7 @@ Public NotInheritable Class MainForm2
                                         ' Not applies to the comparison alone. The two zero-amount
                                         ' companion lines are written only for copies that carry
                                         ' an item, and only when the copy itself was inserted.
-                                        If Not lineEntry.ItemId = 0 And status = okStatus.StatusOk() Then
+                                        If Not lineEntry.ItemId = 0 And status = statusCodes.StatusOk() Then
                                             entry.Clear()
                                             ' The account comes from the item record. Flag 1 gives
                                             ' the primary value and any other flag gives the
@@ -1194,7 +1194,7 @@ Public NotInheritable Class MainForm2
                                             entry.ConversionFactor = 0R
                                             entry.ExtendedValue = lineEntry.ExtendedValue
                                             status = detailFile.Insert(1S)
-                                            If status = okStatus.StatusOk() Then
+                                            If status = statusCodes.StatusOk() Then
                                                 doc_count += 1
                                             End If
 
@@ -1231,7 +1231,7 @@ Public NotInheritable Class MainForm2
                                             entry.ConversionFactor = 0R
                                             entry.ExtendedValue = 0R
                                             status = detailFile.Insert(1S)
-                                            If status = okStatus.StatusOk() Then
+                                            If status = statusCodes.StatusOk() Then
                                                 doc_count += 1
                                             End If
                                         End If
@@ -1300,7 +1300,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = 16
                 entry.Subtype = 0
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -1357,7 +1357,7 @@ Public NotInheritable Class MainForm2
         detailFile = New CacheLookup
         header = New RecordAccessor
         entry = New EntryReader
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         Dim doc_count As Integer = 0
         Dim fixed_count As Integer = 0
         Dim journalType As Short = 11
@@ -1391,7 +1391,7 @@ Public NotInheritable Class MainForm2
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
             MainStatusLabel.Text = StringTable.GetText(1208464915) & CStr(record_count)
@@ -1400,7 +1400,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -1454,7 +1454,7 @@ Public NotInheritable Class MainForm2
                 entry.UserStamp = detailFile.GetStamp()
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -1463,16 +1463,16 @@ Public NotInheritable Class MainForm2
                     detailFile.SetKey(header.DocumentKey, 0S)
                     detailFile.SetKey(0S, 4S)
                     status = detailFile.SeekEqual(1S, 0S)
-                    If status = okStatus.StatusOk() Then
+                    If status = statusCodes.StatusOk() Then
                         newAmount = entry.Amount - total
                         entry.Amount = newAmount
                         ' The detail line is written before the header. Each of the three steps
                         ' shows its own message naming the document and the status.
                         status = detailFile.Update(1, 0)
-                        If status = okStatus.StatusOk() Then
+                        If status = statusCodes.StatusOk() Then
                             header.Amount = newAmount
                             status = headerFile.Update(9, 0)
-                            If status = okStatus.StatusOk() Then
+                            If status = statusCodes.StatusOk() Then
                                 fixed_count += 1
                             Else
                                 MsgBox(StringTable.GetText(1208453629) & CStr(header.DocumentKey) & StringTable.GetText(1208424956) & CStr(status))
@@ -1486,7 +1486,7 @@ Public NotInheritable Class MainForm2
                     ' Any failure in the fix-up ends the whole pass, not just this document.
                     ' Headers after it are left unprocessed, and the counts shown at the end cover
                     ' only what was done so far.
-                    If status <> okStatus.StatusOk() Then Exit While
+                    If status <> statusCodes.StatusOk() Then Exit While
                 Else
                     entry.Clear()
                     entry.JournalType = journalType
@@ -1509,7 +1509,7 @@ Public NotInheritable Class MainForm2
                     entry.UserStamp = detailFile.GetStamp()
                     entry.TransactionKind = transactionKind
                     status = detailFile.Insert(1S)
-                    If status = okStatus.StatusOk() Then
+                    If status = statusCodes.StatusOk() Then
                         doc_count += 1
                     End If
                 End If
@@ -1549,7 +1549,7 @@ Public NotInheritable Class MainForm2
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
         Dim doc_count As Integer
-        Dim okStatus As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim usedLineMax As Integer
         Dim lineFile As CacheLookup
         Dim tot_cost As Double
@@ -1568,7 +1568,7 @@ Public NotInheritable Class MainForm2
         Dim lineHeader As New RecordAccessor
         lineFile = New CacheLookup
         lineEntry = New EntryReader
-        okStatus = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
         Dim itemRow, taxRow, freeLine, slot, slot2, calc_field As Integer
         Dim arr_changed() As Integer
         Dim hasTaxLine As Boolean
@@ -1612,7 +1612,7 @@ Public NotInheritable Class MainForm2
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
 
-        While status = okStatus.StatusOk()
+        While status = statusCodes.StatusOk()
 
             If header.JournalType <> journalType Then Exit While
             record_count += 1
@@ -1624,7 +1624,7 @@ Public NotInheritable Class MainForm2
             _resultsTable.Rows.Clear()
 
             ' process transactions
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
                 status = detailFile.MoveNext(1S, 0S)
@@ -1642,7 +1642,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
             status = detailFile.SeekGreaterOrEqual(1S, 0S)
-            While status = okStatus.StatusOk()
+            While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
 
                 ' total the costs
@@ -1701,7 +1701,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
 
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                     tot_cost += header.Amount
                 End If
@@ -1739,11 +1739,11 @@ Public NotInheritable Class MainForm2
                 ' reference length plus one.
                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
                 status = lineHeaderFile.SeekEqual(9S, 0S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                     lineFile.SetKey(0S, 4S)
                     status = lineFile.SeekGreaterOrEqual(1S, 0S)
-                    While status = okStatus.StatusOk()
+                    While status = statusCodes.StatusOk()
                         If lineEntry.DocumentKey <> lineHeader.DocumentKey Then Exit While
                         linkLine = lineEntry.LinkNumber
                         ' A linked line of type 6 with no link number uses its own line number as
@@ -1806,7 +1806,7 @@ Public NotInheritable Class MainForm2
                                         entry.UserStamp = detailFile.GetStamp()
                                         entry.AccountId = FindAccount(lineFile, lineEntry, itemRow, 1)
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                     End If
@@ -1815,7 +1815,7 @@ Public NotInheritable Class MainForm2
                                         entry.UserStamp = detailFile.GetStamp()
                                         entry.AccountId = CInt(_resultsTable.Rows(itemRow)(StringTable.GetText(1208464963)))
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                     End If
@@ -1829,7 +1829,7 @@ Public NotInheritable Class MainForm2
                                 entry.TransactionKind = 10
                                 entry.Subtype = 27
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                     ' Here the rebuilt amount is taken off the running total, and
                                     ' only when the insert succeeded.
@@ -1844,7 +1844,7 @@ Public NotInheritable Class MainForm2
                                     entry.UserStamp = detailFile.GetStamp()
                                     entry.AccountId = savedAccount
                                     status = detailFile.Insert(1S)
-                                    If status = okStatus.StatusOk() Then
+                                    If status = statusCodes.StatusOk() Then
                                         doc_count += 1
                                     End If
                                 End If
@@ -1857,7 +1857,7 @@ Public NotInheritable Class MainForm2
                                 entry.TransactionKind = 10
                                 entry.Subtype = 27
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                     ' The rebuilt amount is taken off the running total only when
                                     ' the insert succeeded.
@@ -1867,7 +1867,7 @@ Public NotInheritable Class MainForm2
                                 entry.UserStamp = detailFile.GetStamp()
                                 entry.AccountId = FindAccount(lineFile, lineEntry, taxRow, 1)
                                 status = detailFile.Insert(1S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     doc_count += 1
                                 End If
                             Else
@@ -1877,11 +1877,11 @@ Public NotInheritable Class MainForm2
                                 lineHeaderFile.SetKey(11S, 0S)
                                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
                                 status = lineHeaderFile.SeekEqual(9S, 0S)
-                                If status = okStatus.StatusOk() Then
+                                If status = statusCodes.StatusOk() Then
                                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                                     lineFile.SetKey(groupLine(groupIndex), 4S)
                                     status = lineFile.SeekGreaterOrEqual(1S, 0S)
-                                    While status = okStatus.StatusOk()
+                                    While status = statusCodes.StatusOk()
                                         If lineEntry.DocumentKey <> lineHeader.DocumentKey OrElse lineEntry.LineNumber <> groupLine(groupIndex) Then Exit While
 
                                         ' The search runs to usedLineMax without stopping. It ends
@@ -1953,7 +1953,7 @@ Public NotInheritable Class MainForm2
                                             entry.Subtype = 0
                                         End If
                                         status = detailFile.Insert(1S)
-                                        If status = okStatus.StatusOk() Then
+                                        If status = statusCodes.StatusOk() Then
                                             doc_count += 1
                                         End If
                                         ' The copied amount is added to the total outside the
@@ -1963,7 +1963,7 @@ Public NotInheritable Class MainForm2
                                         ' Not applies to the comparison alone. The two zero-amount
                                         ' companion lines are written only for copies that carry
                                         ' an item, and only when the copy itself was inserted.
-                                        If Not lineEntry.ItemId = 0 And status = okStatus.StatusOk() Then
+                                        If Not lineEntry.ItemId = 0 And status = statusCodes.StatusOk() Then
                                             entry.Clear()
                                             entry.AccountId = LookupAccountValue(lineEntry.ItemId, 1S)
                                             entry.DocumentKey = header.DocumentKey
@@ -1994,7 +1994,7 @@ Public NotInheritable Class MainForm2
                                             entry.ConversionFactor = 0R
                                             entry.ExtendedValue = lineEntry.ExtendedValue
                                             status = detailFile.Insert(1S)
-                                            If status = okStatus.StatusOk() Then
+                                            If status = statusCodes.StatusOk() Then
                                                 doc_count += 1
                                             End If
 
@@ -2028,7 +2028,7 @@ Public NotInheritable Class MainForm2
                                             entry.ConversionFactor = 0R
                                             entry.ExtendedValue = 0R
                                             status = detailFile.Insert(1S)
-                                            If status = okStatus.StatusOk() Then
+                                            If status = statusCodes.StatusOk() Then
                                                 doc_count += 1
                                             End If
                                         End If
@@ -2097,7 +2097,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = 9
                 entry.Subtype = 0
                 status = detailFile.Insert(1S)
-                If status = okStatus.StatusOk() Then
+                If status = statusCodes.StatusOk() Then
                     doc_count += 1
                 End If
             End If
@@ -2385,13 +2385,13 @@ Public NotInheritable Class MainForm2
     Private Function FindAccount(ByVal lineFile As CacheLookup, ByVal lineEntry As EntryReader, ByVal rowIndex As Integer, ByVal lineType As Integer) As Integer
 
         Dim account As Integer = 0
-        Dim okStatus As New ComClassExports.PrimaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
         Dim docKey As Integer = CInt(_resultsTable.Rows(rowIndex).Item(StringTable.GetText(1208443773)))
         lineFile.SetKey(docKey, 0S)
         lineFile.SetKey(CShort(_resultsTable.Rows(rowIndex).Item(StringTable.GetText(1208465298))), 4S)
         Dim status As Short = lineFile.SeekGreaterOrEqual(1S, 0S)
 
-        While status = okStatus.StatusOk() And lineEntry.DocumentKey = docKey
+        While status = statusCodes.StatusOk() And lineEntry.DocumentKey = docKey
             If lineEntry.LineType = lineType Then
                 account = lineEntry.AccountId
                 Exit While
