@@ -108,29 +108,29 @@ Public NotInheritable Class MainForm2
         detailFile = New CacheLookup
         header = New RecordAccessor
         entry = New EntryReader
-        Dim doc_count As Integer
+        Dim insertedCount As Integer
         Dim tot_cost As Double
         Dim statusCodes As New ComClassExports.PrimaryComServer
-        Dim calc_field As Integer
-        Dim arr_changed() As Integer
-        Dim process As Short
-        Dim clo_date_record As Integer
+        Dim referenceCount As Integer
+        Dim referenceKeys() As Integer
+        Dim journalType As Short
+        Dim record_count As Integer
         Dim max_line_num As Short
         Dim i As Integer
         Dim fileNames As New ComClassExports.SecondaryComServer
-        Dim doc_key_err As Boolean
-        Dim clo_date As Integer
+        Dim hasLineZero As Boolean
+        Dim defaultAccount As Integer
 
-        doc_count = 0
-        clo_date_record = 0
-        process = 2
-        calc_field = 0
-        ReDim arr_changed(calc_field)
+        insertedCount = 0
+        record_count = 0
+        journalType = 2
+        referenceCount = 0
+        ReDim referenceKeys(referenceCount)
 
-        clo_date = GetDefaultAccount()
+        defaultAccount = GetDefaultAccount()
         ' GetDefaultAccount returns 0 when the setup record is not found. Nothing is opened or
         ' changed in that case.
-        If clo_date = 0 Then
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656), , Nothing)
             Exit Sub
         End If
@@ -145,7 +145,7 @@ Public NotInheritable Class MainForm2
         header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
 
-        headerFile.SetKey(process, 0S)
+        headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
 
@@ -156,9 +156,9 @@ Public NotInheritable Class MainForm2
 
             ' The seek lands on the first header at or after this journal type, and the loop stops
             ' at the first header of another type.
-            If header.JournalType <> process Then Exit While
-            clo_date_record += 1
-            MainStatusLabel.Text = StringTable.GetText(1208464534) & CStr(clo_date_record)
+            If header.JournalType <> journalType Then Exit While
+            record_count += 1
+            MainStatusLabel.Text = StringTable.GetText(1208464534) & CStr(record_count)
             ' DoEvents keeps the status label painting and lets clicks through, which is why the
             ' action buttons were disabled first.
             System.Windows.Forms.Application.DoEvents()
@@ -177,9 +177,9 @@ Public NotInheritable Class MainForm2
 
             tot_cost = 0
             max_line_num = 0
-            doc_key_err = False
-            ReDim arr_changed(0)
-            calc_field = 0
+            hasLineZero = False
+            ReDim referenceKeys(0)
+            referenceCount = 0
 
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
@@ -200,12 +200,12 @@ Public NotInheritable Class MainForm2
                         max_line_num = entry.LineNumber
                     End If
 
-                    If entry.LineNumber = 0 Then doc_key_err = True
+                    If entry.LineNumber = 0 Then hasLineZero = True
 
                     If entry.ReferenceKey <> 0 Then
-                        calc_field += 1
-                        ReDim Preserve arr_changed(calc_field)
-                        arr_changed(calc_field) = entry.ReferenceKey
+                        referenceCount += 1
+                        ReDim Preserve referenceKeys(referenceCount)
+                        referenceKeys(referenceCount) = entry.ReferenceKey
                     End If
 
                     status = detailFile.MoveNext(1S, 0S)
@@ -213,7 +213,7 @@ Public NotInheritable Class MainForm2
                 Next
             End While
 
-            If Not doc_key_err Then
+            If Not hasLineZero Then
 
                 ' add a jounal entry line to compensate for the total of the costs
                 entry.Clear()
@@ -221,7 +221,7 @@ Public NotInheritable Class MainForm2
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
                 entry.PostedDate = header.TransactionDate
-                entry.JournalType = process
+                entry.JournalType = journalType
                 entry.EntryDate = header.DocumentDate
                 entry.AccountId = header.AccountId
                 entry.LinkNumber = header.JournalType
@@ -233,7 +233,7 @@ Public NotInheritable Class MainForm2
 
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                     tot_cost += header.Amount
                     _reportWriter.WriteLine(StringTable.GetText(1208425594) & CStr(header.DocumentKey) & StringTable.GetText(1208464512) & CStr(header.Amount))
                 End If
@@ -243,9 +243,9 @@ Public NotInheritable Class MainForm2
             ' if there were costs on the transaction, post a credit
             If System.Math.Abs(tot_cost) > 0.00001 Then
                 entry.Clear()
-                entry.AccountId = clo_date
+                entry.AccountId = defaultAccount
                 entry.DocumentKey = header.DocumentKey
-                entry.JournalType = process
+                entry.JournalType = journalType
                 entry.PostedDate = header.TransactionDate
                 ' The new line is numbered one past the highest line found, so it takes an unused
                 ' number. A document with no lines gets number 1.
@@ -260,7 +260,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = 0
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
 
             End If
@@ -270,7 +270,7 @@ Public NotInheritable Class MainForm2
 
         End While
 
-        ReDim arr_changed(0)
+        ReDim referenceKeys(0)
 
         entry = Nothing
 
@@ -291,11 +291,11 @@ Public NotInheritable Class MainForm2
         MainStatusLabel.Text = String.Empty
 
         ' display msg if we modified / deleted any data
-        If doc_count = 0 Then
-            ' doc_count counts inserted lines, not documents, and one document can add up to two.
+        If insertedCount = 0 Then
+            ' insertedCount counts lines, not documents, and one document can add up to two.
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208464400))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208464400))
         End If
 
     End Sub
@@ -309,29 +309,29 @@ Public NotInheritable Class MainForm2
         detailFile = New CacheLookup
         header = New RecordAccessor
         entry = New EntryReader
-        Dim doc_count As Integer
+        Dim insertedCount As Integer
         Dim tot_cost As Double
         Dim statusCodes As New ComClassExports.PrimaryComServer
-        Dim calc_field As Integer
-        Dim arr_changed() As Integer
-        Dim process As Short
-        Dim clo_date_record As Integer
+        Dim referenceCount As Integer
+        Dim referenceKeys() As Integer
+        Dim journalType As Short
+        Dim record_count As Integer
         Dim max_line_num As Short
         Dim i As Integer
         Dim fileNames As New ComClassExports.SecondaryComServer
-        Dim doc_key_err As Boolean
-        Dim Clo_date As Integer
+        Dim hasLineZero As Boolean
+        Dim defaultAccount As Integer
 
-        doc_count = 0
-        clo_date_record = 0
-        process = 1
-        calc_field = 0
-        ReDim arr_changed(calc_field)
+        insertedCount = 0
+        record_count = 0
+        journalType = 1
+        referenceCount = 0
+        ReDim referenceKeys(referenceCount)
 
-        Clo_date = GetDefaultAccount()
+        defaultAccount = GetDefaultAccount()
         ' GetDefaultAccount returns 0 when the setup record is not found. Nothing is opened or
         ' changed in that case.
-        If Clo_date = 0 Then
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656), , Nothing)
             Exit Sub
         End If
@@ -346,7 +346,7 @@ Public NotInheritable Class MainForm2
         header.TrySelectRecord(headerFile.GetBuffer())
         entry.Attach(detailFile.GetBuffer())
 
-        headerFile.SetKey(process, 0S)
+        headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
         status = headerFile.SeekGreaterOrEqual(9S, 0S)
 
@@ -357,9 +357,9 @@ Public NotInheritable Class MainForm2
 
             ' The seek lands on the first header at or after this journal type, and the loop stops
             ' at the first header of another type.
-            If header.JournalType <> process Then Exit While
-            clo_date_record += 1
-            MainStatusLabel.Text = StringTable.GetText(1208465341) & CStr(clo_date_record)
+            If header.JournalType <> journalType Then Exit While
+            record_count += 1
+            MainStatusLabel.Text = StringTable.GetText(1208465341) & CStr(record_count)
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
@@ -375,9 +375,9 @@ Public NotInheritable Class MainForm2
 
             tot_cost = 0
             max_line_num = 0
-            doc_key_err = False
-            ReDim arr_changed(0)
-            calc_field = 0
+            hasLineZero = False
+            ReDim referenceKeys(0)
+            referenceCount = 0
 
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
@@ -397,12 +397,12 @@ Public NotInheritable Class MainForm2
                         max_line_num = entry.LineNumber
                     End If
 
-                    If entry.LineNumber = 0 Then doc_key_err = True
+                    If entry.LineNumber = 0 Then hasLineZero = True
 
                     If entry.ReferenceKey <> 0 Then
-                        calc_field += 1
-                        ReDim Preserve arr_changed(calc_field)
-                        arr_changed(calc_field) = entry.ReferenceKey
+                        referenceCount += 1
+                        ReDim Preserve referenceKeys(referenceCount)
+                        referenceKeys(referenceCount) = entry.ReferenceKey
                     End If
 
                     status = detailFile.MoveNext(1S, 0S)
@@ -410,7 +410,7 @@ Public NotInheritable Class MainForm2
                 Next
             End While
 
-            If Not doc_key_err Then
+            If Not hasLineZero Then
 
                 ' add a jounal entry line to compensate for the total of the costs
                 entry.Clear()
@@ -418,7 +418,7 @@ Public NotInheritable Class MainForm2
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
                 entry.PostedDate = header.TransactionDate
-                entry.JournalType = process
+                entry.JournalType = journalType
                 entry.EntryDate = header.DocumentDate
                 entry.AccountId = header.AccountId
                 entry.LinkNumber = header.JournalType
@@ -430,7 +430,7 @@ Public NotInheritable Class MainForm2
 
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                     tot_cost += header.Amount
                     _reportWriter.WriteLine(StringTable.GetText(1208425594) & CStr(header.DocumentKey) & StringTable.GetText(1208464512) & CStr(header.Amount))
                 End If
@@ -440,9 +440,9 @@ Public NotInheritable Class MainForm2
             ' if there were costs on the transaction, post a credit
             If System.Math.Abs(tot_cost) > 0.00001 Then
                 entry.Clear()
-                entry.AccountId = Clo_date
+                entry.AccountId = defaultAccount
                 entry.DocumentKey = header.DocumentKey
-                entry.JournalType = process
+                entry.JournalType = journalType
                 entry.PostedDate = header.TransactionDate
                 ' The new line is numbered one past the highest line found, so it takes an unused
                 ' number.
@@ -457,7 +457,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = 0
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
 
             End If
@@ -466,7 +466,7 @@ Public NotInheritable Class MainForm2
 
         End While
 
-        ReDim arr_changed(0)
+        ReDim referenceKeys(0)
 
         entry = Nothing
 
@@ -487,10 +487,10 @@ Public NotInheritable Class MainForm2
         MainStatusLabel.Text = String.Empty
 
         ' display msg if we modified / deleted any data
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208464400))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208464400))
         End If
 
     End Sub
@@ -505,16 +505,16 @@ Public NotInheritable Class MainForm2
         header = New RecordAccessor
         entry = New EntryReader
         Dim total As Double
-        Dim rowIndex, doc_count As Integer
+        Dim rowIndex, insertedCount As Integer
         Dim journalType As Short
         Dim statusCodes As New ComClassExports.PrimaryComServer
-        doc_count = 0
+        insertedCount = 0
         journalType = 0
         Dim record_count As Integer = 0
         Dim max_line_num As Short
         Dim line_num As Short
-        Dim clo_date As Integer = GetDefaultAccount()
-        If clo_date = 0 Then
+        Dim defaultAccount As Integer = GetDefaultAccount()
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656))
             Exit Sub
         End If
@@ -557,7 +557,7 @@ Public NotInheritable Class MainForm2
                 entry.DocumentKey = header.DocumentKey
                 ' One past the highest line number read from the table.
                 entry.LineNumber = max_line_num + 1S
-                entry.AccountId = clo_date
+                entry.AccountId = defaultAccount
                 entry.IsActive = True
                 entry.PostedDate = header.TransactionDate
                 entry.Amount = -total
@@ -568,7 +568,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = 2
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
             status = headerFile.MoveNext(9S, 0S)
@@ -583,10 +583,10 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(True)
         Me.Cursor = Cursors.Default
         MainStatusLabel.Text = String.Empty
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208465285))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208465285))
         End If
     End Sub
 
@@ -604,9 +604,9 @@ Public NotInheritable Class MainForm2
         detailFile = New CacheLookup
         header = New RecordAccessor
         entry = New EntryReader
-        Dim rowIndex, doc_count As Integer
+        Dim rowIndex, insertedCount As Integer
         Dim statusCodes As New ComClassExports.PrimaryComServer
-        doc_count = 0
+        insertedCount = 0
         Dim journalType As Short
         Dim record_count As Integer
         Dim max_line_num, line_num As Short
@@ -614,7 +614,7 @@ Public NotInheritable Class MainForm2
         journalType = 10
         Dim version As Integer = 0
         record_count = 0
-        Dim clo_date, transactionKind As Integer
+        Dim defaultAccount, transactionKind As Integer
         Dim allNumbered As Boolean
         Try
             ' The last four characters of the version label, minus 1993, give the number tested
@@ -624,8 +624,8 @@ Public NotInheritable Class MainForm2
         Catch ex As Exception
             MsgBox(StringTable.GetText(1208465263) & My.Forms.MainForm.VersionLabel.ToString() & StringTable.GetText(1208418847) & ex.Message)
         End Try
-        clo_date = GetDefaultAccount()
-        If clo_date = 0 Then
+        defaultAccount = GetDefaultAccount()
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656))
             Exit Sub
         End If
@@ -691,7 +691,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
             ' The tolerance ignores residue from Double sums, since a total that should be zero
@@ -703,7 +703,7 @@ Public NotInheritable Class MainForm2
                 ' The balancing line goes to the setup account, is numbered one past the highest
                 ' line and is written inactive.
                 entry.LineNumber = max_line_num + 1S
-                entry.AccountId = clo_date
+                entry.AccountId = defaultAccount
                 entry.IsActive = False
                 entry.PostedDate = header.TransactionDate
                 ' Amount and LegacyAmount are separate fields of the line. Only one of them
@@ -720,7 +720,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
             status = headerFile.MoveNext(9S, 0S)
@@ -735,10 +735,10 @@ Public NotInheritable Class MainForm2
         System.GC.Collect()
         SetButtonsEnabled(True)
         Me.Cursor = Cursors.Default
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208465285))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208465285))
         End If
         If fixed_count = 0 Then
             MsgBox(StringTable.GetText(1208465172))
@@ -752,7 +752,7 @@ Public NotInheritable Class MainForm2
         Dim status As Short
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
-        Dim doc_count As Integer
+        Dim insertedCount As Integer
         Dim statusCodes As ComClassExports.PrimaryComServer
         Dim usedLineMax As Short
         Dim lineFile As CacheLookup
@@ -776,27 +776,27 @@ Public NotInheritable Class MainForm2
         statusCodes = New ComClassExports.PrimaryComServer
         Dim itemRow, taxRow As Integer
         Dim freeLine, slot, slot2 As Short
-        Dim calc_field As Integer
-        Dim arr_changed() As Integer
+        Dim referenceCount As Integer
+        Dim referenceKeys() As Integer
         Dim linkLine As Short
         Dim hasTaxLine As Boolean
         Dim fileNames As New ComClassExports.SecondaryComServer
-        doc_count = 0
+        insertedCount = 0
         Dim rowIdx2, k As Integer
         Dim hasGlLine As Boolean
         Dim finalLine As Short
         Dim record_count As Integer = 0
         Dim hasItemLine As Boolean
         Dim journalType As Short = 4
-        calc_field = 0
-        ReDim arr_changed(0)
+        referenceCount = 0
+        ReDim referenceKeys(0)
         usedLineMax = 0
         ReDim lineUsed(0)
         ReDim groupLine(0)
-        Dim doc_key_err As Boolean
+        Dim hasLineZero As Boolean
         Dim max_line_num, rowGroup As Short
-        Dim clo_date As Integer = GetDefaultAccount()
-        If clo_date = 0 Then
+        Dim defaultAccount As Integer = GetDefaultAccount()
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656), , Nothing)
             Exit Sub
         End If
@@ -842,9 +842,9 @@ Public NotInheritable Class MainForm2
 
             tot_cost = 0
             max_line_num = 0
-            doc_key_err = False
-            ReDim arr_changed(0)
-            calc_field = 0
+            hasLineZero = False
+            ReDim referenceKeys(0)
+            referenceCount = 0
             ReDim lineUsed(0)
             ReDim groupLine(0)
             usedLineMax = 0
@@ -864,7 +864,7 @@ Public NotInheritable Class MainForm2
                     max_line_num = line_num
                 End If
 
-                If line_num = 0 Then doc_key_err = True
+                If line_num = 0 Then hasLineZero = True
 
                 ' lineUsed and groupLine grow to the highest line number seen and are indexed by
                 ' line number. lineUsed therefore marks which numbers this document already has.
@@ -881,16 +881,16 @@ Public NotInheritable Class MainForm2
                 groupLine(line_num) = entry.LineNumber
 
                 If entry.ReferenceKey <> 0 Then
-                    calc_field += 1
-                    ReDim Preserve arr_changed(calc_field)
-                    arr_changed(calc_field) = entry.ReferenceKey
+                    referenceCount += 1
+                    ReDim Preserve referenceKeys(referenceCount)
+                    referenceKeys(referenceCount) = entry.ReferenceKey
                 End If
 
                 status = detailFile.MoveNext(1S, 0S)
 
             End While
 
-            If Not doc_key_err Then
+            If Not hasLineZero Then
 
                 ' add a jounal entry line to compensate for the total of the costs
                 entry.Clear()
@@ -914,7 +914,7 @@ Public NotInheritable Class MainForm2
 
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                     tot_cost += header.Amount
                 End If
 
@@ -1015,7 +1015,7 @@ Public NotInheritable Class MainForm2
                                         entry.AccountId = FindAccount(lineFile, lineEntry, itemRow, 1)
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                     End If
                                     If Not hasTaxLine Then
@@ -1026,7 +1026,7 @@ Public NotInheritable Class MainForm2
                                         entry.AccountId = CInt(_resultsTable.Rows(itemRow)(StringTable.GetText(1208464963)))
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                     End If
                                 End If
@@ -1042,7 +1042,7 @@ Public NotInheritable Class MainForm2
                                 entry.Subtype = 26
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                     ' The rebuilt amount is added to the running total only when
                                     ' the insert succeeded.
                                     tot_cost += entry.Amount
@@ -1057,7 +1057,7 @@ Public NotInheritable Class MainForm2
                                     entry.AccountId = savedAccount
                                     status = detailFile.Insert(1S)
                                     If status = statusCodes.StatusOk() Then
-                                        doc_count += 1
+                                        insertedCount += 1
                                     End If
                                 End If
                             ElseIf hasTaxLine Then
@@ -1070,7 +1070,7 @@ Public NotInheritable Class MainForm2
                                 entry.Subtype = 26
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                     tot_cost += entry.Amount
                                 End If
                                 LoadEntryFromRow(_resultsTable.Rows(taxRow), entry, 1)
@@ -1078,7 +1078,7 @@ Public NotInheritable Class MainForm2
                                 entry.AccountId = FindAccount(lineFile, lineEntry, taxRow, 1)
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                 End If
                             Else
                                 ' No line of any type exists in this group here. The linked
@@ -1151,7 +1151,7 @@ Public NotInheritable Class MainForm2
                                         entry.Subtype = 26
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                         ' The copied amount is added to the total outside the
                                         ' status check above.
@@ -1195,7 +1195,7 @@ Public NotInheritable Class MainForm2
                                             entry.ExtendedValue = lineEntry.ExtendedValue
                                             status = detailFile.Insert(1S)
                                             If status = statusCodes.StatusOk() Then
-                                                doc_count += 1
+                                                insertedCount += 1
                                             End If
 
                                             entry.Clear()
@@ -1232,7 +1232,7 @@ Public NotInheritable Class MainForm2
                                             entry.ExtendedValue = 0R
                                             status = detailFile.Insert(1S)
                                             If status = statusCodes.StatusOk() Then
-                                                doc_count += 1
+                                                insertedCount += 1
                                             End If
                                         End If
 
@@ -1301,7 +1301,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
 
@@ -1309,7 +1309,7 @@ Public NotInheritable Class MainForm2
 
         End While
 
-        ReDim arr_changed(0)
+        ReDim referenceKeys(0)
         entry = Nothing
         detailFile.Close()
         detailFile = Nothing
@@ -1334,10 +1334,10 @@ Public NotInheritable Class MainForm2
         MainStatusLabel.Text = String.Empty
 
         ' display msg if we modified / deleted any data
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208464400))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208464400))
         End If
 
     End Sub
@@ -1358,14 +1358,14 @@ Public NotInheritable Class MainForm2
         header = New RecordAccessor
         entry = New EntryReader
         Dim statusCodes As New ComClassExports.PrimaryComServer
-        Dim doc_count As Integer = 0
+        Dim insertedCount As Integer = 0
         Dim fixed_count As Integer = 0
         Dim journalType As Short = 11
         Dim record_count, transactionKind As Integer
         Dim max_line_num, line_num As Short
         Dim version As Integer = 0
         record_count = 0
-        Dim clo_date As Integer
+        Dim defaultAccount As Integer
         Dim adjustAmount As Double
         Dim allNumbered As Boolean
         Dim newAmount As Double
@@ -1377,8 +1377,8 @@ Public NotInheritable Class MainForm2
         Catch ex As Exception
             MsgBox(StringTable.GetText(1208465263) & My.Forms.MainForm.VersionLabel.ToString() & StringTable.GetText(1208418847) & ex.Message)
         End Try
-        clo_date = GetDefaultAccount()
-        If clo_date = 0 Then
+        defaultAccount = GetDefaultAccount()
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656))
             Exit Sub
         End If
@@ -1455,7 +1455,7 @@ Public NotInheritable Class MainForm2
                 entry.TransactionKind = transactionKind
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
             If System.Math.Abs(total) > 0.00001 Then
@@ -1494,7 +1494,7 @@ Public NotInheritable Class MainForm2
                     ' The balancing line goes to the setup account, is numbered one past the
                     ' highest line and is written inactive.
                     entry.LineNumber = max_line_num + 1S
-                    entry.AccountId = clo_date
+                    entry.AccountId = defaultAccount
                     entry.IsActive = False
                     entry.PostedDate = header.TransactionDate
                     ' Only one of Amount and LegacyAmount receives the balancing value, chosen by
@@ -1510,7 +1510,7 @@ Public NotInheritable Class MainForm2
                     entry.TransactionKind = transactionKind
                     status = detailFile.Insert(1S)
                     If status = statusCodes.StatusOk() Then
-                        doc_count += 1
+                        insertedCount += 1
                     End If
                 End If
             End If
@@ -1526,10 +1526,10 @@ Public NotInheritable Class MainForm2
         System.GC.Collect()
         SetButtonsEnabled(True)
         Me.Cursor = Cursors.Default
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208465285))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208465285))
         End If
         If fixed_count = 0 Then
             MsgBox(StringTable.GetText(1208465172))
@@ -1548,7 +1548,7 @@ Public NotInheritable Class MainForm2
         Dim status As Short
         Dim header As RecordAccessor
         Dim detailFile As CacheLookup
-        Dim doc_count As Integer
+        Dim insertedCount As Integer
         Dim statusCodes As ComClassExports.PrimaryComServer
         Dim usedLineMax As Integer
         Dim lineFile As CacheLookup
@@ -1569,27 +1569,27 @@ Public NotInheritable Class MainForm2
         lineFile = New CacheLookup
         lineEntry = New EntryReader
         statusCodes = New ComClassExports.PrimaryComServer
-        Dim itemRow, taxRow, freeLine, slot, slot2, calc_field As Integer
-        Dim arr_changed() As Integer
+        Dim itemRow, taxRow, freeLine, slot, slot2, referenceCount As Integer
+        Dim referenceKeys() As Integer
         Dim hasTaxLine As Boolean
         Dim fileNames As New ComClassExports.SecondaryComServer
-        doc_count = 0
+        insertedCount = 0
         Dim rowIdx2, k As Integer
         Dim hasGlLine As Boolean
         Dim finalLine As Integer
         Dim journalType As Short
         Dim record_count As Integer = 0
         journalType = 3
-        calc_field = 0
-        ReDim arr_changed(0)
+        referenceCount = 0
+        ReDim referenceKeys(0)
         usedLineMax = 0
         ReDim lineUsed(0)
         ReDim groupLine(0)
-        Dim hasItemLine, doc_key_err As Boolean
+        Dim hasItemLine, hasLineZero As Boolean
         Dim max_line_num As Short
         Dim rowGroup As Integer
-        Dim clo_date As Integer = GetDefaultAccount()
-        If clo_date = 0 Then
+        Dim defaultAccount As Integer = GetDefaultAccount()
+        If defaultAccount = 0 Then
             MsgBox(StringTable.GetText(1208464656), , Nothing)
             Exit Sub
         End If
@@ -1632,9 +1632,9 @@ Public NotInheritable Class MainForm2
 
             tot_cost = 0
             max_line_num = 0
-            doc_key_err = False
-            ReDim arr_changed(0)
-            calc_field = 0
+            hasLineZero = False
+            ReDim referenceKeys(0)
+            referenceCount = 0
             ReDim lineUsed(0)
             ReDim groupLine(0)
             usedLineMax = 0
@@ -1654,7 +1654,7 @@ Public NotInheritable Class MainForm2
                     max_line_num = line_num
                 End If
 
-                If line_num = 0 Then doc_key_err = True
+                If line_num = 0 Then hasLineZero = True
 
                 ' lineUsed and groupLine grow to the highest line number seen and are indexed by
                 ' line number, so lineUsed marks the numbers already taken.
@@ -1669,16 +1669,16 @@ Public NotInheritable Class MainForm2
                 groupLine(line_num) = entry.LineNumber
 
                 If entry.ReferenceKey <> 0 Then
-                    calc_field += 1
-                    ReDim Preserve arr_changed(calc_field)
-                    arr_changed(calc_field) = entry.ReferenceKey
+                    referenceCount += 1
+                    ReDim Preserve referenceKeys(referenceCount)
+                    referenceKeys(referenceCount) = entry.ReferenceKey
                 End If
 
                 status = detailFile.MoveNext(1S, 0S)
 
             End While
 
-            If Not doc_key_err Then
+            If Not hasLineZero Then
 
                 ' add a jounal entry line to compensate for the total of the costs
                 entry.Clear()
@@ -1702,7 +1702,7 @@ Public NotInheritable Class MainForm2
 
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                     tot_cost += header.Amount
                 End If
 
@@ -1807,7 +1807,7 @@ Public NotInheritable Class MainForm2
                                         entry.AccountId = FindAccount(lineFile, lineEntry, itemRow, 1)
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                     End If
                                     If Not hasTaxLine Then
@@ -1816,7 +1816,7 @@ Public NotInheritable Class MainForm2
                                         entry.AccountId = CInt(_resultsTable.Rows(itemRow)(StringTable.GetText(1208464963)))
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                     End If
                                 End If
@@ -1830,7 +1830,7 @@ Public NotInheritable Class MainForm2
                                 entry.Subtype = 27
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                     ' Here the rebuilt amount is taken off the running total, and
                                     ' only when the insert succeeded.
                                     tot_cost -= entry.Amount
@@ -1845,7 +1845,7 @@ Public NotInheritable Class MainForm2
                                     entry.AccountId = savedAccount
                                     status = detailFile.Insert(1S)
                                     If status = statusCodes.StatusOk() Then
-                                        doc_count += 1
+                                        insertedCount += 1
                                     End If
                                 End If
                             ElseIf hasTaxLine Then
@@ -1858,7 +1858,7 @@ Public NotInheritable Class MainForm2
                                 entry.Subtype = 27
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                     ' The rebuilt amount is taken off the running total only when
                                     ' the insert succeeded.
                                     tot_cost -= entry.Amount
@@ -1868,7 +1868,7 @@ Public NotInheritable Class MainForm2
                                 entry.AccountId = FindAccount(lineFile, lineEntry, taxRow, 1)
                                 status = detailFile.Insert(1S)
                                 If status = statusCodes.StatusOk() Then
-                                    doc_count += 1
+                                    insertedCount += 1
                                 End If
                             Else
                                 ' No line of any type exists in this group here. The linked
@@ -1954,7 +1954,7 @@ Public NotInheritable Class MainForm2
                                         End If
                                         status = detailFile.Insert(1S)
                                         If status = statusCodes.StatusOk() Then
-                                            doc_count += 1
+                                            insertedCount += 1
                                         End If
                                         ' The copied amount is added to the total outside the
                                         ' status check above.
@@ -1995,7 +1995,7 @@ Public NotInheritable Class MainForm2
                                             entry.ExtendedValue = lineEntry.ExtendedValue
                                             status = detailFile.Insert(1S)
                                             If status = statusCodes.StatusOk() Then
-                                                doc_count += 1
+                                                insertedCount += 1
                                             End If
 
                                             entry.Clear()
@@ -2029,7 +2029,7 @@ Public NotInheritable Class MainForm2
                                             entry.ExtendedValue = 0R
                                             status = detailFile.Insert(1S)
                                             If status = statusCodes.StatusOk() Then
-                                                doc_count += 1
+                                                insertedCount += 1
                                             End If
                                         End If
 
@@ -2098,7 +2098,7 @@ Public NotInheritable Class MainForm2
                 entry.Subtype = 0
                 status = detailFile.Insert(1S)
                 If status = statusCodes.StatusOk() Then
-                    doc_count += 1
+                    insertedCount += 1
                 End If
             End If
 
@@ -2106,7 +2106,7 @@ Public NotInheritable Class MainForm2
 
         End While
 
-        ReDim arr_changed(0)
+        ReDim referenceKeys(0)
         entry = Nothing
         detailFile.Close()
         detailFile = Nothing
@@ -2131,10 +2131,10 @@ Public NotInheritable Class MainForm2
         MainStatusLabel.Text = String.Empty
 
         ' display msg if we modified / deleted any data
-        If doc_count = 0 Then
+        If insertedCount = 0 Then
             MsgBox(StringTable.GetText(1208464442))
         Else
-            MsgBox(CStr(doc_count) & StringTable.GetText(1208464400))
+            MsgBox(CStr(insertedCount) & StringTable.GetText(1208464400))
         End If
 
     End Sub
@@ -2166,21 +2166,21 @@ Public NotInheritable Class MainForm2
     Private Function GetDefaultAccount() As Integer
 
         Dim lookup As New CacheLookup
-        Dim clo_date As Integer
+        Dim defaultAccount As Integer
         Dim record As New RecordAccessor3
 
-        clo_date = 0
+        defaultAccount = 0
 
         Dim status As Short = lookup.Open(RecordStore.DataPath & StringTable.GetText(1208453480), -2S)
         record.Attach(lookup.GetBuffer())
         lookup.SetKey(StringTable.GetText(1208463945), CShort(Len(StringTable.GetText(1208463927)) + 1), 0S)
         status = lookup.SeekEqual(0S, 0S)
-        If status = 0 Then clo_date = record.Count
+        If status = 0 Then defaultAccount = record.Count
         record = Nothing
         lookup.Close()
         lookup = Nothing
 
-        Return clo_date
+        Return defaultAccount
 
     End Function
 
