@@ -1434,7 +1434,7 @@ Public NotInheritable Class MainForm2
                 Next
             End If
             transactionKind = 27
-            ' Documents with DocumentKind 8 get kind 28 on both inserted lines; all other
+            ' Documents with EntryKind 8 get kind 28 on both inserted lines; all other
             ' documents get 27.
             If header.EntryKind = 8 Then
                 transactionKind = 28
