@@ -898,7 +898,7 @@ Public NotInheritable Class MainForm2
                 entry.LineNumber = 0S
                 entry.Amount = header.Amount
                 entry.PostedDate = header.TransactionDate
-                entry.JournalType = 4
+                entry.JournalType = journalType
                 entry.EntryDate = header.DocumentDate
                 entry.AccountId = header.AccountId
                 entry.LinkNumber = header.JournalType
