@@ -3,59 +3,59 @@ Imports System.IO
 Friend Module RecordImporter
 
     ''' <summary>
-    ''' Looks up each entry of the fileNames.id() file in the fileNames.ik() file and counts those
-    ''' whose status equals keyReference.ex(). With applyChanges, recordCollection.ew() is called
-    ''' for each counted entry. Returns the count. Throws ApplicationException if either open fails
-    ''' or any step fails.
+    ''' Looks up each entry of the fileNames.QueueFileName() file in the fileNames.CodeFileName()
+    ''' file and counts those whose status equals statusCodes.KeyNotFound(). With applyChanges,
+    ''' queueFile.Delete() is called for each counted entry. Returns the count. Throws
+    ''' ApplicationException if either open fails or any step fails.
     ''' </summary>
     Friend Function ImportRecords(ByVal applyChanges As Boolean) As Integer
-        Dim res As Short
+        Dim status As Short
         Dim infoFile As ReportWriter
-        Dim recordCollection As New CacheLookup
-        Dim keyReference As ComClassExports.PrimaryComServer
-        Dim recordCopy As CacheLookup
+        Dim queueFile As New CacheLookup
+        Dim statusCodes As ComClassExports.PrimaryComServer
+        Dim codeFile As CacheLookup
         Dim fileNames As ComClassExports.SecondaryComServer
         Dim failures As Integer
         Dim queue As New RecordQueue
-        recordCopy = New CacheLookup
+        codeFile = New CacheLookup
         Dim Result As Integer
         Dim InfoFilePath As String
         Dim accessor As New RecordAccessor3
         fileNames = New ComClassExports.SecondaryComServer
-        keyReference = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
 
-        res = 0
+        status = 0
         failures = 0
         Result = 0
         infoFile = Nothing
         InfoFilePath = String.Empty
         Dim lastID As String = String.Empty
 
-        res = recordCollection.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.QueueFileName(), 0)
-        ' Statuses are compared with values from keyReference rather than literal numbers.
-        If (res <> keyReference.StatusOk()) Then
-            Dim message As String = StringTable.GetString(1208419858) & fileNames.QueueFileName() & StringTable.GetString(1208424956) & CStr(res)
+        status = queueFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.QueueFileName(), 0)
+        ' Statuses are compared with values from statusCodes rather than literal numbers.
+        If (status <> statusCodes.StatusOk()) Then
+            Dim message As String = StringTable.GetString(1208419858) & fileNames.QueueFileName() & StringTable.GetString(1208424956) & CStr(status)
             ' References are cleared and collected before throwing, so nothing created above stays
             ' referenced once the exception leaves.
-            recordCollection = Nothing
+            queueFile = Nothing
             fileNames = Nothing
-            keyReference = Nothing
+            statusCodes = Nothing
             GC.Collect()
             Throw New ApplicationException(message)
         End If
-        res = recordCopy.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.CodeFileName(), -2)
-        If (res <> keyReference.StatusOk()) Then
-            Dim message As String = StringTable.GetString(1208419858) & fileNames.CodeFileName() & StringTable.GetString(1208424956) & CStr(res)
-            recordCopy = Nothing
-            recordCollection.Close()
-            recordCollection = Nothing
+        status = codeFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.CodeFileName(), -2)
+        If (status <> statusCodes.StatusOk()) Then
+            Dim message As String = StringTable.GetString(1208419858) & fileNames.CodeFileName() & StringTable.GetString(1208424956) & CStr(status)
+            codeFile = Nothing
+            queueFile.Close()
+            queueFile = Nothing
             fileNames = Nothing
-            keyReference = Nothing
+            statusCodes = Nothing
             GC.Collect()
             Throw New ApplicationException(message)
         End If
-        queue.SelectRow(recordCollection.FileHandle())
-        accessor.Attach(recordCopy.FileHandle())
+        queue.SelectRow(queueFile.FileHandle())
+        accessor.Attach(codeFile.FileHandle())
 
         If Options.WriteReport Then
             infoFile = New ReportWriter(StringTable.GetString(1208424938), StringTable.GetString(1208424896))
@@ -70,19 +70,19 @@ Friend Module RecordImporter
             infoFile.WriteLine(String.Empty)
         End If
 
-        res = recordCollection.GetFirst(0, 0)
+        status = queueFile.GetFirst(0, 0)
 
-        ' Iteration ends only at the status equal to keyReference.fc(). Any other status that is
-        ' not keyReference.ec() is counted as a failure, and the scan moves on.
-        Do Until (res = keyReference.StatusEndOfFile())
-            If (res <> keyReference.StatusOk()) Then
+        ' Iteration ends only at the status equal to statusCodes.StatusEndOfFile(). Any other status
+        ' that is not statusCodes.StatusOk() is counted as a failure, and the scan moves on.
+        Do Until (status = statusCodes.StatusEndOfFile())
+            If (status <> statusCodes.StatusOk()) Then
                 failures = failures + 1
             Else
-                recordCopy.SetKey(queue.Note(), 0)
-                res = recordCopy.GetEqual(5, 0)
-                If (res = keyReference.KeyNotFound()) Then
+                codeFile.SetKey(queue.Note(), 0)
+                status = codeFile.GetEqual(5, 0)
+                If (status = statusCodes.KeyNotFound()) Then
                     ' The report gets one line per run of consecutive entries with the same
-                    ' queue.ec() value, but Result counts every matching entry. Result can
+                    ' queue.Note() value, but Result counts every matching entry. Result can
                     ' therefore exceed the number of reported lines.
                     If Options.WriteReport AndAlso queue.Note() <> lastID Then
                         infoFile.WriteLine(StringTable.GetString(1208424715) & queue.Note())
@@ -90,25 +90,25 @@ Friend Module RecordImporter
                     End If
 
                     If applyChanges Then
-                        res = recordCollection.Delete()
-                        If (res <> keyReference.StatusOk()) Then
+                        status = queueFile.Delete()
+                        If (status <> statusCodes.StatusOk()) Then
                             failures = failures + 1
                         End If
                     End If
                     Result = Result + 1
                 End If
             End If
-            res = recordCollection.GetNext(0, 0)
+            status = queueFile.GetNext(0, 0)
         Loop
 
-        recordCopy.Close()
-        recordCollection.Close()
-        recordCopy = Nothing
-        recordCollection = Nothing
+        codeFile.Close()
+        queueFile.Close()
+        codeFile = Nothing
+        queueFile = Nothing
         accessor = Nothing
         queue = Nothing
         fileNames = Nothing
-        keyReference = Nothing
+        statusCodes = Nothing
         GC.Collect()
 
         If Options.WriteReport Then
@@ -141,8 +141,8 @@ Friend Module MarkedLineCleaner
     ''' </summary>
     Friend Function CleanMarkedLines(ByVal applyChanges As Boolean) As Integer
         Dim infoFile As ReportWriter
-        Dim recordCollection As New CacheLookup
-        Dim res As Short
+        Dim dataFile As New CacheLookup
+        Dim status As Short
         Dim Result As Integer
         Dim lineReader As New LineReader
 
@@ -150,9 +150,9 @@ Friend Module MarkedLineCleaner
         infoFile = Nothing
         Dim InfoFilePath As String = String.Empty
 
-        res = recordCollection.Open(RecordStore.DataPath & StringTable.GetString(1208422469), 0)
-        If (res = 0) Then
-            lineReader.Attach(recordCollection.FileHandle())
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208422469), 0)
+        If (status = 0) Then
+            lineReader.Attach(dataFile.FileHandle())
 
             If Options.WriteReport Then
                 infoFile = New ReportWriter(StringTable.GetString(1208422449), StringTable.GetString(1208422418))
@@ -167,10 +167,10 @@ Friend Module MarkedLineCleaner
                 infoFile.WriteLine(String.Empty)
             End If
 
-            res = recordCollection.GetFirst(0)
+            status = dataFile.GetFirst(0)
 
             ' Any nonzero status ends the scan.
-            Do While (res = 0)
+            Do While (status = 0)
                 Dim lineText As String = lineReader.LineText()
                 ' Or evaluates both sides, and either a leading or a trailing marker is enough.
                 If lineText.StartsWith(StringTable.GetString(1208420069)) Or lineText.EndsWith(StringTable.GetString(1208420069)) Then
@@ -180,19 +180,19 @@ Friend Module MarkedLineCleaner
                     End If
                     If applyChanges Then
                         lineReader.LineText = lineText.Trim()
-                        res = recordCollection.Update(0, 0)
+                        status = dataFile.Update(0, 0)
                     End If
                 End If
-                res = recordCollection.GetNext(0)
+                status = dataFile.GetNext(0)
             Loop
-            recordCollection.Close()
+            dataFile.Close()
             lineReader = Nothing
         Else
             ' When the open fails, nothing is scanned, no report is created and 0 is returned.
             ' infoFile stays Nothing, which the check after this block relies on.
-            MsgBox(StringTable.GetString(1208423229) & CStr(res))
+            MsgBox(StringTable.GetString(1208423229) & CStr(status))
         End If
-        recordCollection = Nothing
+        dataFile = Nothing
 
         If Options.WriteReport AndAlso infoFile IsNot Nothing Then
             infoFile.WriteLine(String.Empty)
@@ -222,7 +222,7 @@ Friend Module TableSyncer
         Dim targetRecord As BtrieveRecord
         Dim infoFile As ReportWriter
         Dim rowIndex As Integer
-        Dim res As Short
+        Dim status As Short
         Dim targetFile As CacheLookup
         Dim templateRecord As VersionedRecord
         Dim row As DataRow
@@ -249,11 +249,11 @@ Friend Module TableSyncer
             .Add(StringTable.GetString(1208423568), GetType(Double))
         End With
 
-        res = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), -2)
-        If res = 0 Then
+        status = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), -2)
+        If status = 0 Then
             sourceRecord.TrySelectRecord(sourceFile.FileHandle())
-            res = sourceFile.GetFirst(1, 0)
-            Do While res = 0
+            status = sourceFile.GetFirst(1, 0)
+            Do While status = 0
                 recordType = sourceRecord.JournalType()
                 ' Only record types 2, 4 and 10 feed the summary. Type 10 contributes key, AccountName()
                 ' and date but no value.
@@ -314,14 +314,14 @@ Friend Module TableSyncer
                         End If
                     End If
                 End If
-                res = sourceFile.GetNext(1, 0)
+                status = sourceFile.GetNext(1, 0)
             Loop
             sourceFile.Close()
             sourceRecord = Nothing
             sourceFile = Nothing
         Else
             sourceFile = Nothing
-            MsgBox(StringTable.GetString(1208424465) & CStr(res))
+            MsgBox(StringTable.GetString(1208424465) & CStr(status))
             Return 0
         End If
 
@@ -336,11 +336,11 @@ Friend Module TableSyncer
         templateFile = New CacheLookup
         templateRecord = New VersionedRecord
 
-        res = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208446107), 0)
-        If res = 0 Then
-            res = templateFile.Open(RecordStore.DataPath & StringTable.GetString(1208424404), -2)
-            If res <> 0 Then
-                MsgBox(StringTable.GetString(1208418448) & CStr(res))
+        status = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208446107), 0)
+        If status = 0 Then
+            status = templateFile.Open(RecordStore.DataPath & StringTable.GetString(1208424404), -2)
+            If status <> 0 Then
+                MsgBox(StringTable.GetString(1208418448) & CStr(status))
                 templateFile = Nothing
                 targetFile.Close()
                 targetFile = Nothing
@@ -363,14 +363,14 @@ Friend Module TableSyncer
             End If
 
             templateFile.SetKey(2, 0)
-            res = templateFile.GetEqual(0, 0)
+            status = templateFile.GetEqual(0, 0)
 
             For i = 0 To summaryTable.Rows.Count - 1
                 targetFile.SetKey(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168))), 0)
-                res = targetFile.GetEqual(5, 0)
+                status = targetFile.GetEqual(5, 0)
                 ' A nonzero status means no target record exists for this key. Only those rows are
                 ' reported and counted.
-                If res <> 0 Then
+                If status <> 0 Then
                     If Options.WriteReport Then
                         infoFile.WriteLine(StringTable.GetString(1208424348) & CStr(targetRecord.Number()) & StringTable.GetString(1208446888) & CStr(CInt(summaryTable.Rows(i)(StringTable.GetString(1208446168)))) & StringTable.GetString(1208446873) & CStr(summaryTable.Rows(i)(StringTable.GetString(1208446150))))
                     End If
@@ -403,8 +403,8 @@ Friend Module TableSyncer
                         targetRecord.IsPosted = False
                         targetRecord.Label = String.Empty
                         targetRecord.Memo = targetFile.GetStamp()
-                        res = targetFile.Insert(5)
-                        If res = 0 Then
+                        status = targetFile.Insert(5)
+                        If status = 0 Then
                             Result = Result + 1
                         End If
                         row = Nothing
@@ -421,7 +421,7 @@ Friend Module TableSyncer
             templateFile.Close()
         Else
             targetFile = Nothing
-            MsgBox(StringTable.GetString(1208420205) & CStr(res))
+            MsgBox(StringTable.GetString(1208420205) & CStr(status))
             Return 0
         End If
 
@@ -460,11 +460,11 @@ Friend Module PairImporter
     ''' source or link open fails, or when any step failed.
     ''' </summary>
     Friend Function ImportPairs(ByVal applyChanges As Boolean) As Integer
-        Dim res As Short
+        Dim status As Short
         Dim infoFile As ReportWriter
         Dim sourceFile As New CacheLookup
         Dim linkFile As CacheLookup
-        Dim keyReference As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim sourceRecord As New RecordAccessor
         Dim failures As Integer
         Dim targetFile As New CacheLookup
@@ -473,29 +473,29 @@ Friend Module PairImporter
         linkFile = New CacheLookup
         Dim linkRecord As New EntryReader
         Dim fileNames As New ComClassExports.SecondaryComServer
-        keyReference = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
 
-        res = 0
+        status = 0
         Result = 0
         failures = 0
         infoFile = Nothing
         Dim InfoFilePath As String = String.Empty
 
-        res = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), -2)
-        If (res <> keyReference.StatusOk()) Then
+        status = sourceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), -2)
+        If (status <> statusCodes.StatusOk()) Then
             sourceFile = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(res))
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(status))
         End If
-        res = linkFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SecondaryFileSuffix(), -2)
-        If (res <> keyReference.StatusOk()) Then
+        status = linkFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SecondaryFileSuffix(), -2)
+        If (status <> statusCodes.StatusOk()) Then
             linkFile = Nothing
             sourceFile.Close()
             sourceFile = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(res))
+            Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(status))
         End If
         ' sourceFile and targetFile name the same file, opened with -2 and 0. Lookups and rewrites
         ' go through targetFile and its record, so sourceFile only drives the scan.
-        res = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), 0)
+        status = targetFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PrimaryFileSuffix(), 0)
         sourceRecord.TrySelectRecord(sourceFile.FileHandle())
         linkRecord.Attach(linkFile.FileHandle())
         targetRecord.TrySelectRecord(targetFile.FileHandle())
@@ -513,30 +513,30 @@ Friend Module PairImporter
             infoFile.WriteLine(String.Empty)
         End If
 
-        res = sourceFile.GetFirst(1, 0)
+        status = sourceFile.GetFirst(1, 0)
 
-        ' Only the status equal to keyReference.fc() ends the scan. Other statuses that are not
-        ' keyReference.ec() add a failure and the scan continues.
-        Do Until (res = keyReference.StatusEndOfFile())
-            If (res <> keyReference.StatusOk()) Then
+        ' Only the status equal to statusCodes.StatusEndOfFile() ends the scan. Other statuses that
+        ' are not statusCodes.StatusOk() add a failure and the scan continues.
+        Do Until (status = statusCodes.StatusEndOfFile())
+            If (status <> statusCodes.StatusOk()) Then
                 failures = failures + 1
             ElseIf sourceRecord.Text19().Length > 0 Then
                 linkFile.SetKey(sourceRecord.DocumentKey(), 0)
                 linkFile.SetKey(1, 4)
-                res = linkFile.GetEqual(1, 0)
-                ' Steps through the run of link entries until one has a nonzero hy(), the status
-                ' stops matching keyReference.ec(), or hx() no longer equals the source key. Only
-                ' the first entry with a nonzero hy() is used.
-                Do Until linkRecord.ReferenceKey() <> 0 Or res <> keyReference.StatusOk() Or linkRecord.DocumentKey() <> sourceRecord.DocumentKey()
-                    res = linkFile.GetNext(1, 0)
+                status = linkFile.GetEqual(1, 0)
+                ' Steps through the run of link entries until one has a nonzero ReferenceKey(), the
+                ' status stops matching statusCodes.StatusOk(), or DocumentKey() no longer equals the
+                ' source key. Only the first entry with a nonzero ReferenceKey() is used.
+                Do Until linkRecord.ReferenceKey() <> 0 Or status <> statusCodes.StatusOk() Or linkRecord.DocumentKey() <> sourceRecord.DocumentKey()
+                    status = linkFile.GetNext(1, 0)
                 Loop
                 ' All three conditions are tested again because the loop also ends when the run is
                 ' exhausted or a read returns another status. In those cases the source entry is
                 ' skipped without counting a failure.
-                If linkRecord.ReferenceKey() <> 0 And res = keyReference.StatusOk() And linkRecord.DocumentKey() = sourceRecord.DocumentKey() Then
+                If linkRecord.ReferenceKey() <> 0 And status = statusCodes.StatusOk() And linkRecord.DocumentKey() = sourceRecord.DocumentKey() Then
                     targetFile.SetKey(linkRecord.ReferenceKey(), 0)
-                    res = targetFile.GetEqual(1, 0)
-                    If (res = keyReference.StatusOk()) Then
+                    status = targetFile.GetEqual(1, 0)
+                    If (status = statusCodes.StatusOk()) Then
                         ' The target's Text19() is replaced by the source's Text19() whenever the two
                         ' differ. A dry run counts the difference without writing.
                         If sourceRecord.Text19() <> targetRecord.Text19() Then
@@ -545,8 +545,8 @@ Friend Module PairImporter
                             End If
                             If applyChanges Then
                                 targetRecord.Text19 = sourceRecord.Text19()
-                                res = targetFile.Update(1, 0)
-                                If (res = keyReference.StatusOk()) Then
+                                status = targetFile.Update(1, 0)
+                                If (status = statusCodes.StatusOk()) Then
                                     Result = Result + 1
                                 Else
                                     failures = failures + 1
@@ -560,7 +560,7 @@ Friend Module PairImporter
                     End If
                 End If
             End If
-            res = sourceFile.GetNext(1, 0)
+            status = sourceFile.GetNext(1, 0)
         Loop
 
         targetFile.Close()
@@ -573,7 +573,7 @@ Friend Module PairImporter
         sourceRecord = Nothing
         sourceFile = Nothing
         fileNames = Nothing
-        keyReference = Nothing
+        statusCodes = Nothing
 
         If Options.WriteReport Then
             infoFile.WriteLine(String.Empty)
