@@ -12,7 +12,7 @@ Module ReportGenerator
     Dim reader As New EntryReader
     Dim journalFile As New CacheLookup
     Dim record As New RecordAccessor
-    Dim server As New PrimaryComServer
+    Dim statusCodes As New PrimaryComServer
     Dim index As Integer
     Dim columns As DataColumnCollection
     Dim status As Short
@@ -36,20 +36,20 @@ Module ReportGenerator
     count = 0
 
     status = entryFile.Open(RecordStore.DataPath & "pjmp", -2)
-    If status <> server.SuccessStatus Then
+    If status <> statusCodes.SuccessStatus Then
       entryFile = Nothing
-      server = Nothing
+      statusCodes = Nothing
       MsgBox("Error bjx-204523>>>" & status)
       Exit Sub
     End If
 
     ' The entry file is already open at this point, so it is closed before leaving.
     status = journalFile.Open(RecordStore.DataPath & "jpac", 0)
-    If status <> server.SuccessStatus Then
+    If status <> statusCodes.SuccessStatus Then
       entryFile.Close()
       entryFile = Nothing
       journalFile = Nothing
-      server = Nothing
+      statusCodes = Nothing
       MsgBox("Error bjx-204524>>>" & status)
       Exit Sub
     End If
@@ -80,7 +80,7 @@ Module ReportGenerator
     progress.MessageText = entryFile.RecordCount
 
     status = entryFile.GetFirst(1, 0)
-    Do While status = server.SuccessStatus
+    Do While status = statusCodes.SuccessStatus
       count += 1
       progress.Title = count
       entryId = reader.EntryId
@@ -95,7 +95,7 @@ Module ReportGenerator
         Catch ex As Exception
           MsgBox("Error>>>" & entryId & StringTable.GetString(1208418847) & ex.Message, MsgBoxStyle.OkOnly, "bjx-204525")
         End Try
-        If status = server.SuccessStatus Then
+        If status = statusCodes.SuccessStatus Then
           found = True
         Else
           ' A repeat of an id that is not in the journal adds no new row. It raises ty instead, so
@@ -538,7 +538,7 @@ Module ReportGenerator
 
     status = entryFile.Close()
     entryFile = Nothing
-    server = Nothing
+    statusCodes = Nothing
     GC.Collect()
   End Sub
 
@@ -605,20 +605,19 @@ Module ReportGenerator
   ''' accountId too large for CInt, are logged and not raised, so the record keeps its prior values.
   ''' </summary>
   Public Sub LoadLineDetails(ByRef record As RecordAccessor, ByVal accountId As Long)
-    Dim ru As New ErrorLogger
     Dim target As RecordAccessor
     Dim lookup As New CacheLookup
     Dim slot As New SlotRecord
     Dim status As Integer
-    Dim server As New PrimaryComServer
-    Dim secondary As New SecondaryComServer
+    Dim statusCodes As New PrimaryComServer
+    Dim fileNames As New SecondaryComServer
     Try
-      status = lookup.Open(RecordStore.DataPath & "jag" & secondary.FileExtension, 0)
-      If status = server.SuccessStatus Then
+      status = lookup.Open(RecordStore.DataPath & "jag" & fileNames.FileExtension, 0)
+      If status = statusCodes.SuccessStatus Then
         slot.Open(lookup.Buffer)
         lookup.SetKey(CInt(accountId), 0)
         status = lookup.GetEqual(4, 0)
-        If status = server.SuccessStatus Then
+        If status = statusCodes.SuccessStatus Then
           target = record
           target.PaidInFull = slot.IsHidden
           ' Day offsets count from TransactionDate, which the caller must set first. A Score of 30
@@ -638,7 +637,7 @@ Module ReportGenerator
         slot = Nothing
       End If
     Catch ex As Exception
-      ru.WriteLogEntry("Error", ex.Message, My.Settings.bDisplayMessages, "bjx-770525" & accountId, ex.ToString)
+      ErrorLogger.WriteLogEntry("Error", ex.Message, My.Settings.bDisplayMessages, "bjx-770525" & accountId, ex.ToString)
     Finally
       ' slot doubles as a flag. It is set to Nothing right after the normal Close, so this Close
       ' runs only when that line was not reached.
