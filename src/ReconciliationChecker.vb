@@ -8,15 +8,15 @@ Module ReconciliationChecker
         Dim accessor As New RecordAccessor
         Dim entryLookup As New CacheLookup
         Dim adjustment As Double                   ' Calculated adjustment amount
-        Dim server As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim processedCount As Integer
         Dim keyNumber As Integer
-        Dim secondaryServer As ComClassExports.SecondaryComServer
+        Dim fileNames As ComClassExports.SecondaryComServer
         Dim reader As New EntryReader
         Dim logFilePath As String                   ' Full path of log file
 
-        secondaryServer = New ComClassExports.SecondaryComServer
-        server = New ComClassExports.PrimaryComServer
+        fileNames = New ComClassExports.SecondaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
         processedCount = 0
         keyNumber = 0
         adjustment = 0.0
@@ -25,21 +25,21 @@ Module ReconciliationChecker
 
         ' A failed query throws ApplicationException instead of showing a message and returning 0,
         ' so callers must handle it.
-        status = lookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.PrimaryFileSuffix(), 0)
-        If status <> server.StatusOk() Then
+        status = lookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & fileNames.PrimaryFileSuffix(), 0)
+        If status <> statusCodes.StatusOk() Then
             lookup = Nothing
-            secondaryServer = Nothing
-            server = Nothing
+            fileNames = Nothing
+            statusCodes = Nothing
             Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
         End If
-        status = entryLookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & secondaryServer.SecondaryFileSuffix(), -2)
-        If status <> server.StatusOk() Then
-            ' The first lookup was opened successfully, so ee() is called on it before throwing.
+        status = entryLookup.Open(RecordStore.DataPath & "cp_AnalyzeApPayments_MarkCheckReviewed" & fileNames.SecondaryFileSuffix(), -2)
+        If status <> statusCodes.StatusOk() Then
+            ' The first lookup was opened successfully, so Close() is called on it before throwing.
             lookup.Close()
             lookup = Nothing
             entryLookup = Nothing
-            secondaryServer = Nothing
-            server = Nothing
+            fileNames = Nothing
+            statusCodes = Nothing
             Throw New ApplicationException("SELECT ERROR - cp_AnalyzeApPayments " & CStr(status))
         End If
         accessor.TrySelectRecord(lookup.FileHandle())
@@ -73,15 +73,16 @@ Module ReconciliationChecker
         status = lookup.GetGreaterOrEqual(7, 0)
         ' The loop stops at the first record whose JournalType() is not 4, and records with 4 after it are
         ' not visited.
-        While status = server.StatusOk() And accessor.JournalType() = 4
+        While status = statusCodes.StatusOk() And accessor.JournalType() = 4
             ' Only records whose Balance() is exactly 0.0 are checked.
             If accessor.Balance() = 0.0 Then
                 adjustment = 0.0
-                ' Adds up the negated reader.ec() of every entry whose hy() matches accessor.DocumentKey(),
-                ' stopping at the first entry that doesn't. Entries of 40.25 and 59.75 give -100.
+                ' Adds up the negated reader.Amount() of every entry whose reader.DocumentKey() matches
+                ' accessor.DocumentKey(), stopping at the first entry that doesn't. Entries of 40.25 and
+                ' 59.75 give -100.
                 entryLookup.SetKey(accessor.DocumentKey(), 0)
                 status = entryLookup.GetGreaterOrEqual(CShort(keyNumber), 0)
-                While status = 0 And reader.DocumentKey() = accessor.DocumentKey()
+                While status = statusCodes.StatusOk() And reader.DocumentKey() = accessor.DocumentKey()
                     adjustment = adjustment - reader.Amount()
                     status = entryLookup.GetNext(CShort(keyNumber), 0)
                 End While
@@ -97,7 +98,7 @@ Module ReconciliationChecker
                         status = lookup.Update(CShort(keyNumber), 0)
                         ' Only a successful save is counted in create mode, while report mode
                         ' counts every mismatch found.
-                        If status = server.StatusOk() Then processedCount = processedCount + 1
+                        If status = statusCodes.StatusOk() Then processedCount = processedCount + 1
                     Else
                         processedCount = processedCount + 1
                     End If
@@ -112,8 +113,8 @@ Module ReconciliationChecker
         lookup.Close()
         accessor = Nothing
         lookup = Nothing
-        server = Nothing
-        secondaryServer = Nothing
+        statusCodes = Nothing
+        fileNames = Nothing
 
         If Options.WriteReport Then
             ' writer exists only if Options.WriteReport was set at the start, so this relies on it being
