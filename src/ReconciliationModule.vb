@@ -2,15 +2,15 @@ Module ReconciliationModule
 
   Friend Function ReconcileOpenItems(ByVal applyFixes As Boolean) As Integer
     Dim GLAudTable As RecordAccessor, GLAnalTable As EntryReader
-    Dim header As New CacheLookup()
+    Dim transFile As New CacheLookup()
     GLAudTable = New RecordAccessor()
-    Dim headerRecr As New CacheLookup()
+    Dim transHeaderFile As New CacheLookup()
     GLAnalTable = New EntryReader()
     Dim fileNames As New ComClassExports.SecondaryComServer()
     Dim statusCodes As New ComClassExports.PrimaryComServer()
-    Dim abt As Short = 0
-    Dim gc As Integer = 0
-    Dim it As Integer = 0
+    Dim status As Short = 0
+    Dim errorCount As Integer = 0
+    Dim fixedCount As Integer = 0
     Dim output As ReportWriter = Nothing
     Dim fileName As String = String.Empty
 
@@ -24,23 +24,23 @@ Module ReconciliationModule
     cols.Add("GLAnal", GetType(Double))
     cols = Nothing
 
-    abt = header.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransFileName(), 0)
-    If Not (abt = statusCodes.SuccessCode()) Then
-      header = Nothing
-      Throw New ApplicationException("An error occurred while Opening  GLTRANS file, Error Code:" & CInt(abt))
+    status = transFile.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransFileName(), 0)
+    If Not (status = statusCodes.SuccessCode()) Then
+      transFile = Nothing
+      Throw New ApplicationException("An error occurred while Opening  GLTRANS file, Error Code:" & status)
     End If
 
-    abt = headerRecr.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransHeaderFileName(), -2)
-    If Not (abt = statusCodes.SuccessCode()) Then
-      headerRecr = Nothing
+    status = transHeaderFile.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransHeaderFileName(), -2)
+    If Not (status = statusCodes.SuccessCode()) Then
+      transHeaderFile = Nothing
       ' The first file is closed before throwing so it is not left open.
-      header.Close()
-      header = Nothing
-      Throw New ApplicationException("An error occurred while Opening  GLTRANSHDR file, Error Code:" & CInt(abt))
+      transFile.Close()
+      transFile = Nothing
+      Throw New ApplicationException("An error occurred while Opening  GLTRANSHDR file, Error Code:" & status)
     End If
 
-    GLAudTable.TrySelectRecord(header.GetHandle())
-    GLAnalTable.Attach(headerRecr.GetHandle())
+    GLAudTable.TrySelectRecord(transFile.GetHandle())
+    GLAnalTable.Attach(transHeaderFile.GetHandle())
 
     If Options.WriteToOutFile Then
       output = New ReportWriter("Properties for GLTRANS has problems", "Analysis Code Table - Transactions with no related GLAnalysis trans")
@@ -57,11 +57,11 @@ Module ReconciliationModule
       output.WriteLine(String.Empty)
     End If
 
-    abt = header.MoveFirst(1, 0)
+    status = transFile.MoveFirst(1, 0)
     ' A failed read other than end of file is counted as an error and the scan goes on.
-    Do While abt <> statusCodes.EndOfFileCode()
-      If abt <> statusCodes.SuccessCode() Then
-        gc += 1
+    Do While status <> statusCodes.EndOfFileCode()
+      If status <> statusCodes.SuccessCode() Then
+        errorCount += 1
       ElseIf GLAudTable.JournalType() = 3 Or GLAudTable.JournalType() = 4 Or (GLAudTable.JournalType() = 3 And GLAudTable.Balance() = 2) Or (GLAudTable.JournalType() = 4 And GLAudTable.Balance() = 3) Then
         ' Journal types 9 and 12 are never listed or checked.
         If Not (GLAudTable.JournalType() = 9 Or GLAudTable.JournalType() = 12) Then
@@ -75,14 +75,14 @@ Module ReconciliationModule
         End If
 
       End If
-      abt = header.MoveNext(1, 0)
+      status = transFile.MoveNext(1, 0)
 
     Loop
     Dim currJournaNr = -1
     Dim rowCount = 0
-    abt = headerRecr.MoveFirst(1, 0)
+    status = transHeaderFile.MoveFirst(1, 0)
     ' This scan stops at the first status other than success.
-    Do While abt = statusCodes.SuccessCode()
+    Do While status = statusCodes.SuccessCode()
       GLAnalTable.ReadCurrent()
       Dim isCASHMGMT As Boolean = (GLAnalTable.ModuleType() = 3 And (GLAnalTable.SourceType() >= 13 And GLAnalTable.SourceType() <= 15 Or (GLAnalTable.SourceType() = 0 And GLAnalTable.Status() = -1))) Or (GLAnalTable.ModuleType() = 4 And GLAnalTable.SourceType() >= 19 And GLAnalTable.SourceType() <= 21)
       'header type cash management 
@@ -110,7 +110,7 @@ Module ReconciliationModule
           End If
         End If
       End If
-      abt = headerRecr.MoveNext(1, 0)
+      status = transHeaderFile.MoveNext(1, 0)
     Loop
     Dim row As DataRow
     Dim diff As Double
@@ -128,53 +128,53 @@ Module ReconciliationModule
                            & " Alloc Amount : " & CDbl(row.Item("GLAlloc")) & " Anal Amount : " & CDbl(row.Item("GLAnal")))
         End If
         If (applyFixes) Then
-          header.Seek(CInt(row.Item("JournalNr").ToString()), 0)
-          abt = header.ReadForUpdate(1, 0)
-          If abt = statusCodes.SuccessCode() Then
+          transFile.Seek(CInt(row.Item("JournalNr").ToString()), 0)
+          status = transFile.ReadForUpdate(1, 0)
+          If status = statusCodes.SuccessCode() Then
             ' Taking the difference off the journal's first ledger amount makes the check above
             ' come out zero; a journal of one row gets the negated analysis total.
             GLAudTable.Balance = GLAudTable.Balance() - CDbl(row.Item("GLAlloc")) - CDbl(row.Item("GLAnal"))
 
-            abt = header.Update(1, 0)
-            If abt = statusCodes.SuccessCode() Then
-              it += 1
+            status = transFile.Update(1, 0)
+            If status = statusCodes.SuccessCode() Then
+              fixedCount += 1
             Else
-              gc += 1
+              errorCount += 1
             End If
           Else
-            gc += 1
+            errorCount += 1
           End If
         Else
           ' Without fixes, this counts the rows that would need fixing.
-          it += 1
+          fixedCount += 1
         End If
       End If
       row = Nothing
     Next
-    headerRecr.Close()
+    transHeaderFile.Close()
     GLAnalTable = Nothing
-    headerRecr = Nothing
-    header.Close()
+    transHeaderFile = Nothing
+    transFile.Close()
     GLAudTable = Nothing
-    header = Nothing
+    transFile = Nothing
     fileNames = Nothing
     statusCodes = Nothing
 
     If Options.WriteToOutFile Then
       output.WriteLine("")
-      output.WriteLine("Total Rows Fix/nedd to be fixed: " & it)
+      output.WriteLine("Total Rows Fix/nedd to be fixed: " & fixedCount)
       output.Close()
       output = Nothing
-      If (it <> 0 AndAlso System.IO.File.Exists(fileName)) Then
+      If (fixedCount <> 0 AndAlso System.IO.File.Exists(fileName)) Then
         ReportWriter.OpenReport(fileName)
       End If
 
     End If
     ' The error count is raised only after both files are closed and the report is finished.
-    If Not gc = 0 Then
-      Throw New ApplicationException(gc & " Errors Found Check Log File")
+    If Not errorCount = 0 Then
+      Throw New ApplicationException(errorCount & " Errors Found Check Log File")
 
     End If
-    Return it
+    Return fixedCount
   End Function
 End Module
