@@ -21,18 +21,18 @@ Module RecordImporter2
         Dim paidDateText As String
         Dim appliedDateText As String
 
-        ' One row per distinct accessor.DocumentKey() value. bb and bj hold dates as text, and an empty
-        ' string means no record of that type has been seen yet. ees and fc hold the amount from
-        ' the same record as the date beside them.
+        ' One row per distinct accessor.DocumentKey() value. PaidDate and AppliedDate hold dates as
+        ' text, and an empty string means no record of that type has been seen yet. PaidAmount and
+        ' AppliedAmount hold the amount from the same record as the date beside them.
         transactions = New System.Data.DataTable
         columns = transactions.Columns
         columns.Add("cId", GetType(Integer))
-        columns.Add("cs", GetType(String))
+        columns.Add("Customer", GetType(String))
         columns.Add("apPayD", GetType(System.DateTime))
-        columns.Add("bb", GetType(String))
-        columns.Add("ees", GetType(Double))
-        columns.Add("bj", GetType(String))
-        columns.Add("fc", GetType(Double))
+        columns.Add("PaidDate", GetType(String))
+        columns.Add("PaidAmount", GetType(Double))
+        columns.Add("AppliedDate", GetType(String))
+        columns.Add("AppliedAmount", GetType(Double))
         columns = Nothing
 
         ' writer exists only when Options.WriteReport is set here, so the later writer calls rely on
@@ -66,31 +66,31 @@ Module RecordImporter2
                                 ' apPayD keeps the earliest date seen for the id, whatever the
                                 ' record type.
                                 If accessor.TransactionDate() < CDate(transactions.Rows(rowIndex).Item("apPayD")) Then transactions.Rows(rowIndex).Item("apPayD") = accessor.TransactionDate()
-                                ' For type 3 records bb keeps the latest date and ees the amount
-                                ' from that same record. With equal dates the first record read
+                                ' For type 3 records PaidDate keeps the latest date and PaidAmount the
+                                ' amount from that same record. With equal dates the first record read
                                 ' wins because the test is strictly greater.
                                 If recordType = 3 Then
-                                    paidDateText = CStr(transactions.Rows(rowIndex).Item("bb"))
+                                    paidDateText = CStr(transactions.Rows(rowIndex).Item("PaidDate"))
                                     If paidDateText = String.Empty Then
-                                        transactions.Rows(rowIndex).Item("bb") = accessor.TransactionDate()
-                                        transactions.Rows(rowIndex).Item("ees") = accessor.Amount()
+                                        transactions.Rows(rowIndex).Item("PaidDate") = accessor.TransactionDate()
+                                        transactions.Rows(rowIndex).Item("PaidAmount") = accessor.Amount()
                                     Else
-                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("bb")) Then
-                                            transactions.Rows(rowIndex).Item("bb") = accessor.TransactionDate()
-                                            transactions.Rows(rowIndex).Item("ees") = accessor.Amount()
+                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("PaidDate")) Then
+                                            transactions.Rows(rowIndex).Item("PaidDate") = accessor.TransactionDate()
+                                            transactions.Rows(rowIndex).Item("PaidAmount") = accessor.Amount()
                                         End If
                                     End If
                                 End If
-                                ' Same rule as above for type 1 records, using bj and fc.
+                                ' Same rule as above for type 1 records, using AppliedDate and AppliedAmount.
                                 If recordType = 1 Then
-                                    appliedDateText = CStr(transactions.Rows(rowIndex).Item("bj"))
+                                    appliedDateText = CStr(transactions.Rows(rowIndex).Item("AppliedDate"))
                                     If appliedDateText = String.Empty Then
-                                        transactions.Rows(rowIndex).Item("bj") = accessor.TransactionDate()
-                                        transactions.Rows(rowIndex).Item("fc") = accessor.Amount()
+                                        transactions.Rows(rowIndex).Item("AppliedDate") = accessor.TransactionDate()
+                                        transactions.Rows(rowIndex).Item("AppliedAmount") = accessor.Amount()
                                     Else
-                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("bj")) Then
-                                            transactions.Rows(rowIndex).Item("bj") = accessor.TransactionDate()
-                                            transactions.Rows(rowIndex).Item("fc") = accessor.Amount()
+                                        If accessor.TransactionDate() > CDate(transactions.Rows(rowIndex).Item("AppliedDate")) Then
+                                            transactions.Rows(rowIndex).Item("AppliedDate") = accessor.TransactionDate()
+                                            transactions.Rows(rowIndex).Item("AppliedAmount") = accessor.Amount()
                                         End If
                                     End If
                                 End If
@@ -164,21 +164,21 @@ Module RecordImporter2
                     ' Written before the save is attempted, so a failed save still appears in the
                     ' log.
                     If Options.WriteReport Then writer.WriteLine("Cannot create Adjustment (Revenue Posting): Applying Invoice " & CStr(CInt(transactions.Rows(index).Item("cId"))) & _
-                                   " from Customer " & CStr(transactions.Rows(index).Item("cs")))
+                                   " from Customer " & CStr(transactions.Rows(index).Item("Customer")))
                     If createMode = True Then
                         slot.CreateNew()
                         With transactions.Rows(index)
                             slot.Priority = CInt(.Item("cId"))
                             slot.Nickname = "XX" & CStr(slot.Priority())
-                            slot.Comment = CStr(.Item("cs"))
+                            slot.Comment = CStr(.Item("Customer"))
                             slot.Modified = CDate(.Item("apPayD"))
                             ' Expires and Started are set only when the row holds that date. The
                             ' matching amount is written either way, as 0 when no such record was
                             ' seen.
-                            If CStr(.Item("bb")) <> String.Empty Then slot.Expires = CDate(.Item("bb"))
-                            slot.Cost = CDbl(.Item("ees"))
-                            If CStr(.Item("bj")) <> String.Empty Then slot.Started = CDate(.Item("bj"))
-                            slot.Progress = CDbl(.Item("fc"))
+                            If CStr(.Item("PaidDate")) <> String.Empty Then slot.Expires = CDate(.Item("PaidDate"))
+                            slot.Cost = CDbl(.Item("PaidAmount"))
+                            If CStr(.Item("AppliedDate")) <> String.Empty Then slot.Started = CDate(.Item("AppliedDate"))
+                            slot.Progress = CDbl(.Item("AppliedAmount"))
                             slot.IsArchived = True
                             slot.Group = runView.IntegerField10
                             slot.Subtitle = runView.StringField6
