@@ -57,7 +57,7 @@ Module BalanceReportWriter
         End If
 
         ' This one mode drives both the entry reads and the ledger write below.
-        If RecordStore.gGuid >= 17 Then
+        If RecordStore.DataVersion >= 17 Then
             SearchMode = 3
         Else
             SearchMode = 11

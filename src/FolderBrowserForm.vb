@@ -649,7 +649,7 @@ Public Class FolderBrowserForm
             strCompanyPath = RecordStore.gCoName
             strDataDir = RecordStore.gdataDir
             strDbName = RecordStore.gDbName
-            RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.gCoName & "\" & mSageData.GetPathFileName())
+            RecordStore.DataVersion = RecordStore.GetDataVersion(RecordStore.gCoName & "\" & mSageData.GetPathFileName())
         Next
     End Sub
 

@@ -38,7 +38,7 @@ Public NotInheritable Class MainForm
         RecordStore.Path = My.Settings.CompanyPath
         RecordStore.Version = My.Settings.Version
         ' The data version, as the company browser reads it when a company is chosen.
-        RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.Path & "\" & (New ComClassExports.SecondaryComServer).GetPathFileName())
+        RecordStore.DataVersion = RecordStore.GetDataVersion(RecordStore.Path & "\" & (New ComClassExports.SecondaryComServer).GetPathFileName())
 
         If RecordStore.Path = String.Empty Then
             Call SelectSageData()

@@ -59,8 +59,8 @@ Module ReconciliationChecker
         End If
 
         ' The same key number is used to read the entries and to save the record, so both depend
-        ' on RecordStore.gGuid.
-        If RecordStore.gGuid >= 17 Then
+        ' on RecordStore.DataVersion.
+        If RecordStore.DataVersion >= 17 Then
             keyNumber = 3
         Else
             keyNumber = 11

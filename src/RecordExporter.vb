@@ -89,7 +89,7 @@ Module RecordExporter
                 ' The mode is chosen by data version and reused for the update below, so the
                 ' lookup and the write use the same mode.
                 Dim SearchMode As Short = 4
-                If RecordStore.gGuid >= 26 Then
+                If RecordStore.DataVersion >= 26 Then
                     SearchMode = 3
                 End If
                 RStatus = StkCode_File.GetEqual(SearchMode, 0)

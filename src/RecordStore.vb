@@ -91,15 +91,15 @@ Public Module RecordStore
     ''' <summary>
     ''' The numeric data version of the selected company, read from its path file.
     ''' </summary>
-    Public gGuid As Double
+    Public DataVersion As Double
 
     ''' <summary>
     ''' Returns the data version of the file at pathFile, or 0 when it cannot be opened.
     ''' </summary>
-    Public Function sGetFileID(ByVal pathFile As String) As Double
+    Public Function GetDataVersion(ByVal pathFile As String) As Double
         Dim file As New CacheLookup
         If file.Open(pathFile, -2) <> 0 Then Return 0
-        sGetFileID = Files(file.FileHandle()).Version
+        GetDataVersion = Files(file.FileHandle()).Version
         file.Close()
     End Function
 

@@ -516,7 +516,7 @@ Friend NotInheritable Class ScanForm
             RecordStore.gdataDir = lvi.Text
             RecordStore.DataPath = lvi.SubItems(1).Text
             RecordStore.gDbName = lvi.SubItems(2).Text
-            RecordStore.gGuid = RecordStore.sGetFileID(RecordStore.DataPath + "\" + comServer.GetPathFileName)
+            RecordStore.DataVersion = RecordStore.GetDataVersion(RecordStore.DataPath + "\" + comServer.GetPathFileName)
             Exit For
         Next lvi
 

@@ -48,7 +48,7 @@ Public Class PassesATests
     <Fact>
     Public Sub WriteBalanceReportGivesAZeroBalanceItsEntriesNegatedSum()
         ' The pass picks its entry key by the data version that the start read from the path file.
-        Assert.Equal(SampleCompany.Version, RecordStore.gGuid)
+        Assert.Equal(SampleCompany.Version, RecordStore.DataVersion)
         Assert.Equal({1, 1, 0}, CheckRepairCheck(AddressOf BalanceReportWriter.WriteBalanceReport))
         Assert.Contains(StringTable.GetString(1208425594) & "2301", Report())
         Assert.Equal(-100.0, Header(SampleCompany.NamedFile(names.PrimaryFileSuffix()), 2301, Function(r) r.Balance))

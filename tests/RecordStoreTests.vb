@@ -47,7 +47,7 @@ Public Class RecordStoreTests
         Dim expected As New Dictionary(Of Double, Integer) From {{25, 62}, {26, 102}}
         For Each version As Double In expected.Keys
             CreateFile(folder & version & ".dat", 200, version, Segment(0, 0, 4, IntegerKey))
-            Assert.Equal(version, RecordStore.sGetFileID(folder & version & ".dat"))
+            Assert.Equal(version, RecordStore.GetDataVersion(folder & version & ".dat"))
             Dim file As New CacheLookup
             file.Open(folder & version & ".dat", 0)
             Dim h As Short = file.FileHandle()
