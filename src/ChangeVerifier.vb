@@ -15,125 +15,125 @@ Friend Module ChangeVerifier
     ''' <remarks></remarks>
     Friend Function VerifyChanges(ByVal RepairMode As Boolean) As Integer
 
-        Dim aMainL As New CacheLookup
-        Dim aRecI As New RecordAccessor2
-        Dim aLookL As New CacheLookup
-        Dim aAccI As New RecordAccessor
-        Dim aNames As New ComClassExports.SecondaryComServer
-        Dim R As New ComClassExports.PrimaryComServer
+        Dim mainFile As New CacheLookup
+        Dim mainRecord As New RecordAccessor2
+        Dim lookupFile As New CacheLookup
+        Dim lookupRecord As New RecordAccessor
+        Dim fileNames As New ComClassExports.SecondaryComServer
+        Dim statusCodes As New ComClassExports.PrimaryComServer
 
-        Dim rCode As Short = 0
-        Dim ErrN As Integer = 0
-        Dim Prbl As Integer = 0
-        Dim repl As Boolean = False
-        Dim fRepN As ReportWriter = Nothing
-        Dim aFile As String = String.Empty
+        Dim status As Short = 0
+        Dim errorCount As Integer = 0
+        Dim differenceCount As Integer = 0
+        Dim differs As Boolean = False
+        Dim report As ReportWriter = Nothing
+        Dim reportPath As String = String.Empty
 
-        rCode = aMainL.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & aNames.MainFileName(), 0)
-        If rCode <> R.edrvSuccess() Then
-            aMainL = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208425128) & CStr(rCode))
+        status = mainFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.MainFileName(), 0)
+        If status <> statusCodes.edrvSuccess() Then
+            mainFile = Nothing
+            Throw New ApplicationException(StringTable.GetString(1208425128) & CStr(status))
         End If
 
-        rCode = aLookL.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & aNames.LookupFileName(), -2)
-        If rCode <> R.edrvSuccess() Then
-            aMainL.Close()
-            aMainL = Nothing
-            aLookL = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(rCode))
+        status = lookupFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.LookupFileName(), -2)
+        If status <> statusCodes.edrvSuccess() Then
+            mainFile.Close()
+            mainFile = Nothing
+            lookupFile = Nothing
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(status))
         End If
 
         ' The accessors are given each file's record index, so this must come after both opens
         ' succeed.
-        aRecI.TrySelectRecord(aMainL.RecordIndex())
-        aAccI.TrySelectRecord(aLookL.RecordIndex())
+        mainRecord.TrySelectRecord(mainFile.RecordIndex())
+        lookupRecord.TrySelectRecord(lookupFile.RecordIndex())
 
-        rCode = aMainL.FirstItem(0)
+        status = mainFile.FirstItem(0)
 
         If Options.ReportEnabled Then
-            fRepN = New ReportWriter("Dev repair", "File: #ENTERPRISE.ACCDB")
-            aFile = fRepN.GetFilePath()
-            fRepN.WriteHeader()
-            fRepN.WriteLine(String.Empty)
+            report = New ReportWriter("Dev repair", "File: #ENTERPRISE.ACCDB")
+            reportPath = report.GetFilePath()
+            report.WriteHeader()
+            report.WriteLine(String.Empty)
             If RepairMode Then
-                fRepN.WriteLine("Repair mode")
+                report.WriteLine("Repair mode")
             Else
-                fRepN.WriteLine("Just check")
+                report.WriteLine("Just check")
             End If
-            fRepN.WriteLine(String.Empty)
+            report.WriteLine(String.Empty)
         End If
 
-        ' rCode from Find or ReplItem is overwritten by NextItem. A key missing from the lookup
+        ' status from Find or ReplItem is overwritten by NextItem. A key missing from the lookup
         ' file is therefore neither an error nor a difference.
-        Do While rCode <> R.edrvEndOfFile()
+        Do While status <> statusCodes.edrvEndOfFile()
 
-            If rCode <> R.edrvSuccess() Then
-                ErrN += 1
+            If status <> statusCodes.edrvSuccess() Then
+                errorCount += 1
             Else
-                repl = False
+                differs = False
 
-                aLookL.SeekKey(aRecI.PrimaryCode, 0)
-                rCode = aLookL.Find(1, 0)
+                lookupFile.SeekKey(mainRecord.PrimaryCode, 0)
+                status = lookupFile.Find(1, 0)
 
-                If rCode = R.edrvSuccess() Then
+                If status = statusCodes.edrvSuccess() Then
 
-                    If aRecI.PrimaryTitle <> aAccI.Title Then
-                        repl = True
+                    If mainRecord.PrimaryTitle <> lookupRecord.Title Then
+                        differs = True
                     End If
-                    If aRecI.PrimaryCaption <> aAccI.Caption Then
-                        repl = True
+                    If mainRecord.PrimaryCaption <> lookupRecord.Caption Then
+                        differs = True
                     End If
-                    If aRecI.PrimaryCode <> aAccI.Code Then
-                        repl = True
+                    If mainRecord.PrimaryCode <> lookupRecord.Code Then
+                        differs = True
                     End If
-                    If aRecI.PrimaryKey <> aAccI.Key Then
-                        repl = True
+                    If mainRecord.PrimaryKey <> lookupRecord.Key Then
+                        differs = True
                     End If
-                    If aRecI.PrimaryRemark <> aAccI.Remark Then
-                        repl = True
+                    If mainRecord.PrimaryRemark <> lookupRecord.Remark Then
+                        differs = True
                     End If
 
                     If RepairMode Then
-                        If repl Then
-                            aRecI.PrimaryTitle = aAccI.Title
-                            aRecI.PrimaryCaption = aAccI.Caption
-                            aRecI.PrimaryCode = aAccI.Code
-                            aRecI.PrimaryKey = aAccI.Key
-                            aRecI.PrimaryRemark = aAccI.Remark
+                        If differs Then
+                            mainRecord.PrimaryTitle = lookupRecord.Title
+                            mainRecord.PrimaryCaption = lookupRecord.Caption
+                            mainRecord.PrimaryCode = lookupRecord.Code
+                            mainRecord.PrimaryKey = lookupRecord.Key
+                            mainRecord.PrimaryRemark = lookupRecord.Remark
                         End If
                     End If
 
-                    ' This seek replaces the lookup record that aAccI shows, so the primary fields
+                    ' This seek replaces the lookup record that lookupRecord shows, so the primary fields
                     ' must be compared and copied before it. The secondary key is checked only
                     ' when the primary code was found.
-                    aLookL.SeekKey(aRecI.SecondaryKey, 0)
-                    rCode = aLookL.Find(1, 0)
+                    lookupFile.SeekKey(mainRecord.SecondaryKey, 0)
+                    status = lookupFile.Find(1, 0)
 
-                    If rCode = R.edrvSuccess() Then
+                    If status = statusCodes.edrvSuccess() Then
 
-                        If aRecI.SecondaryTitle <> aAccI.Title Then
-                            repl = True
+                        If mainRecord.SecondaryTitle <> lookupRecord.Title Then
+                            differs = True
                         End If
-                        If aRecI.SecondaryCaption <> aAccI.Caption Then
-                            repl = True
+                        If mainRecord.SecondaryCaption <> lookupRecord.Caption Then
+                            differs = True
                         End If
-                        If aRecI.SecondaryCode <> aAccI.Code Then
-                            repl = True
+                        If mainRecord.SecondaryCode <> lookupRecord.Code Then
+                            differs = True
                         End If
-                        If aRecI.SecondaryKey <> aAccI.Key Then
-                            repl = True
+                        If mainRecord.SecondaryKey <> lookupRecord.Key Then
+                            differs = True
                         End If
-                        If aRecI.SecondaryRemark <> aAccI.Remark Then
-                            repl = True
+                        If mainRecord.SecondaryRemark <> lookupRecord.Remark Then
+                            differs = True
                         End If
 
                         If RepairMode Then
-                            If repl Then
-                                aRecI.SecondaryTitle = aAccI.Title
-                                aRecI.SecondaryCaption = aAccI.Caption
-                                aRecI.SecondaryCode = aAccI.Code
-                                aRecI.SecondaryKey = aAccI.Key
-                                aRecI.SecondaryRemark = aAccI.Remark
+                            If differs Then
+                                mainRecord.SecondaryTitle = lookupRecord.Title
+                                mainRecord.SecondaryCaption = lookupRecord.Caption
+                                mainRecord.SecondaryCode = lookupRecord.Code
+                                mainRecord.SecondaryKey = lookupRecord.Key
+                                mainRecord.SecondaryRemark = lookupRecord.Remark
                             End If
                         End If
 
@@ -141,62 +141,62 @@ Friend Module ChangeVerifier
 
                 End If
 
-                ' repl covers both lookups, so a record is counted once.
-                If repl Then
-                    Prbl += 1
+                ' differs covers both lookups, so a record is counted once.
+                If differs Then
+                    differenceCount += 1
                 End If
 
                 If RepairMode Then
-                    If repl Then
+                    If differs Then
                         If Options.ReportEnabled Then
-                            fRepN.WriteLine(StringTable.GetString(1208425942) & CStr(aRecI.PrimaryCode) & StringTable.GetString(1208425920) & CStr(aRecI.SecondaryKey))
+                            report.WriteLine(StringTable.GetString(1208425942) & CStr(mainRecord.PrimaryCode) & StringTable.GetString(1208425920) & CStr(mainRecord.SecondaryKey))
                         End If
                         ' Runs once per record, after both sets of fields have been copied.
-                        rCode = aMainL.ReplItem(0, 0)
-                        If rCode <> R.edrvSuccess() Then
-                            ErrN += 1
+                        status = mainFile.ReplItem(0, 0)
+                        If status <> statusCodes.edrvSuccess() Then
+                            errorCount += 1
                         End If
                     End If
                 End If
 
             End If
 
-            rCode = aMainL.NextItem(0)
+            status = mainFile.NextItem(0)
 
         Loop
 
         'Close all files
 
-        aMainL.CloseFile()
-        aRecI = Nothing
-        aMainL = Nothing
-        aLookL.CloseFile()
-        aAccI = Nothing
-        aAccI = Nothing
-        aNames = Nothing
-        R = Nothing
+        mainFile.CloseFile()
+        mainRecord = Nothing
+        mainFile = Nothing
+        lookupFile.CloseFile()
+        lookupRecord = Nothing
+        lookupRecord = Nothing
+        fileNames = Nothing
+        statusCodes = Nothing
 
         If Options.ReportEnabled Then
-            fRepN.WriteLine(String.Empty)
-            fRepN.WriteLine("Items found and replaced : " & CStr(Prbl))
-            fRepN.Close()
-            fRepN = Nothing
+            report.WriteLine(String.Empty)
+            report.WriteLine("Items found and replaced : " & CStr(differenceCount))
+            report.Close()
+            report = Nothing
 
             ' The report is opened only when differences were found and the file exists.
-            If Prbl <> 0 Then
-                If System.IO.File.Exists(aFile) Then
-                    ReportWriter.OpenReport(aFile)
+            If differenceCount <> 0 Then
+                If System.IO.File.Exists(reportPath) Then
+                    ReportWriter.OpenReport(reportPath)
                 End If
             End If
 
         End If
 
         ' Raised after the report is closed, so the report is still written.
-        If ErrN <> 0 Then
-            Throw New ApplicationException(CStr(ErrN) & StringTable.GetString(1208419893))
+        If errorCount <> 0 Then
+            Throw New ApplicationException(CStr(errorCount) & StringTable.GetString(1208419893))
         End If
 
-        Return Prbl
+        Return differenceCount
 
     End Function
 
