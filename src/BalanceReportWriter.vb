@@ -1,43 +1,43 @@
 Imports System.IO
 
 Module BalanceReportWriter
-    Friend Function WriteBalanceReport(bIssueWriteLinesWOF As Boolean) As Integer
+    Friend Function WriteBalanceReport(ApplyChanges As Boolean) As Integer
         Dim Ledger_File As CacheLookup = New CacheLookup
-        Dim RStatus As Short
+        Dim Status As Short
         Dim Audit_File As ReportWriter
         Dim Account_Info As RecordAccessor = New RecordAccessor
         Dim RunningTotal As Double
         Dim Entry_File As CacheLookup = New CacheLookup
-        Dim ComServer As ComClassExports.PrimaryComServer
-        Dim HasData, SearchMode As Integer
-        Dim FileServer As ComClassExports.SecondaryComServer
+        Dim StatusCodes As ComClassExports.PrimaryComServer
+        Dim CorrectedCount, KeyNumber As Integer
+        Dim FileNames As ComClassExports.SecondaryComServer
         Dim Entry_Reader As EntryReader = New EntryReader
-        FileServer = New ComClassExports.SecondaryComServer
-        ComServer = New ComClassExports.PrimaryComServer
-        HasData = 0
-        SearchMode = 0
+        FileNames = New ComClassExports.SecondaryComServer
+        StatusCodes = New ComClassExports.PrimaryComServer
+        CorrectedCount = 0
+        KeyNumber = 0
         RunningTotal = 0
         Audit_File = Nothing
         Dim AuditFileName As String = String.Empty
 
-        RStatus = Ledger_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileServer.PrimaryFileSuffix(), 0)
+        Status = Ledger_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileNames.PrimaryFileSuffix(), 0)
         ' Failures here throw instead of showing a message, so the caller must catch
         ' ApplicationException.
-        If RStatus <> ComServer.SuccessCode() Then
+        If Status <> StatusCodes.SuccessCode() Then
             Ledger_File = Nothing
-            FileServer = Nothing
-            ComServer = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(RStatus))
+            FileNames = Nothing
+            StatusCodes = Nothing
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(Status))
         End If
-        RStatus = Entry_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileServer.SecondaryFileSuffix(), -2)
-        If RStatus <> ComServer.SuccessCode() Then
+        Status = Entry_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileNames.SecondaryFileSuffix(), -2)
+        If Status <> StatusCodes.SuccessCode() Then
             ' The ledger is already open, so it is closed before throwing.
             Ledger_File.Close()
             Ledger_File = Nothing
             Entry_File = Nothing
-            FileServer = Nothing
-            ComServer = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(RStatus))
+            FileNames = Nothing
+            StatusCodes = Nothing
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(Status))
         End If
         Account_Info.TrySelectRecord(Ledger_File.FileHandle())
         Entry_Reader.Attach(Entry_File.FileHandle())
@@ -48,7 +48,7 @@ Module BalanceReportWriter
             AuditFileName = Audit_File.GetFilePath()
             Audit_File.WriteHeader()
             Audit_File.WriteLine("")
-            If bIssueWriteLinesWOF Then
+            If ApplyChanges Then
                 Audit_File.WriteLine(StringTable.GetString(1208443118))
             Else
                 Audit_File.WriteLine(StringTable.GetString(1208443045))
@@ -56,33 +56,33 @@ Module BalanceReportWriter
             Audit_File.WriteLine("")
         End If
 
-        ' This one mode drives both the entry reads and the ledger write below.
+        ' This one key number drives both the entry reads and the ledger write below.
         If RecordStore.DataVersion >= 17 Then
-            SearchMode = 3
+            KeyNumber = 3
         Else
-            SearchMode = 11
+            KeyNumber = 11
         End If
 
         Ledger_File.SetOption(3, 0)
         Ledger_File.SetOption(0, 2)
         Ledger_File.SetCriteria(StringTable.GetString(1208425602), 1, 4)
-        RStatus = Ledger_File.GetGreaterOrEqual(7, 0)
+        Status = Ledger_File.GetGreaterOrEqual(7, 0)
         ' The scan ends at end of file or at the first record that is not type 3. Only the run of
         ' type-3 records reached from the start position under key 7 is visited.
-        Do Until RStatus <> ComServer.SuccessCode() Or Account_Info.JournalType() <> 3
+        Do Until Status <> StatusCodes.SuccessCode() Or Account_Info.JournalType() <> 3
             ' Only accounts showing a zero balance are recalculated. Non-zero balances are never
             ' touched.
             If Account_Info.Balance() = 0 Then
                 RunningTotal = 0
                 Entry_File.SetKey(Account_Info.DocumentKey(), 0)
-                RStatus = Entry_File.GetGreaterOrEqual(CShort(SearchMode), 0)
+                Status = Entry_File.GetGreaterOrEqual(CShort(KeyNumber), 0)
                 ' Entries are read from the first key at or above the account number until another
                 ' account's entry appears. This needs one account's entries to sit together in
                 ' this order.
-                Do Until RStatus <> 0 Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
+                Do Until Status <> StatusCodes.SuccessCode() Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
                     ' Amounts are subtracted, so entries of 100 and -25.5 give a balance of -74.5.
                     RunningTotal -= Entry_Reader.Amount()
-                    RStatus = Entry_File.GetNext(CShort(SearchMode), 0)
+                    Status = Entry_File.GetNext(CShort(KeyNumber), 0)
                 Loop
                 ' Rounding to 5 places turns tiny floating remainders such as 1E-12 into 0, so
                 ' those accounts are skipped.
@@ -94,19 +94,19 @@ Module BalanceReportWriter
                                              StringTable.GetString(1208446694) & CStr(Account_Info.TransactionDate()) &
                                              StringTable.GetString(1208442996) & CStr(RunningTotal))
                     End If
-                    If bIssueWriteLinesWOF Then
+                    If ApplyChanges Then
                         Account_Info.Balance = RunningTotal
-                        RStatus = Ledger_File.WriteRecord(CShort(SearchMode), 0)
-                        If RStatus = ComServer.SuccessCode() Then
-                            HasData = HasData + 1
+                        Status = Ledger_File.WriteRecord(CShort(KeyNumber), 0)
+                        If Status = StatusCodes.SuccessCode() Then
+                            CorrectedCount = CorrectedCount + 1
                         End If
                     Else
                         ' In preview the count is the number of balances that would be written.
-                        HasData = HasData + 1
+                        CorrectedCount = CorrectedCount + 1
                     End If
                 End If
             End If
-            RStatus = Ledger_File.GetNext(7, 0)
+            Status = Ledger_File.GetNext(7, 0)
         Loop
         Entry_File.Close()
         Entry_Reader = Nothing
@@ -114,18 +114,18 @@ Module BalanceReportWriter
         Ledger_File.Close()
         Account_Info = Nothing
         Ledger_File = Nothing
-        ComServer = Nothing
-        FileServer = Nothing
+        StatusCodes = Nothing
+        FileNames = Nothing
 
         If Options.AuditTrail Then
             Audit_File.WriteLine("")
-            Audit_File.WriteLine(StringTable.GetString(1208419908) & CStr(HasData))
+            Audit_File.WriteLine(StringTable.GetString(1208419908) & CStr(CorrectedCount))
             Audit_File.Close()
             Audit_File = Nothing
-            If HasData <> 0 AndAlso File.Exists(AuditFileName) Then
+            If CorrectedCount <> 0 AndAlso File.Exists(AuditFileName) Then
                 ReportWriter.OpenReport(AuditFileName)
             End If
         End If
-        Return HasData
+        Return CorrectedCount
     End Function
 End Module
