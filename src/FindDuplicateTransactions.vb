@@ -12,21 +12,21 @@ Module ConsistencyChecker
         Dim viewTable As New CacheLookup
         Dim report As ReportWriter
         Dim slotTable As CacheLookup
-        Dim server As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim summaryTable As CacheLookup
         Dim badCount As Integer
         Dim errorCount As Integer
         Dim view As New RecordView3
         Dim removeRecord As Boolean
-        Dim tables As ComClassExports.SecondaryComServer
+        Dim fileNames As ComClassExports.SecondaryComServer
         Dim reportPath As String
         Dim summary As New SummaryRecord
         Dim slot As New SlotRecord
 
         summaryTable = New CacheLookup
         slotTable = New CacheLookup
-        tables = New ComClassExports.SecondaryComServer
-        server = New ComClassExports.PrimaryComServer
+        fileNames = New ComClassExports.SecondaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
 
         status = 0
         errorCount = 0
@@ -36,24 +36,24 @@ Module ConsistencyChecker
         reportPath = String.Empty
 
         'to open the tables.
-        status = viewTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.RecordViewTable, 0)
-        If status <> server.StatusOk Then
+        status = viewTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.RecordViewTable, 0)
+        If status <> statusCodes.StatusOk Then
             viewTable = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208425444) & CStr(status))
         End If
 
         ' Each later open failure closes the tables already opened before it throws. Keep the
         ' opens in this order: view, slot, summary.
-        status = slotTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.SlotTable, -2)
-        If status <> server.StatusOk Then
+        status = slotTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SlotTable, -2)
+        If status <> statusCodes.StatusOk Then
             viewTable.Close()
             viewTable = Nothing
             slotTable = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420251) & CStr(status))
         End If
 
-        status = summaryTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.SummaryTable, -2)
-        If status <> server.StatusOk Then
+        status = summaryTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SummaryTable, -2)
+        If status <> statusCodes.StatusOk Then
             viewTable.Close()
             slotTable.Close()
             viewTable = Nothing
@@ -81,10 +81,10 @@ Module ConsistencyChecker
         End If
 
         status = viewTable.GetFirst(0, 0)
-        While status <> server.StatusEndOfFile
+        While status <> statusCodes.StatusEndOfFile
             removeRecord = False
             ' A read error is counted and the loop goes on with GetNext instead of stopping.
-            If status <> server.StatusOk Then
+            If status <> statusCodes.StatusOk Then
                 errorCount = errorCount + 1
             Else
                 'to find the linked records
@@ -92,7 +92,7 @@ Module ConsistencyChecker
                 ' The summary lookup runs only when the slot lookup found a match, so one view
                 ' record is counted at most once.
                 status = slotTable.Find(4, 0)
-                If status <> 0 Then
+                If status <> statusCodes.StatusOk Then
                     badCount = badCount + 1
                     ' Without fix, bad records are only counted. Nothing is deleted and no record
                     ' line is written, so the report then shows just the total.
@@ -102,7 +102,7 @@ Module ConsistencyChecker
                 Else
                     summaryTable.SetKey(view.Flags, 0)
                     status = summaryTable.Find(0, 0)
-                    If status <> server.StatusOk Then
+                    If status <> statusCodes.StatusOk Then
                         badCount = badCount + 1
                         If fix Then
                             removeRecord = True
@@ -117,7 +117,7 @@ Module ConsistencyChecker
                 End If
                 ' A failed delete counts as an error, not as a second bad record.
                 status = viewTable.Delete()
-                If status <> server.StatusOk Then
+                If status <> statusCodes.StatusOk Then
                     errorCount = errorCount + 1
                 End If
             End If
@@ -134,8 +134,8 @@ Module ConsistencyChecker
         summaryTable.Close()
         summary = Nothing
         summaryTable = Nothing
-        tables = Nothing
-        server = Nothing
+        fileNames = Nothing
+        statusCodes = Nothing
 
         If Options.CreateReport Then
             report.WriteLine(String.Empty)
@@ -173,18 +173,18 @@ Module RecordReconciler
         Dim view As RecordView3
         Dim summary As SummaryRecord
         Dim summaryTable As New CacheLookup
-        Dim server As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
         Dim errorCount As Integer
         Dim addedCount As Integer
         Dim reportPath As String
-        Dim tables As New ComClassExports.SecondaryComServer
+        Dim fileNames As New ComClassExports.SecondaryComServer
         Dim nextNumber As Integer
         Dim checkedCount As Integer = 0
 
         summary = New SummaryRecord
         viewTable = New CacheLookup
         view = New RecordView3
-        server = New ComClassExports.PrimaryComServer
+        statusCodes = New ComClassExports.PrimaryComServer
 
         status = 0
         errorCount = 0
@@ -192,14 +192,14 @@ Module RecordReconciler
         report = Nothing
         reportPath = String.Empty
 
-        status = summaryTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.SummaryTable, -2)
-        If status <> server.StatusOk Then
+        status = summaryTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.SummaryTable, -2)
+        If status <> statusCodes.StatusOk Then
             summaryTable = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420296) & CStr(status))
         End If
 
-        status = viewTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & tables.RecordViewTable, 0)
-        If status <> server.StatusOk Then
+        status = viewTable.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.RecordViewTable, 0)
+        If status <> statusCodes.StatusOk Then
             summaryTable.Close()
             summaryTable = Nothing
             viewTable = Nothing
@@ -223,8 +223,8 @@ Module RecordReconciler
         End If
 
         status = summaryTable.GetFirst(0)
-        While status <> server.StatusEndOfFile
-            If status <> server.StatusOk Then
+        While status <> statusCodes.StatusEndOfFile
+            If status <> statusCodes.StatusOk Then
                 errorCount = errorCount + 1
             ElseIf summary.Span = 0 And Not (summary.[End] = 0) Then
                 checkedCount = checkedCount + 1
@@ -241,7 +241,7 @@ Module RecordReconciler
                 ' record is added only when that key is missing.
                 viewTable.SetKey(summary.[End], 0)
                 viewTable.SetKey(CByte(1), 4)
-                If viewTable.Find(2, 0) <> server.StatusOk Then
+                If viewTable.Find(2, 0) <> statusCodes.StatusOk Then
                     If fix Then
                         ' The view buffer still holds the record read by GetLast or Find. Without
                         ' Clear, its other fields would be carried into the new record.
@@ -253,7 +253,7 @@ Module RecordReconciler
                         view.[Alias] = viewTable.CurrentKey
                         view.Enabled = True
                         view.Level = 1
-                        If viewTable.Insert(0) <> server.StatusOk Then
+                        If viewTable.Insert(0) <> statusCodes.StatusOk Then
                             errorCount = errorCount + 1
                         End If
                     End If
@@ -272,8 +272,8 @@ Module RecordReconciler
         summaryTable.Close()
         summary = Nothing
         summaryTable = Nothing
-        tables = Nothing
-        server = Nothing
+        fileNames = Nothing
+        statusCodes = Nothing
 
         If Options.CreateReport Then
             report.WriteLine(String.Empty)

@@ -105,13 +105,13 @@ Module NameList
         Dim latest As Integer = 0
         Dim status As Short
         Dim done As Boolean = False
-        Dim codes As New ComClassExports.PrimaryComServer()
+        Dim statusCodes As New ComClassExports.PrimaryComServer()
         Dim typeKey As Short
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
         typeKey = recordType
         status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), CShort(-2))
-        If status = codes.StatusOk() Then
+        If status = statusCodes.StatusOk() Then
             record.TrySelectRecord(dataFile.BufferHandle())
             ' Seeks the first key-0 entry at or after this period and type. The walk stops at the
             ' first record with another period or type.
@@ -122,7 +122,7 @@ Module NameList
             dataFile.SetKey(CByte(0), CShort(9))
             status = dataFile.GetGreaterOrEqual(CShort(0), CShort(0))
             While Not done
-                If status <> codes.StatusOk() Then
+                If status <> statusCodes.StatusOk() Then
                     done = CBool(1)
                 Else
                     If period = record.Period() And typeKey = record.JournalType() Then
@@ -158,14 +158,14 @@ Module NameList
         Dim dataFile As New CacheLookup()
         Dim record As New RecordAccessor2()
         Dim status As Short
-        Dim codes As New ComClassExports.PrimaryComServer()
+        Dim statusCodes As New ComClassExports.PrimaryComServer()
         Dim usedCount As Short
         Dim found As Boolean
 
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
         status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DateFile(), CShort(-2))
-        If status <> codes.StatusOk() Then
+        If status <> statusCodes.StatusOk() Then
             dataFile = Nothing
             Return -1
         End If
@@ -179,7 +179,7 @@ Module NameList
         status = dataFile.GetEqual(CShort(0), CShort(0))
 
 
-        If status <> codes.StatusOk() Then
+        If status <> statusCodes.StatusOk() Then
             status = dataFile.CloseFile()
             dataFile = Nothing : record = Nothing
             Return (-1)
@@ -208,7 +208,7 @@ Module NameList
 
         status = dataFile.CloseFile()
 
-        dataFile = Nothing : record = Nothing : codes = Nothing : fileNames = Nothing
+        dataFile = Nothing : record = Nothing : statusCodes = Nothing : fileNames = Nothing
 
         If found = True Then
             Return index

@@ -9,13 +9,13 @@ Friend Module RecordLoader
     Friend Function LoadRecords(ByRef recordCount As Integer, ByRef outOfPeriodCount As Integer) As Boolean
 
 
-        Dim result As Integer
+        Dim status As Integer
         Dim periodFile As New CacheLookup
         Dim periodDates As New RecordAccessor2
         Dim entryFile As New CacheLookup
         Dim entry As New RecordAccessor
         Dim fileNames As New SecondaryComServer
-        Dim errorCodes As New PrimaryComServer
+        Dim statusCodes As New PrimaryComServer
 
         Dim period As Short
         Dim recordIndex As Integer
@@ -29,12 +29,12 @@ Friend Module RecordLoader
 
         prefix = RecordStore.DataPath
 
-        result = periodFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.CompanyFileName(), -2)
+        status = periodFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.CompanyFileName(), -2)
 
-        If result <> errorCodes.NoError() Then
-            MsgBox(StringTable.GetString(1208418448) & CStr(result))
+        If status <> statusCodes.NoError() Then
+            MsgBox(StringTable.GetString(1208418448) & CStr(status))
             periodFile = Nothing
-            errorCodes = Nothing
+            statusCodes = Nothing
             fileNames = Nothing
             LoadRecords = False
             Exit Function
@@ -45,13 +45,13 @@ Friend Module RecordLoader
         ' is returned.
         periodFile.SetKeyField(4, 0)
 
-        result = periodFile.GetEqual(0, 0)
+        status = periodFile.GetEqual(0, 0)
 
-        If result <> errorCodes.NoError() Then
-            MsgBox(StringTable.GetString(1208418403) & CStr(result))
+        If status <> statusCodes.NoError() Then
+            MsgBox(StringTable.GetString(1208418403) & CStr(status))
             periodFile.Close()
             periodFile = Nothing
-            errorCodes = Nothing
+            statusCodes = Nothing
             fileNames = Nothing
             LoadRecords = False
             Exit Function
@@ -74,10 +74,10 @@ Friend Module RecordLoader
         periodFile = Nothing
         periodDates = Nothing
 
-        result = entryFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.JournalFileName(), -2)
+        status = entryFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.JournalFileName(), -2)
 
-        If result <> errorCodes.NoError() Then
-            MsgBox(StringTable.GetString(1208418358) & prefix & ".adm, code = " & CStr(result))
+        If status <> statusCodes.NoError() Then
+            MsgBox(StringTable.GetString(1208418358) & prefix & ".adm, code = " & CStr(status))
             entryFile = Nothing
             GoTo computeDownExit
         End If
@@ -104,9 +104,9 @@ Friend Module RecordLoader
         recordIndex = 0
         outOfPeriodCount = 0
 
-        result = entryFile.GetFirst(0)
+        status = entryFile.GetFirst(0)
 
-        While (result = errorCodes.NoError())
+        While (status = statusCodes.NoError())
 
             recordIndex += 1
 
@@ -132,12 +132,12 @@ Friend Module RecordLoader
             End If
 
 
-            result = entryFile.GetNext(0)
+            status = entryFile.GetNext(0)
 
 
             ' End of file ends the loop normally. Any other error shows a message and jumps to
             ' cleanup.
-            If result <> errorCodes.NoError() And result <> errorCodes.EndOfFile() Then
+            If status <> statusCodes.NoError() And status <> statusCodes.EndOfFile() Then
                 MsgBox(StringTable.GetString(1208419239))
                 entryFile.Close()
                 GoTo computeDownExit
@@ -154,9 +154,9 @@ Friend Module RecordLoader
 ' failed to open or a read failed, so the last status is neither success nor end of file.
 computeDownExit:
 
-        LoadRecords = (result = errorCodes.NoError() Or result = errorCodes.EndOfFile())
+        LoadRecords = (status = statusCodes.NoError() Or status = statusCodes.EndOfFile())
         entryFile = Nothing
-        errorCodes = Nothing
+        statusCodes = Nothing
         fileNames = Nothing
 
 

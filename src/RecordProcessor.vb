@@ -7,11 +7,11 @@ Friend Module RecordProcessor
     ''' are closed.
     ''' </summary>
     Friend Function ProcessRecords(ByVal fixErrors As Boolean) As Integer
-        Dim result As Short
+        Dim status As Short
         Dim report As ReportWriter
         Dim entryFile As New CacheLookup
         Dim entry As New RecordAccessor
-        Dim errorCodes As PrimaryComServer
+        Dim statusCodes As PrimaryComServer
         Dim fixedCount As Integer
         Dim detailFile As New CacheLookup
         Dim errorCount As Integer
@@ -19,8 +19,8 @@ Friend Module RecordProcessor
         Dim detail As New EntryReader
         Dim fileNames As New SecondaryComServer
 
-        errorCodes = New PrimaryComServer
-        result = 0
+        statusCodes = New PrimaryComServer
+        status = 0
         fixedCount = 0
         errorCount = 0
         report = Nothing
@@ -28,18 +28,18 @@ Friend Module RecordProcessor
 
         ' The journal is opened with mode 0, where the detail file and the files in LoadRecords
         ' use -2. Only the journal is updated or deleted here.
-        result = entryFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalFileName(), 0)
-        If result <> errorCodes.NoError() Then
+        status = entryFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalFileName(), 0)
+        If status <> statusCodes.NoError() Then
             entryFile = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(result))
+            Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(status))
         End If
 
-        result = detailFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalDetailFileName(), -2)
-        If result <> errorCodes.NoError() Then
+        status = detailFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalDetailFileName(), -2)
+        If status <> statusCodes.NoError() Then
             detailFile = Nothing
             entryFile.Close()
             entryFile = Nothing
-            Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(result))
+            Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(status))
         End If
 
         entry.TrySelectRecord(entryFile.Handle())
@@ -64,20 +64,20 @@ Friend Module RecordProcessor
         entryFile.SetKeyField(0, 2)
         entryFile.SetKeyText(StringTable.GetString(1208425602), 1, 4)
 
-        result = entryFile.GetGreaterOrEqual(7, 0)
+        status = entryFile.GetGreaterOrEqual(7, 0)
 
         ' The scan stops at end of file or at the first entry of another type.
-        While Not (result = errorCodes.EndOfFile()) And entry.JournalType() = 7
+        While Not (status = statusCodes.EndOfFile()) And entry.JournalType() = 7
 
             ' A read error is counted, and the scan still moves on to the next key.
-            If result <> errorCodes.NoError() Then
+            If status <> statusCodes.NoError() Then
                 errorCount += 1
             ElseIf entry.LinkNumber() = 0 Then
                 detailFile.SetKeyField(entry.DocumentKey(), 0)
                 detailFile.SetKeyField(0, 4)
-                result = detailFile.GetEqual(1, 0)
+                status = detailFile.GetEqual(1, 0)
 
-                If result = errorCodes.NoError() Then
+                If status = statusCodes.NoError() Then
                     If Options.WriteReport Then
                         If fixErrors Then
                             report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()) & StringTable.GetString(1208425579))
@@ -88,10 +88,9 @@ Friend Module RecordProcessor
 
                     ' A failed update is counted as an error, not as fixed.
                     If fixErrors Then
-                        Dim linkNumber As Integer = detail.EntryId()
-                        entry.LinkNumber = linkNumber
-                        result = entryFile.Update(7, 0)
-                        If result = errorCodes.NoError() Then
+                        entry.LinkNumber = detail.EntryId()
+                        status = entryFile.Update(7, 0)
+                        If status = statusCodes.NoError() Then
                             fixedCount += 1
                         Else
                             errorCount += 1
@@ -102,7 +101,7 @@ Friend Module RecordProcessor
                         fixedCount += 1
                     End If
 
-                ElseIf result = errorCodes.KeyNotFound() Then
+                ElseIf status = statusCodes.KeyNotFound() Then
                     If Options.WriteReport Then
                         If fixErrors Then
                             report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()) & StringTable.GetString(1208425564))
@@ -112,8 +111,8 @@ Friend Module RecordProcessor
                     End If
 
                     If fixErrors Then
-                        result = entryFile.Delete()
-                        If result = errorCodes.NoError() Then
+                        status = entryFile.Delete()
+                        If status = statusCodes.NoError() Then
                             fixedCount += 1
                         Else
                             errorCount += 1
@@ -125,7 +124,7 @@ Friend Module RecordProcessor
                 End If
             End If
 
-            result = entryFile.GetNextKey(7, 0)
+            status = entryFile.GetNextKey(7, 0)
         End While
 
         detailFile.Close()
@@ -135,7 +134,7 @@ Friend Module RecordProcessor
         entry = Nothing
         entryFile = Nothing
         fileNames = Nothing
-        errorCodes = Nothing
+        statusCodes = Nothing
 
         If Options.WriteReport Then
             report.WriteLine(String.Empty)

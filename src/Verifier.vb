@@ -15,14 +15,14 @@ Module Verifier
         Dim balanceRecord As New SummaryRecord()
         Dim historyFile As New CacheLookup()
         Dim historyRecord As New SlotRecord()
-        Dim codes As ComClassExports.PrimaryComServer
+        Dim statusCodes As ComClassExports.PrimaryComServer
 
         Dim errorCount, lastId As Integer
         Dim fixedCount As Integer
         Dim reportPath As String = String.Empty
 
         Dim fileNames As New ComClassExports.SecondaryComServer()
-        codes = New ComClassExports.PrimaryComServer()
+        statusCodes = New ComClassExports.PrimaryComServer()
 
         status = 0
         errorCount = 0
@@ -31,14 +31,14 @@ Module Verifier
         report = Nothing
 
         status = balanceFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
-        If status <> codes.StatusOk() Then
+        If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420296) + CStr(status))
         End If
 
         status = historyFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.HistoryFile(), CShort(0))
-        If status <> codes.StatusOk() Then
+        If status <> statusCodes.StatusOk() Then
             'Error
 
             balanceFile.CloseFile()
@@ -87,8 +87,8 @@ Module Verifier
 
         ' Only end-of-file ends the walk; other read failures are counted and skipped. GetNext
         ' reassigns status before each test, so lookup and insert results never end the loop.
-        Do While status <> codes.StatusEndOfFile()
-            If status <> codes.StatusOk() Then
+        Do While status <> statusCodes.StatusEndOfFile()
+            If status <> statusCodes.StatusOk() Then
                 errorCount += 1
             Else
 
@@ -100,7 +100,7 @@ Module Verifier
                 status = balanceFile.GetEqual(CShort(2), CShort(0))
 
                 ' Any status other than OK counts as a missing row, not only not-found.
-                If status <> codes.StatusOk() Then
+                If status <> statusCodes.StatusOk() Then
                     If Options.WriteReport Then
                         '#########################################################################
                         ' Print Version Check File
@@ -115,7 +115,7 @@ Module Verifier
                         If historyRecord.Comment() = String.Empty Then
                             historyRecord.Comment = StringTable.GetString(1208422952)
                             status = historyFile.Update(0, 0)
-                            If status <> codes.StatusOk() Then
+                            If status <> statusCodes.StatusOk() Then
                                 errorCount += 1
                             End If
                         End If
@@ -139,7 +139,7 @@ Module Verifier
                         status = balanceFile.Insert(CShort(2))
 
 
-                        If status <> codes.StatusOk() Then
+                        If status <> statusCodes.StatusOk() Then
                             errorCount += 1
                         End If
                     End If
@@ -162,7 +162,7 @@ Module Verifier
         balanceRecord = Nothing
         balanceFile = Nothing
         fileNames = Nothing
-        codes = Nothing
+        statusCodes = Nothing
 
         If Options.WriteReport Then
             report.WriteLine(String.Empty)
@@ -197,39 +197,39 @@ Module Verifier
         Dim status As Short
         Dim balanceFile As New CacheLookup()
         Dim balanceRecord As New SummaryRecord()
-        Dim historyFile As New CacheLookup()
-        Dim codes As ComClassExports.PrimaryComServer
-        Dim historyRecord As New BtrieveRecord()
+        Dim paymentFile As New CacheLookup()
+        Dim statusCodes As ComClassExports.PrimaryComServer
+        Dim paymentRecord As New BtrieveRecord()
         Dim errorCount, lastId, fixedCount As Integer
         Dim fileNames As ComClassExports.SecondaryComServer
 
 
         fileNames = New ComClassExports.SecondaryComServer()
-        codes = New ComClassExports.PrimaryComServer()
+        statusCodes = New ComClassExports.PrimaryComServer()
         status = 0
         errorCount = 0
         fixedCount = 0
         lastId = 0
 
         status = balanceFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
-        If status <> codes.StatusOk() Then
+        If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420296) + CStr(status))
         End If
 
         ' Open File
-        status = historyFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
-        If status <> codes.StatusOk() Then
+        status = paymentFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
+        If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile.CloseFile()
             balanceFile = Nothing
-            historyFile = Nothing
+            paymentFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420205) + CStr(status))
         End If
 
         balanceRecord.Load(balanceFile.BufferHandle())
-        historyRecord.Initialize(historyFile.BufferHandle())
+        paymentRecord.Initialize(paymentFile.BufferHandle())
 
         '*************************************************************
         ' Process Open History
@@ -237,35 +237,35 @@ Module Verifier
 
         'Position to the first record
 
-        status = historyFile.GetFirst(CShort(0), CShort(0))
+        status = paymentFile.GetFirst(CShort(0), CShort(0))
         balanceFile.GetLast(CShort(0), CShort(0))
 
         lastId = balanceRecord.Start
 
 
-        Do While status <> codes.StatusEndOfFile()
-            If status <> codes.StatusOk() Then
+        Do While status <> statusCodes.StatusEndOfFile()
+            If status <> statusCodes.StatusOk() Then
                 errorCount += 1
             Else
 
                 '*************************************************************
                 ' Search if open or payment info is in history
                 '***************************************************************
-                balanceFile.SetKey(historyRecord.Number(), CShort(0))
+                balanceFile.SetKey(paymentRecord.Number(), CShort(0))
                 balanceFile.SetKey(0, CShort(4))
                 ' Key 1 here, where VerifyRecords uses key 2.
                 status = balanceFile.GetEqual(CShort(1), CShort(0))
 
-                If status <> codes.StatusOk() Then
+                If status <> statusCodes.StatusOk() Then
 
                     If applyChanges = True Then
                         '###########################################################
                         ' INSERT Balance Info into the Balance Info Table
                         '############################################################
-                        If historyRecord.Comment() = String.Empty Then
-                            historyRecord.Comment = StringTable.GetString(1208422952)
-                            status = historyFile.Update(0, 0)
-                            If status <> codes.StatusOk() Then
+                        If paymentRecord.Comment() = String.Empty Then
+                            paymentRecord.Comment = StringTable.GetString(1208422952)
+                            status = paymentFile.Update(0, 0)
+                            If status <> statusCodes.StatusOk() Then
                                 errorCount += 1
                             End If
                         End If
@@ -276,34 +276,34 @@ Module Verifier
                         balanceRecord.Start = lastId
                         balanceRecord.Span = 0
                         balanceRecord.Title = StringTable.GetString(1208422922)
-                        balanceRecord.Description = historyRecord.Comment()
+                        balanceRecord.Description = paymentRecord.Comment()
                         balanceRecord.[End] = 0
                         ' The payment Number goes into Step with End 0, so a later key-1 lookup on
                         ' that Number finds this row.
-                        balanceRecord.[Step] = historyRecord.Number()
+                        balanceRecord.[Step] = paymentRecord.Number()
 
                         balanceRecord.Footer = balanceFile.PositionKey()
                         status = balanceFile.Insert(CShort(1))
-                        If status <> codes.StatusOk() Then
+                        If status <> statusCodes.StatusOk() Then
                             errorCount += 1
                         End If
                     End If
                     fixedCount += 1
                 End If
             End If
-            status = historyFile.GetNext(CShort(0), CShort(0))
+            status = paymentFile.GetNext(CShort(0), CShort(0))
         Loop
 
         ' Close Files
 
-        historyFile.CloseFile()
-        historyRecord = Nothing
-        historyFile = Nothing
+        paymentFile.CloseFile()
+        paymentRecord = Nothing
+        paymentFile = Nothing
         balanceFile.CloseFile()
         balanceRecord = Nothing
         balanceFile = Nothing
         fileNames = Nothing
-        codes = Nothing
+        statusCodes = Nothing
 
         If errorCount > 0 Then
             Throw New System.ApplicationException((CStr(errorCount) + StringTable.GetString(1208419893)))
