@@ -75,14 +75,14 @@ Module BalanceReportWriter
             If Account_Info.Balance() = 0 Then
                 RunningTotal = 0
                 Entry_File.SetKey(Account_Info.DocumentKey(), 0)
-                Status = Entry_File.GetGreaterOrEqual(CShort(KeyNumber), 0)
+                Status = Entry_File.GetGreaterOrEqual(KeyNumber, 0)
                 ' Entries are read from the first key at or above the account number until another
                 ' account's entry appears. This needs one account's entries to sit together in
                 ' this order.
                 Do Until Status <> StatusCodes.SuccessCode() Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
                     ' Amounts are subtracted, so entries of 100 and -25.5 give a balance of -74.5.
                     RunningTotal -= Entry_Reader.Amount()
-                    Status = Entry_File.GetNext(CShort(KeyNumber), 0)
+                    Status = Entry_File.GetNext(KeyNumber, 0)
                 Loop
                 ' Rounding to 5 places turns tiny floating remainders such as 1E-12 into 0, so
                 ' those accounts are skipped.
@@ -96,7 +96,7 @@ Module BalanceReportWriter
                     End If
                     If ApplyChanges Then
                         Account_Info.Balance = RunningTotal
-                        Status = Ledger_File.WriteRecord(CShort(KeyNumber), 0)
+                        Status = Ledger_File.WriteRecord(KeyNumber, 0)
                         If Status = StatusCodes.SuccessCode() Then
                             CorrectedCount = CorrectedCount + 1
                         End If

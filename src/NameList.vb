@@ -32,7 +32,7 @@ Module NameList
                     If name.StartsWith(StringTable.GetString(1208444228)) Then
                         name = name.Substring(2)
                     End If
-                    NameCount += CInt(1)
+                    NameCount += 1
                     ReDim Preserve Names(NameCount)
                     ' Names are stored upper-cased and trimmed, the form Contains compares
                     ' against.
@@ -123,7 +123,7 @@ Module NameList
             status = dataFile.GetGreaterOrEqual(CShort(0), CShort(0))
             While Not done
                 If status <> statusCodes.StatusOk() Then
-                    done = CBool(1)
+                    done = True
                 Else
                     If period = record.Period() And typeKey = record.JournalType() Then
                         If record.Sequence() > latest Then

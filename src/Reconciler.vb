@@ -37,7 +37,7 @@ Module Reconciler
 
             status = dataFile.GetFirst(CShort(0), CShort(0))
             Do While status = 0
-                Dim slot As Short = CShort(0)
+                Dim slot As Short = 0
                 Do
                     ' The tolerance keeps floating-point rounding from being reported: a sum that
                     ' is off by about 1e-14 passes, while one that is off by 0.01 is reported.

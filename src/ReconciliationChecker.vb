@@ -81,10 +81,10 @@ Module ReconciliationChecker
                 ' accessor.DocumentKey(), stopping at the first entry that doesn't. Entries of 40.25 and
                 ' 59.75 give -100.
                 entryLookup.SetKey(accessor.DocumentKey(), 0)
-                status = entryLookup.GetGreaterOrEqual(CShort(keyNumber), 0)
+                status = entryLookup.GetGreaterOrEqual(keyNumber, 0)
                 While status = statusCodes.StatusOk() And reader.DocumentKey() = accessor.DocumentKey()
                     adjustment = adjustment - reader.Amount()
-                    status = entryLookup.GetNext(CShort(keyNumber), 0)
+                    status = entryLookup.GetNext(keyNumber, 0)
                 End While
                 ' Rounding to 5 places turns leftover floating-point residue such as 1E-17 into 0,
                 ' so entries that sum to zero produce no adjustment.
@@ -95,7 +95,7 @@ Module ReconciliationChecker
                                           " apPayD = " & CStr(accessor.TransactionDate()))
                     If createMode = True Then
                         accessor.Balance = adjustment
-                        status = lookup.Update(CShort(keyNumber), 0)
+                        status = lookup.Update(keyNumber, 0)
                         ' Only a successful save is counted in create mode, while report mode
                         ' counts every mismatch found.
                         If status = statusCodes.StatusOk() Then processedCount = processedCount + 1
