@@ -79,7 +79,7 @@ Module ReconciliationModule
 
     Loop
     Dim currJournaNr = -1
-    Dim rowCount = 0
+    Dim rowIndex = 0
     status = transHeaderFile.MoveFirst(1, 0)
     ' This scan stops at the first status other than success.
     Do While status = statusCodes.SuccessCode()
@@ -95,7 +95,7 @@ Module ReconciliationModule
           For index = 0 To dt.Rows.Count - 1
             If CInt(dt.Rows(index).Item("JournalNr")) = tmpJournaNr Then
               currJournaNr = tmpJournaNr
-              rowCount = index
+              rowIndex = index
               Exit For
             End If
           Next
@@ -104,9 +104,9 @@ Module ReconciliationModule
         If currJournaNr = tmpJournaNr Then
           If isCASHMGMT Then
             ' Cash-management entries count with the opposite sign to other modules.
-            dt.Rows(rowCount).Item("GLAnal") = CDbl(dt.Rows(rowCount).Item("GLAnal")) - GLAnalTable.Amount()
+            dt.Rows(rowIndex).Item("GLAnal") = CDbl(dt.Rows(rowIndex).Item("GLAnal")) - GLAnalTable.Amount()
           Else
-            dt.Rows(rowCount).Item("GLAnal") = CDbl(dt.Rows(rowCount).Item("GLAnal")) + GLAnalTable.Amount()
+            dt.Rows(rowIndex).Item("GLAnal") = CDbl(dt.Rows(rowIndex).Item("GLAnal")) + GLAnalTable.Amount()
           End If
         End If
       End If
