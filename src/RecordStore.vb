@@ -48,7 +48,7 @@ Public Module RecordStore
 
     ''' <summary>
     ''' The selected company's folder, ending with the folder separator so that file names can be
-    ''' joined to it directly. Path and gCoName are the same value.
+    ''' joined to it directly. Path and CompanyPath are the same value.
     ''' </summary>
     Public Property DataPath() As String
         Get
@@ -71,7 +71,7 @@ Public Module RecordStore
         End Set
     End Property
 
-    Public Property gCoName() As String
+    Public Property CompanyPath() As String
         Get
             Return companyFolder
         End Get

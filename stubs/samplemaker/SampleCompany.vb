@@ -80,7 +80,7 @@ Public Module SampleCompany
         Directory.CreateDirectory(folder)
         RecordStore.DataPath = IO.Path.GetFullPath(folder)
         Dim names As New ComClassExports.SecondaryComServer
-        MakeCompanyFiles(RecordStore.gCoName, names)
+        MakeCompanyFiles(RecordStore.CompanyPath, names)
         CreateDataFiles(names)
         SamplePassesA.Make(names)
         SamplePassesB.Make(names)
