@@ -109,7 +109,7 @@
         _fileNum = iFileNum
         If _fileNum >= 0 Then
             ' This must precede ResolveOffsets, which reads _versionNum.
-            _versionNum = RecordStore.Files(CInt(_fileNum)).Version
+            _versionNum = RecordStore.Files(_fileNum).Version
             ResolveOffsets()
             Return bReturnValue
         Else
@@ -119,9 +119,9 @@
     End Function
 
     Public Function Heading() As Short
-        RecordStore.ClearRecord(CInt(_fileNum))
+        RecordStore.ClearRecord(_fileNum)
         ' Sets Ratio to 0.0 at the offset ResolveOffsets chose for this format.
-        RecordStore.SetDouble(CInt(_fileNum), _iDX_Ratio, 0.0)
+        RecordStore.SetDouble(_fileNum, _iDX_Ratio, 0.0)
         Return 0
 
     End Function
@@ -134,19 +134,19 @@
 
     Public Property Caption() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Caption, 31S)
+            Return RecordStore.GetString(_fileNum, _iDX_Caption, 31S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Caption, value, 31S)
+            RecordStore.SetString(_fileNum, _iDX_Caption, value, 31S)
         End Set
     End Property
 
     Public Property Subject() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Subject, 31S)
+            Return RecordStore.GetString(_fileNum, _iDX_Subject, 31S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Subject, value, 31S)
+            RecordStore.SetString(_fileNum, _iDX_Subject, value, 31S)
         End Set
     End Property
 
@@ -154,46 +154,46 @@
         Get
             ' Date fields take four bytes in the layout, for example CreatedOn runs from 199 to
             ' Region at 203 in format 12 and later.
-            Return RecordStore.GetDate(CInt(_fileNum), _iDX_CreatedOn)
+            Return RecordStore.GetDate(_fileNum, _iDX_CreatedOn)
         End Get
         Set(ByVal value As DateTime)
-            RecordStore.PutDate(CInt(_fileNum), _iDX_CreatedOn, value)
+            RecordStore.PutDate(_fileNum, _iDX_CreatedOn, value)
         End Set
     End Property
 
     Public Property Author() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Author, 31S)
+            Return RecordStore.GetString(_fileNum, _iDX_Author, 31S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Author, value, 31S)
+            RecordStore.SetString(_fileNum, _iDX_Author, value, 31S)
         End Set
     End Property
 
     Public Property Keywords() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Keywords, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Keywords, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Keywords, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Keywords, value, 21S)
         End Set
     End Property
 
     Public Property Code() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Code, 4S)
+            Return RecordStore.GetString(_fileNum, _iDX_Code, 4S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Code, value, 4S)
+            RecordStore.SetString(_fileNum, _iDX_Code, value, 4S)
         End Set
     End Property
 
     Public Property Location() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Location, 40S)
+            Return RecordStore.GetString(_fileNum, _iDX_Location, 40S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Location, value, 40S)
+            RecordStore.SetString(_fileNum, _iDX_Location, value, 40S)
         End Set
     End Property
 
@@ -201,10 +201,10 @@
         Get
             ' No width is passed here, but the layout leaves 16 bytes for this field, from 1037 to
             ' IsEnabled at 1053 in format 12 and later.
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Notes)
+            Return RecordStore.GetString(_fileNum, _iDX_Notes)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Notes, value)
+            RecordStore.SetString(_fileNum, _iDX_Notes, value)
         End Set
     End Property
 
@@ -212,10 +212,10 @@
         Get
             ' Short fields take two bytes, for example Kind runs from 242 to Flags at 244 in
             ' format 12 and later.
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Kind)
+            Return RecordStore.GetShort(_fileNum, _iDX_Kind)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Kind, value)
+            RecordStore.SetShort(_fileNum, _iDX_Kind, value)
         End Set
     End Property
 
@@ -250,73 +250,73 @@
 
     Public Property Publisher() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Publisher, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Publisher, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Publisher, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Publisher, value, 21S)
         End Set
     End Property
 
     Public Property Edition() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Edition, 16S)
+            Return RecordStore.GetString(_fileNum, _iDX_Edition, 16S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Edition, value, 16S)
+            RecordStore.SetString(_fileNum, _iDX_Edition, value, 16S)
         End Set
     End Property
 
     Public Property ReleasedOn() As DateTime
         Get
-            Return RecordStore.GetDate(CInt(_fileNum), _iDX_ReleasedOn)
+            Return RecordStore.GetDate(_fileNum, _iDX_ReleasedOn)
         End Get
         Set(ByVal value As DateTime)
-            RecordStore.PutDate(CInt(_fileNum), _iDX_ReleasedOn, value)
+            RecordStore.PutDate(_fileNum, _iDX_ReleasedOn, value)
         End Set
     End Property
 
     Public Property Vendor() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Vendor, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Vendor, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Vendor, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Vendor, value, 21S)
         End Set
     End Property
 
     Public Property Product() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Product)
+            Return RecordStore.GetString(_fileNum, _iDX_Product)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Product, value)
+            RecordStore.SetString(_fileNum, _iDX_Product, value)
         End Set
     End Property
 
     Public Property Homepage() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Homepage, 64S)
+            Return RecordStore.GetString(_fileNum, _iDX_Homepage, 64S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Homepage, value, 64S)
+            RecordStore.SetString(_fileNum, _iDX_Homepage, value, 64S)
         End Set
     End Property
 
     Public Property Contact() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Contact, 64S)
+            Return RecordStore.GetString(_fileNum, _iDX_Contact, 64S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Contact, value, 64S)
+            RecordStore.SetString(_fileNum, _iDX_Contact, value, 64S)
         End Set
     End Property
 
     Public Property Level() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Level)
+            Return RecordStore.GetShort(_fileNum, _iDX_Level)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Level, value)
+            RecordStore.SetShort(_fileNum, _iDX_Level, value)
         End Set
     End Property
 
@@ -324,271 +324,271 @@
         Get
             ' Boolean fields take one byte, for example IsEnabled runs from 1053 to Level at 1054.
             ' IsEnabled exists only from format 11.
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsEnabled)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsEnabled)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsEnabled, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsEnabled, value)
         End Set
     End Property
 
     Public Property Quantity() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Quantity)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Quantity)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Quantity, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Quantity, value)
         End Set
     End Property
 
     Public Property Limit() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Limit)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Limit)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Limit, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Limit, value)
         End Set
     End Property
 
     Public Property Ratio() As Double
         Get
-            Return RecordStore.GetDouble(CInt(_fileNum), _iDX_Ratio)
+            Return RecordStore.GetDouble(_fileNum, _iDX_Ratio)
         End Get
         Set(ByVal value As Double)
-            RecordStore.SetDouble(CInt(_fileNum), _iDX_Ratio, value)
+            RecordStore.SetDouble(_fileNum, _iDX_Ratio, value)
         End Set
     End Property
 
     Public Property Rank() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Rank)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Rank)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Rank, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Rank, value)
         End Set
     End Property
 
     Public Property ModifiedOn() As DateTime
         Get
-            Return RecordStore.GetDate(CInt(_fileNum), _iDX_ModifiedOn)
+            Return RecordStore.GetDate(_fileNum, _iDX_ModifiedOn)
         End Get
         Set(ByVal value As DateTime)
-            RecordStore.PutDate(CInt(_fileNum), _iDX_ModifiedOn, value)
+            RecordStore.PutDate(_fileNum, _iDX_ModifiedOn, value)
         End Set
     End Property
 
     Public Property Weight() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Weight)
+            Return RecordStore.GetShort(_fileNum, _iDX_Weight)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Weight, value)
+            RecordStore.SetShort(_fileNum, _iDX_Weight, value)
         End Set
     End Property
 
     Public Property Depth() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Depth)
+            Return RecordStore.GetShort(_fileNum, _iDX_Depth)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Depth, value)
+            RecordStore.SetShort(_fileNum, _iDX_Depth, value)
         End Set
     End Property
 
     Public Property Width() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Width)
+            Return RecordStore.GetShort(_fileNum, _iDX_Width)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Width, value)
+            RecordStore.SetShort(_fileNum, _iDX_Width, value)
         End Set
     End Property
 
     Public Property Remarks() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Remarks)
+            Return RecordStore.GetString(_fileNum, _iDX_Remarks)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Remarks, value)
+            RecordStore.SetString(_fileNum, _iDX_Remarks, value)
         End Set
     End Property
 
     Public Property Grade() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Grade)
+            Return RecordStore.GetShort(_fileNum, _iDX_Grade)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Grade, value)
+            RecordStore.SetShort(_fileNum, _iDX_Grade, value)
         End Set
     End Property
 
     Public Property ExpiresOn() As DateTime
         Get
-            Return RecordStore.GetDate(CInt(_fileNum), _iDX_ExpiresOn)
+            Return RecordStore.GetDate(_fileNum, _iDX_ExpiresOn)
         End Get
         Set(ByVal value As DateTime)
-            RecordStore.PutDate(CInt(_fileNum), _iDX_ExpiresOn, value)
+            RecordStore.PutDate(_fileNum, _iDX_ExpiresOn, value)
         End Set
     End Property
 
     Public Property Reference() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Reference, 64S)
+            Return RecordStore.GetString(_fileNum, _iDX_Reference, 64S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Reference, value, 64S)
+            RecordStore.SetString(_fileNum, _iDX_Reference, value, 64S)
         End Set
     End Property
 
     Public Property Identifier() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Identifier, 64S)
+            Return RecordStore.GetString(_fileNum, _iDX_Identifier, 64S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Identifier, value, 64S)
+            RecordStore.SetString(_fileNum, _iDX_Identifier, value, 64S)
         End Set
     End Property
 
     Public Property Tag() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Tag, 7S)
+            Return RecordStore.GetString(_fileNum, _iDX_Tag, 7S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Tag, value, 7S)
+            RecordStore.SetString(_fileNum, _iDX_Tag, value, 7S)
         End Set
     End Property
 
     Public Property Sequence() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Sequence)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Sequence)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Sequence, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Sequence, value)
         End Set
     End Property
 
     Public Property Batch() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Batch)
+            Return RecordStore.GetShort(_fileNum, _iDX_Batch)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Batch, value)
+            RecordStore.SetShort(_fileNum, _iDX_Batch, value)
         End Set
     End Property
 
     Public Property Owner() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Owner, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Owner, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Owner, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Owner, value, 21S)
         End Set
     End Property
 
     Public Property Region() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Region, 12S)
+            Return RecordStore.GetString(_fileNum, _iDX_Region, 12S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Region, value, 12S)
+            RecordStore.SetString(_fileNum, _iDX_Region, value, 12S)
         End Set
     End Property
 
     Public Property Minimum() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Minimum)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Minimum)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Minimum, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Minimum, value)
         End Set
     End Property
 
     Public Property Maximum() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Maximum)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Maximum)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Maximum, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Maximum, value)
         End Set
     End Property
 
     Public Property IsVisible() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsVisible)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsVisible)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsVisible, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsVisible, value)
         End Set
     End Property
 
     Public Property StartedOn() As DateTime
         Get
-            Return RecordStore.GetDate(CInt(_fileNum), _iDX_StartedOn)
+            Return RecordStore.GetDate(_fileNum, _iDX_StartedOn)
         End Get
         Set(ByVal value As DateTime)
-            RecordStore.PutDate(CInt(_fileNum), _iDX_StartedOn, value)
+            RecordStore.PutDate(_fileNum, _iDX_StartedOn, value)
         End Set
     End Property
 
     Public Property Revision() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Revision)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Revision)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Revision, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Revision, value)
         End Set
     End Property
 
     Public Property IsLocked() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsLocked)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsLocked)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsLocked, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsLocked, value)
         End Set
     End Property
 
     Public Property Mode() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Mode)
+            Return RecordStore.GetShort(_fileNum, _iDX_Mode)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Mode, value)
+            RecordStore.SetShort(_fileNum, _iDX_Mode, value)
         End Set
     End Property
 
     Public Property IsHidden() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsHidden)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsHidden)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsHidden, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsHidden, value)
         End Set
     End Property
 
     Public Property Slot() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Slot)
+            Return RecordStore.GetShort(_fileNum, _iDX_Slot)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Slot, value)
+            RecordStore.SetShort(_fileNum, _iDX_Slot, value)
         End Set
     End Property
 
     Public Property IsArchived() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsArchived)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsArchived)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsArchived, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsArchived, value)
         End Set
     End Property
 
     Public Property Template() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Template, 18S)
+            Return RecordStore.GetString(_fileNum, _iDX_Template, 18S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Template, value, 18S)
+            RecordStore.SetString(_fileNum, _iDX_Template, value, 18S)
         End Set
     End Property
 
@@ -598,13 +598,13 @@
             ' and later. Subtracting 1 turns the result into a zero-based byte offset, so a result
             ' of 1 addresses byte 244 itself.
             Dim offset As Short = CShort(RecordStore.Clamp(1S, 20S, index) - 1)
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_Flags + offset)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_Flags + offset)
         End Get
         Set(ByVal value As Boolean)
             ' Keep this mapping identical to the getter's, so a flag written by index is read back
             ' from the same byte.
             Dim offset As Short = CShort(RecordStore.Clamp(1S, 20S, index) - 1)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_Flags + offset, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_Flags + offset, value)
         End Set
     End Property
 
@@ -612,10 +612,10 @@
         Get
             ' Uses Location's offset but width 39, one less than the 40 the Location property
             ' uses.
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Location, 39S)
+            Return RecordStore.GetString(_fileNum, _iDX_Location, 39S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Location, value, 39S)
+            RecordStore.SetString(_fileNum, _iDX_Location, value, 39S)
         End Set
     End Property
 
@@ -623,73 +623,73 @@
         Get
             ' Amount occupies eight bytes, from 1108 up to Quantity at 1116 in format 12 and
             ' later.
-            Return RecordStore.GetDouble(CInt(_fileNum), _iDX_Amount)
+            Return RecordStore.GetDouble(_fileNum, _iDX_Amount)
         End Get
         Set(ByVal value As Double)
-            RecordStore.SetDouble(CInt(_fileNum), _iDX_Amount, value)
+            RecordStore.SetDouble(_fileNum, _iDX_Amount, value)
         End Set
     End Property
 
     Public Property Symbol() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Symbol, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Symbol, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Symbol, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Symbol, value, 21S)
         End Set
     End Property
 
     Public Property Precision() As Short
         Get
-            Return RecordStore.GetShort(CInt(_fileNum), _iDX_Precision)
+            Return RecordStore.GetShort(_fileNum, _iDX_Precision)
         End Get
         Set(ByVal value As Short)
-            RecordStore.SetShort(CInt(_fileNum), _iDX_Precision, value)
+            RecordStore.SetShort(_fileNum, _iDX_Precision, value)
         End Set
     End Property
 
     Public Property [Alias]() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Alias, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Alias, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Alias, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Alias, value, 21S)
         End Set
     End Property
 
     Public Property Currency() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Currency, 3S)
+            Return RecordStore.GetString(_fileNum, _iDX_Currency, 3S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Currency, value, 3S)
+            RecordStore.SetString(_fileNum, _iDX_Currency, value, 3S)
         End Set
     End Property
 
     Public Property Unit() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Unit, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Unit, 21S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Unit, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Unit, value, 21S)
         End Set
     End Property
 
     Public Property IsFrozen() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsFrozen)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsFrozen)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsFrozen, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsFrozen, value)
         End Set
     End Property
 
     Public Property IsDefault() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsDefault)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsDefault)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsDefault, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsDefault, value)
         End Set
     End Property
 
@@ -705,28 +705,28 @@
         Get
             ' Notice is the widest fixed field: 256 bytes, from 426 up to Symbol at 682 in format
             ' 12 and later.
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Notice, 256S)
+            Return RecordStore.GetString(_fileNum, _iDX_Notice, 256S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Notice, value, 256S)
+            RecordStore.SetString(_fileNum, _iDX_Notice, value, 256S)
         End Set
     End Property
 
     Public Property Language() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Language, 13S)
+            Return RecordStore.GetString(_fileNum, _iDX_Language, 13S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Language, value, 13S)
+            RecordStore.SetString(_fileNum, _iDX_Language, value, 13S)
         End Set
     End Property
 
     Public Property IsPublished() As Boolean
         Get
-            Return RecordStore.GetBoolean(CInt(_fileNum), _iDX_IsPublished)
+            Return RecordStore.GetBoolean(_fileNum, _iDX_IsPublished)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.SetBoolean(CInt(_fileNum), _iDX_IsPublished, value)
+            RecordStore.SetBoolean(_fileNum, _iDX_IsPublished, value)
         End Set
     End Property
 
@@ -734,19 +734,19 @@
         Get
             ' Title and Subtitle are 37 wide each, so Subtitle starts at 1211 + 37 = 1248. Both
             ' exist only from format 23.
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Title, 37S)
+            Return RecordStore.GetString(_fileNum, _iDX_Title, 37S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Title, value, 37S)
+            RecordStore.SetString(_fileNum, _iDX_Title, value, 37S)
         End Set
     End Property
 
     Public Property Subtitle() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Subtitle, 37S)
+            Return RecordStore.GetString(_fileNum, _iDX_Subtitle, 37S)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Subtitle, value, 37S)
+            RecordStore.SetString(_fileNum, _iDX_Subtitle, value, 37S)
         End Set
     End Property
 

@@ -7,7 +7,7 @@
 <ComClass("8359E134-5608-46c3-BCC9-54BE79442717", "9C2A68B0-FCEB-4311-93A0-66271DDF8930", "0096B3F6-22FA-470b-B03B-4CB105BE93CF")>
 Public NotInheritable Class RecordAccessor
     ''' <summary>
-    ''' Record number passed to every RecordStore call as CInt(recordIndex). TrySelectRecord sets
+    ''' Record number passed to every RecordStore call. TrySelectRecord sets
     ''' it, even when that call rejects a negative value.
     ''' </summary>
     Private recordIndex As Short
@@ -207,19 +207,19 @@ Public NotInheritable Class RecordAccessor
     ''' rates, and the amount and double of each of the four lines. It always returns 0.
     ''' </summary>
     Public Function Reset() As Short
-        RecordStore.ClearRecord(CInt(recordIndex))
-        RecordStore.SetDouble(CInt(recordIndex), posTotal, 0.0)
-        RecordStore.SetDouble(CInt(recordIndex), posTaxAmount, 0.0)
-        RecordStore.SetDouble(CInt(recordIndex), posBalance, 0.0)
-        RecordStore.SetDouble(CInt(recordIndex), posAmount03, 0.0)
+        RecordStore.ClearRecord(recordIndex)
+        RecordStore.SetDouble(recordIndex, posTotal, 0.0)
+        RecordStore.SetDouble(recordIndex, posTaxAmount, 0.0)
+        RecordStore.SetDouble(recordIndex, posBalance, 0.0)
+        RecordStore.SetDouble(recordIndex, posAmount03, 0.0)
         ' Twenty rates, the same count RateAtIndex accepts (1 to 20). The loop index here is
         ' 0-based, so the first rate is at posRateBase itself.
         For i As Short = 0 To 19
-            RecordStore.SetDouble(CInt(recordIndex), posRateBase + i * rateStride, 0.0)
+            RecordStore.SetDouble(recordIndex, posRateBase + i * rateStride, 0.0)
         Next
         For j As Short = 0 To 3
-            RecordStore.SetDouble(CInt(recordIndex), posLineBase + j * lineStride + posLineAmount, 0.0)
-            RecordStore.SetDouble(CInt(recordIndex), posLineBase + j * lineStride + posLineDouble, 0.0)
+            RecordStore.SetDouble(recordIndex, posLineBase + j * lineStride + posLineAmount, 0.0)
+            RecordStore.SetDouble(recordIndex, posLineBase + j * lineStride + posLineDouble, 0.0)
         Next
         Return 0
     End Function
@@ -235,10 +235,10 @@ Public NotInheritable Class RecordAccessor
 
     Public Property Reference() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posReference, 22S))
+            Return (RecordStore.GetString(recordIndex, posReference, 22S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posReference, Value, 22S)
+            RecordStore.SetString(recordIndex, posReference, Value, 22S)
         End Set
     End Property
     ''' <summary>
@@ -250,16 +250,16 @@ Public NotInheritable Class RecordAccessor
     Public Property AccountName() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posAccountName, 31S))
+                Return (RecordStore.GetString(recordIndex, posAccountName, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posAccountName, 51S))
+                Return (RecordStore.GetString(recordIndex, posAccountName, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posAccountName, Value, 31S)
+                RecordStore.SetString(recordIndex, posAccountName, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posAccountName, Value, 51S)
+                RecordStore.SetString(recordIndex, posAccountName, Value, 51S)
             End If
         End Set
     End Property
@@ -270,16 +270,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text03() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText03, 31S))
+                Return (RecordStore.GetString(recordIndex, posText03, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText03, 51S))
+                Return (RecordStore.GetString(recordIndex, posText03, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText03, Value, 31S)
+                RecordStore.SetString(recordIndex, posText03, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText03, Value, 51S)
+                RecordStore.SetString(recordIndex, posText03, Value, 51S)
             End If
         End Set
     End Property
@@ -290,18 +290,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Amount() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount))
+            Return (RecordStore.GetDouble(recordIndex, posAmount))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount, Value)
+            RecordStore.SetDouble(recordIndex, posAmount, Value)
         End Set
     End Property
     Public Property Balance() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posBalance))
+            Return (RecordStore.GetDouble(recordIndex, posBalance))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posBalance, Value)
+            RecordStore.SetDouble(recordIndex, posBalance, Value)
         End Set
     End Property
     ''' <summary>
@@ -310,10 +310,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Terms() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posTerms, 15S))
+            Return (RecordStore.GetString(recordIndex, posTerms, 15S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posTerms, Value, 15S)
+            RecordStore.SetString(recordIndex, posTerms, Value, 15S)
         End Set
     End Property
     ''' <summary>
@@ -322,18 +322,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Voided() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posVoided))
+            Return (RecordStore.GetBoolean(recordIndex, posVoided))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posVoided, Value)
+            RecordStore.SetBoolean(recordIndex, posVoided, Value)
         End Set
     End Property
     Public Property Text05() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText05, 17S))
+            Return (RecordStore.GetString(recordIndex, posText05, 17S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText05, Value, 17S)
+            RecordStore.SetString(recordIndex, posText05, Value, 17S)
         End Set
     End Property
     ''' <summary>
@@ -343,16 +343,16 @@ Public NotInheritable Class RecordAccessor
     Public Property Text06() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText06, 31S))
+                Return (RecordStore.GetString(recordIndex, posText06, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText06, 51S))
+                Return (RecordStore.GetString(recordIndex, posText06, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText06, Value, 31S)
+                RecordStore.SetString(recordIndex, posText06, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText06, Value, 51S)
+                RecordStore.SetString(recordIndex, posText06, Value, 51S)
             End If
         End Set
     End Property
@@ -362,25 +362,25 @@ Public NotInheritable Class RecordAccessor
     Public Property Text07() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText07, 31S))
+                Return (RecordStore.GetString(recordIndex, posText07, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText07, 51S))
+                Return (RecordStore.GetString(recordIndex, posText07, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText07, Value, 31S)
+                RecordStore.SetString(recordIndex, posText07, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText07, Value, 51S)
+                RecordStore.SetString(recordIndex, posText07, Value, 51S)
             End If
         End Set
     End Property
     Public Property Amount03() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posAmount03))
+            Return (RecordStore.GetDouble(recordIndex, posAmount03))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posAmount03, Value)
+            RecordStore.SetDouble(recordIndex, posAmount03, Value)
         End Set
     End Property
     ''' <summary>
@@ -388,26 +388,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text08() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText08, 7S))
+            Return (RecordStore.GetString(recordIndex, posText08, 7S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText08, Value, 7S)
+            RecordStore.SetString(recordIndex, posText08, Value, 7S)
         End Set
     End Property
     Public Property Short01() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort01))
+            Return (RecordStore.GetShort(recordIndex, posShort01))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort01, Value)
+            RecordStore.SetShort(recordIndex, posShort01, Value)
         End Set
     End Property
     Public Property Text09() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText09, 21S))
+            Return (RecordStore.GetString(recordIndex, posText09, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText09, Value, 21S)
+            RecordStore.SetString(recordIndex, posText09, Value, 21S)
         End Set
     End Property
     ''' <summary>
@@ -415,18 +415,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text10() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText10, 129S))
+            Return (RecordStore.GetString(recordIndex, posText10, 129S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText10, Value, 129S)
+            RecordStore.SetString(recordIndex, posText10, Value, 129S)
         End Set
     End Property
     Public Property Key() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posKey, 16S))
+            Return (RecordStore.GetString(recordIndex, posKey, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posKey, Value, 16S)
+            RecordStore.SetString(recordIndex, posKey, Value, 16S)
         End Set
     End Property
     Public Property Text12() As String
@@ -442,18 +442,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Date01() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate01))
+            Return (RecordStore.GetDate(recordIndex, posDate01))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate01, Value)
+            RecordStore.PutDate(recordIndex, posDate01, Value)
         End Set
     End Property
     Public Property Text13() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText13, 40S))
+            Return (RecordStore.GetString(recordIndex, posText13, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText13, Value, 40S)
+            RecordStore.SetString(recordIndex, posText13, Value, 40S)
         End Set
     End Property
     ''' <summary>
@@ -462,10 +462,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Number01() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber01))
+            Return (RecordStore.GetInteger(recordIndex, posNumber01))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber01, Value)
+            RecordStore.SetInteger(recordIndex, posNumber01, Value)
         End Set
     End Property
     ''' <summary>
@@ -473,106 +473,106 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text14() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText14, 3S))
+            Return (RecordStore.GetString(recordIndex, posText14, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText14, Value, 3S)
+            RecordStore.SetString(recordIndex, posText14, Value, 3S)
         End Set
     End Property
     Public Property Text15() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText15, 16S))
+            Return (RecordStore.GetString(recordIndex, posText15, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText15, Value, 16S)
+            RecordStore.SetString(recordIndex, posText15, Value, 16S)
         End Set
     End Property
     Public Property Text16() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText16, 13S))
+            Return (RecordStore.GetString(recordIndex, posText16, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText16, Value, 13S)
+            RecordStore.SetString(recordIndex, posText16, Value, 13S)
         End Set
     End Property
     Public Property LinkedReference() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posLinkedReference, 21S))
+            Return (RecordStore.GetString(recordIndex, posLinkedReference, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posLinkedReference, Value, 21S)
+            RecordStore.SetString(recordIndex, posLinkedReference, Value, 21S)
         End Set
     End Property
     Public Property Active() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posActive))
+            Return (RecordStore.GetBoolean(recordIndex, posActive))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posActive, Value)
+            RecordStore.SetBoolean(recordIndex, posActive, Value)
         End Set
     End Property
     Public Property Code() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posCode, 16S))
+            Return (RecordStore.GetString(recordIndex, posCode, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posCode, Value, 16S)
+            RecordStore.SetString(recordIndex, posCode, Value, 16S)
         End Set
     End Property
     Public Property Text19() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText19, 31S))
+            Return (RecordStore.GetString(recordIndex, posText19, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText19, Value, 31S)
+            RecordStore.SetString(recordIndex, posText19, Value, 31S)
         End Set
     End Property
     Public Property Category() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posCategory, 21S))
+            Return (RecordStore.GetString(recordIndex, posCategory, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posCategory, Value, 21S)
+            RecordStore.SetString(recordIndex, posCategory, Value, 21S)
         End Set
     End Property
     Public Property Text21() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText21, 21S))
+            Return (RecordStore.GetString(recordIndex, posText21, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText21, Value, 21S)
+            RecordStore.SetString(recordIndex, posText21, Value, 21S)
         End Set
     End Property
     Public Property Date02() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate02))
+            Return (RecordStore.GetDate(recordIndex, posDate02))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate02, Value)
+            RecordStore.PutDate(recordIndex, posDate02, Value)
         End Set
     End Property
     Public Property EntryDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posEntryDate))
+            Return (RecordStore.GetDate(recordIndex, posEntryDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posEntryDate, Value)
+            RecordStore.PutDate(recordIndex, posEntryDate, Value)
         End Set
     End Property
     Public Property PaidDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posPaidDate))
+            Return (RecordStore.GetDate(recordIndex, posPaidDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posPaidDate, Value)
+            RecordStore.PutDate(recordIndex, posPaidDate, Value)
         End Set
     End Property
     Public Property DocumentDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDocumentDate))
+            Return (RecordStore.GetDate(recordIndex, posDocumentDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDocumentDate, Value)
+            RecordStore.PutDate(recordIndex, posDocumentDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -582,25 +582,25 @@ Public NotInheritable Class RecordAccessor
     Public Property Text22() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText22, 9S))
+                Return (RecordStore.GetString(recordIndex, posText22, 9S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText22, 21S))
+                Return (RecordStore.GetString(recordIndex, posText22, 21S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText22, Value, 9S)
+                RecordStore.SetString(recordIndex, posText22, Value, 9S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText22, Value, 21S)
+                RecordStore.SetString(recordIndex, posText22, Value, 21S)
             End If
         End Set
     End Property
     Public Property Text23() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText23, 31S))
+            Return (RecordStore.GetString(recordIndex, posText23, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText23, Value, 31S)
+            RecordStore.SetString(recordIndex, posText23, Value, 31S)
         End Set
     End Property
     ''' <summary>
@@ -613,17 +613,17 @@ Public NotInheritable Class RecordAccessor
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), 18S))
+                Return (RecordStore.GetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineName, 18S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), 49S))
+                Return (RecordStore.GetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineName, 49S))
             End If
         End Get
         Set(ByVal Value As String)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), Value, 18S)
+                RecordStore.SetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineName, Value, 18S)
             Else
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineName), Value, 49S)
+                RecordStore.SetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineName, Value, 49S)
             End If
         End Set
     End Property
@@ -634,11 +634,11 @@ Public NotInheritable Class RecordAccessor
     Public Property IntAtIndex(ByVal index As Short) As Integer
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            Return (RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineInt)))
+            Return (RecordStore.GetInteger(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineInt))
         End Get
         Set(ByVal Value As Integer)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineInt), Value)
+            RecordStore.SetInteger(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineInt, Value)
         End Set
     End Property
     ''' <summary>
@@ -648,11 +648,11 @@ Public NotInheritable Class RecordAccessor
     Public Property DoubleAtIndex(ByVal index As Short) As Double
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineDouble)))
+            Return (RecordStore.GetDouble(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineDouble))
         End Get
         Set(ByVal Value As Double)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineDouble), Value)
+            RecordStore.SetDouble(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineDouble, Value)
         End Set
     End Property
     ''' <summary>
@@ -662,11 +662,11 @@ Public NotInheritable Class RecordAccessor
     Public Property AmountAtIndex(ByVal index As Short) As Double
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            Return (RecordStore.GetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineAmount)))
+            Return (RecordStore.GetDouble(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineAmount))
         End Get
         Set(ByVal Value As Double)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            RecordStore.SetDouble(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineAmount), Value)
+            RecordStore.SetDouble(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineAmount, Value)
         End Set
     End Property
     ''' <summary>
@@ -676,32 +676,32 @@ Public NotInheritable Class RecordAccessor
     Public Property Text24() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText24, 18S))
+                Return (RecordStore.GetString(recordIndex, posText24, 18S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText24, 49S))
+                Return (RecordStore.GetString(recordIndex, posText24, 49S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText24, Value, 18S)
+                RecordStore.SetString(recordIndex, posText24, Value, 18S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText24, Value, 49S)
+                RecordStore.SetString(recordIndex, posText24, Value, 49S)
             End If
         End Set
     End Property
     Public Property Text25() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posText25, 10S))
+                Return (RecordStore.GetString(recordIndex, posText25, 10S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posText25, 25S))
+                Return (RecordStore.GetString(recordIndex, posText25, 25S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posText25, Value, 10S)
+                RecordStore.SetString(recordIndex, posText25, Value, 10S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posText25, Value, 25S)
+                RecordStore.SetString(recordIndex, posText25, Value, 25S)
             End If
         End Set
     End Property
@@ -712,11 +712,11 @@ Public NotInheritable Class RecordAccessor
     Public Property TextAtIndex(ByVal index As Short) As String
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineText)))
+            Return (RecordStore.GetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineText))
         End Get
         Set(ByVal Value As String)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineText), Value)
+            RecordStore.SetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineText, Value)
         End Set
     End Property
     ''' <summary>
@@ -728,7 +728,7 @@ Public NotInheritable Class RecordAccessor
         Get
             Dim stored As Long
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            stored = RecordStore.GetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineFlag))
+            stored = RecordStore.GetInteger(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineFlag)
             If stored = 0 Then
                 Return (False)
             Else
@@ -749,7 +749,7 @@ Public NotInheritable Class RecordAccessor
             Else
                 stored = 0
             End If
-            RecordStore.SetInteger(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineFlag), stored)
+            RecordStore.SetInteger(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineFlag, stored)
         End Set
     End Property
     ''' <summary>
@@ -760,17 +760,17 @@ Public NotInheritable Class RecordAccessor
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), 10S))
+                Return (RecordStore.GetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineLabel, 10S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), 25S))
+                Return (RecordStore.GetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineLabel, 25S))
             End If
         End Get
         Set(ByVal Value As String)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), Value, 10S)
+                RecordStore.SetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineLabel, Value, 10S)
             Else
-                RecordStore.SetString(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineLabel), Value, 25S)
+                RecordStore.SetString(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineLabel, Value, 25S)
             End If
         End Set
     End Property
@@ -780,11 +780,11 @@ Public NotInheritable Class RecordAccessor
     Public Property ShortAtIndex(ByVal index As Short) As Short
         Get
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            Return (RecordStore.GetShort(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineShort)))
+            Return (RecordStore.GetShort(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineShort))
         End Get
         Set(ByVal Value As Short)
             Dim lineNumber As Short = RecordStore.Clamp(1S, 4S, index)
-            RecordStore.SetShort(CInt(recordIndex), CShort(posLineBase + (lineNumber - 1) * lineStride + posLineShort), Value)
+            RecordStore.SetShort(recordIndex, posLineBase + (lineNumber - 1) * lineStride + posLineShort, Value)
         End Set
     End Property
     ''' <summary>
@@ -794,7 +794,7 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag03() As Boolean
         Get
-            Dim stored As Integer = RecordStore.GetInteger(CInt(recordIndex), posFlag03)
+            Dim stored As Integer = RecordStore.GetInteger(recordIndex, posFlag03)
             If stored = 0 Then
                 Return (False)
             Else
@@ -813,23 +813,23 @@ Public NotInheritable Class RecordAccessor
             Else
                 stored = 0
             End If
-            RecordStore.SetInteger(CInt(recordIndex), posFlag03, stored)
+            RecordStore.SetInteger(recordIndex, posFlag03, stored)
         End Set
     End Property
     Public Property TaxAmount() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posTaxAmount))
+            Return (RecordStore.GetDouble(recordIndex, posTaxAmount))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posTaxAmount, Value)
+            RecordStore.SetDouble(recordIndex, posTaxAmount, Value)
         End Set
     End Property
     Public Property PostDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posPostDate))
+            Return (RecordStore.GetDate(recordIndex, posPostDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posPostDate, Value)
+            RecordStore.PutDate(recordIndex, posPostDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -838,7 +838,7 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Flag04() As Boolean
         Get
-            Dim stored As Byte = RecordStore.GetByte(CInt(recordIndex), posFlag04)
+            Dim stored As Byte = RecordStore.GetByte(recordIndex, posFlag04)
             If stored = 1 Then
                 Return (True)
             Else
@@ -847,42 +847,42 @@ Public NotInheritable Class RecordAccessor
         End Get
         Set(ByVal Value As Boolean)
             If Value Then
-                RecordStore.PutByte(CInt(recordIndex), posFlag04, 1)
+                RecordStore.PutByte(recordIndex, posFlag04, 1)
             Else
-                RecordStore.PutByte(CInt(recordIndex), posFlag04, 0)
+                RecordStore.PutByte(recordIndex, posFlag04, 0)
             End If
         End Set
     End Property
     Public Property Number02() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber02))
+            Return (RecordStore.GetInteger(recordIndex, posNumber02))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber02, Value)
+            RecordStore.SetInteger(recordIndex, posNumber02, Value)
         End Set
     End Property
     Public Property Number03() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber03))
+            Return (RecordStore.GetInteger(recordIndex, posNumber03))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber03, Value)
+            RecordStore.SetInteger(recordIndex, posNumber03, Value)
         End Set
     End Property
     Public Property Text26() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText26, 11S))
+            Return (RecordStore.GetString(recordIndex, posText26, 11S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText26, Value, 11S)
+            RecordStore.SetString(recordIndex, posText26, Value, 11S)
         End Set
     End Property
     Public Property PaidInFull() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posPaidInFull))
+            Return (RecordStore.GetBoolean(recordIndex, posPaidInFull))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posPaidInFull, Value)
+            RecordStore.SetBoolean(recordIndex, posPaidInFull, Value)
         End Set
     End Property
     ''' <summary>
@@ -890,18 +890,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Byte01() As Byte
         Get
-            Return (RecordStore.GetByte(CInt(recordIndex), posByte01))
+            Return (RecordStore.GetByte(recordIndex, posByte01))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), posByte01, Value)
+            RecordStore.PutByte(recordIndex, posByte01, Value)
         End Set
     End Property
     Public Property InvoiceDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posInvoiceDate))
+            Return (RecordStore.GetDate(recordIndex, posInvoiceDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posInvoiceDate, Value)
+            RecordStore.PutDate(recordIndex, posInvoiceDate, Value)
         End Set
     End Property
     ''' <summary>
@@ -911,26 +911,26 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text27() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText27))
+            Return (RecordStore.GetString(recordIndex, posText27))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText27, Value)
+            RecordStore.SetString(recordIndex, posText27, Value)
         End Set
     End Property
     Public Property Reconciled() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posReconciled))
+            Return (RecordStore.GetBoolean(recordIndex, posReconciled))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posReconciled, Value)
+            RecordStore.SetBoolean(recordIndex, posReconciled, Value)
         End Set
     End Property
     Public Property Sequence() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posSequence))
+            Return (RecordStore.GetInteger(recordIndex, posSequence))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posSequence, Value)
+            RecordStore.SetInteger(recordIndex, posSequence, Value)
         End Set
     End Property
     ''' <summary>
@@ -939,18 +939,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Memo() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posMemo, 2001S))
+            Return (RecordStore.GetString(recordIndex, posMemo, 2001S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posMemo, Value, 2001S)
+            RecordStore.SetString(recordIndex, posMemo, Value, 2001S)
         End Set
     End Property
     Public Property Flag07() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posFlag07))
+            Return (RecordStore.GetBoolean(recordIndex, posFlag07))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posFlag07, Value)
+            RecordStore.SetBoolean(recordIndex, posFlag07, Value)
         End Set
     End Property
     ''' <summary>
@@ -961,10 +961,10 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property StatusText() As String
         Get
-            Return (Chr(RecordStore.GetByte(CInt(recordIndex), posStatusText)).ToString)
+            Return (Chr(RecordStore.GetByte(recordIndex, posStatusText)).ToString)
         End Get
         Set(ByVal Value As String)
-            RecordStore.PutByte(CInt(recordIndex), posStatusText, CByte(Asc(Value)))
+            RecordStore.PutByte(recordIndex, posStatusText, CByte(Asc(Value)))
         End Set
     End Property
     ''' <summary>
@@ -974,18 +974,18 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Short02() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posShort02))
+            Return (RecordStore.GetShort(recordIndex, posShort02))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posShort02, Value)
+            RecordStore.SetShort(recordIndex, posShort02, Value)
         End Set
     End Property
     Public Property JournalType() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posJournalType))
+            Return (RecordStore.GetShort(recordIndex, posJournalType))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posJournalType, Value)
+            RecordStore.SetShort(recordIndex, posJournalType, Value)
         End Set
     End Property
     ''' <summary>
@@ -1066,90 +1066,90 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property Number05() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber05))
+            Return (RecordStore.GetInteger(recordIndex, posNumber05))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber05, Value)
+            RecordStore.SetInteger(recordIndex, posNumber05, Value)
         End Set
     End Property
     Public Property Number06() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber06))
+            Return (RecordStore.GetInteger(recordIndex, posNumber06))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber06, Value)
+            RecordStore.SetInteger(recordIndex, posNumber06, Value)
         End Set
     End Property
     Public Property SourceCount() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posSourceCount))
+            Return (RecordStore.GetInteger(recordIndex, posSourceCount))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posSourceCount, Value)
+            RecordStore.SetInteger(recordIndex, posSourceCount, Value)
         End Set
     End Property
     Public Property Title() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posTitle, 31S))
+            Return (RecordStore.GetString(recordIndex, posTitle, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posTitle, Value, 31S)
+            RecordStore.SetString(recordIndex, posTitle, Value, 31S)
         End Set
     End Property
     Public Property TermsCode() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posTermsCode, 21S))
+            Return (RecordStore.GetString(recordIndex, posTermsCode, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posTermsCode, Value, 21S)
+            RecordStore.SetString(recordIndex, posTermsCode, Value, 21S)
         End Set
     End Property
     Public Property Number08() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber08))
+            Return (RecordStore.GetInteger(recordIndex, posNumber08))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber08, Value)
+            RecordStore.SetInteger(recordIndex, posNumber08, Value)
         End Set
     End Property
     Public Property Number09() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber09))
+            Return (RecordStore.GetInteger(recordIndex, posNumber09))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber09, Value)
+            RecordStore.SetInteger(recordIndex, posNumber09, Value)
         End Set
     End Property
     Public Property Description() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posDescription, 40S))
+            Return (RecordStore.GetString(recordIndex, posDescription, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posDescription, Value, 40S)
+            RecordStore.SetString(recordIndex, posDescription, Value, 40S)
         End Set
     End Property
     Public Property Text33() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText33, 2001S))
+            Return (RecordStore.GetString(recordIndex, posText33, 2001S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText33, Value, 2001S)
+            RecordStore.SetString(recordIndex, posText33, Value, 2001S)
         End Set
     End Property
     Public Property Imported() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posImported))
+            Return (RecordStore.GetBoolean(recordIndex, posImported))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posImported, Value)
+            RecordStore.SetBoolean(recordIndex, posImported, Value)
         End Set
     End Property
     Public Property DocumentKey() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posDocumentKey))
+            Return (RecordStore.GetInteger(recordIndex, posDocumentKey))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posDocumentKey, Value)
+            RecordStore.SetInteger(recordIndex, posDocumentKey, Value)
         End Set
     End Property
     ''' <summary>
@@ -1178,42 +1178,42 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property StatusCode() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posStatusCode))
+            Return (RecordStore.GetShort(recordIndex, posStatusCode))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posStatusCode, Value)
+            RecordStore.SetShort(recordIndex, posStatusCode, Value)
         End Set
     End Property
     Public Property Caption() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posCaption, 21S))
+            Return (RecordStore.GetString(recordIndex, posCaption, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posCaption, Value, 21S)
+            RecordStore.SetString(recordIndex, posCaption, Value, 21S)
         End Set
     End Property
     Public Property ItemId() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posItemId))
+            Return (RecordStore.GetInteger(recordIndex, posItemId))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posItemId, Value)
+            RecordStore.SetInteger(recordIndex, posItemId, Value)
         End Set
     End Property
     Public Property Recurring() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posRecurring))
+            Return (RecordStore.GetBoolean(recordIndex, posRecurring))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posRecurring, Value)
+            RecordStore.SetBoolean(recordIndex, posRecurring, Value)
         End Set
     End Property
     Public Property Total() As Double
         Get
-            Return (RecordStore.GetDouble(CInt(recordIndex), posTotal))
+            Return (RecordStore.GetDouble(recordIndex, posTotal))
         End Get
         Set(ByVal Value As Double)
-            RecordStore.SetDouble(CInt(recordIndex), posTotal, Value)
+            RecordStore.SetDouble(recordIndex, posTotal, Value)
         End Set
     End Property
     ''' <summary>
@@ -1224,131 +1224,131 @@ Public NotInheritable Class RecordAccessor
     Public Property RateAtIndex(ByVal index As Short) As Double
         Get
             Dim rateNumber As Short = RecordStore.Clamp(1S, 20S, index)
-            Return (RecordStore.GetDouble(CInt(recordIndex), posRateBase + (rateNumber - 1S) * rateStride))
+            Return (RecordStore.GetDouble(recordIndex, posRateBase + (rateNumber - 1S) * rateStride))
         End Get
         Set(ByVal Value As Double)
             Dim rateNumber As Short = RecordStore.Clamp(1S, 20S, index)
-            RecordStore.SetDouble(CInt(recordIndex), posRateBase + (rateNumber - 1S) * rateStride, Value)
+            RecordStore.SetDouble(recordIndex, posRateBase + (rateNumber - 1S) * rateStride, Value)
         End Set
     End Property
     Public Property DiscountDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDiscountDate))
+            Return (RecordStore.GetDate(recordIndex, posDiscountDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDiscountDate, Value)
+            RecordStore.PutDate(recordIndex, posDiscountDate, Value)
         End Set
     End Property
     Public Property ShipVia() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posShipVia, 21S))
+            Return (RecordStore.GetString(recordIndex, posShipVia, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posShipVia, Value, 21S)
+            RecordStore.SetString(recordIndex, posShipVia, Value, 21S)
         End Set
     End Property
     Public Property PaymentMethod() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posPaymentMethod))
+            Return (RecordStore.GetShort(recordIndex, posPaymentMethod))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posPaymentMethod, Value)
+            RecordStore.SetShort(recordIndex, posPaymentMethod, Value)
         End Set
     End Property
     Public Property Number12() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber12))
+            Return (RecordStore.GetInteger(recordIndex, posNumber12))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber12, Value)
+            RecordStore.SetInteger(recordIndex, posNumber12, Value)
         End Set
     End Property
     Public Property ClosedDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posClosedDate))
+            Return (RecordStore.GetDate(recordIndex, posClosedDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posClosedDate, Value)
+            RecordStore.PutDate(recordIndex, posClosedDate, Value)
         End Set
     End Property
     Public Property Period() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posPeriod))
+            Return (RecordStore.GetShort(recordIndex, posPeriod))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posPeriod, Value)
+            RecordStore.SetShort(recordIndex, posPeriod, Value)
         End Set
     End Property
     Public Property Posted() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posPosted))
+            Return (RecordStore.GetBoolean(recordIndex, posPosted))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posPosted, Value)
+            RecordStore.SetBoolean(recordIndex, posPosted, Value)
         End Set
     End Property
     Public Property Printed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posPrinted))
+            Return (RecordStore.GetBoolean(recordIndex, posPrinted))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posPrinted, Value)
+            RecordStore.SetBoolean(recordIndex, posPrinted, Value)
         End Set
     End Property
     Public Property IsProcessed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posIsProcessed))
+            Return (RecordStore.GetBoolean(recordIndex, posIsProcessed))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posIsProcessed, Value)
+            RecordStore.SetBoolean(recordIndex, posIsProcessed, Value)
         End Set
     End Property
     Public Property Cleared() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posCleared))
+            Return (RecordStore.GetBoolean(recordIndex, posCleared))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posCleared, Value)
+            RecordStore.SetBoolean(recordIndex, posCleared, Value)
         End Set
     End Property
     Public Property MarkedForDeletion() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posMarkedForDeletion))
+            Return (RecordStore.GetBoolean(recordIndex, posMarkedForDeletion))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posMarkedForDeletion, Value)
+            RecordStore.SetBoolean(recordIndex, posMarkedForDeletion, Value)
         End Set
     End Property
     Public Property Salesperson() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posSalesperson, 21S))
+            Return (RecordStore.GetString(recordIndex, posSalesperson, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posSalesperson, Value, 21S)
+            RecordStore.SetString(recordIndex, posSalesperson, Value, 21S)
         End Set
     End Property
     Public Property Text37() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText37, 21S))
+            Return (RecordStore.GetString(recordIndex, posText37, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText37, Value, 21S)
+            RecordStore.SetString(recordIndex, posText37, Value, 21S)
         End Set
     End Property
     Public Property Date10() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate10))
+            Return (RecordStore.GetDate(recordIndex, posDate10))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate10, Value)
+            RecordStore.PutDate(recordIndex, posDate10, Value)
         End Set
     End Property
     Public Property Text38() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText38, 21S))
+            Return (RecordStore.GetString(recordIndex, posText38, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText38, Value, 21S)
+            RecordStore.SetString(recordIndex, posText38, Value, 21S)
         End Set
     End Property
     ''' <summary>
@@ -1357,23 +1357,23 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public ReadOnly Property ByteAt(ByVal offset As Integer) As Byte
         Get
-            Return (RecordStore.GetByte(CInt(recordIndex), CShort(offset)))
+            Return (RecordStore.GetByte(recordIndex, CShort(offset)))
         End Get
     End Property
     Public Property AccountId() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posAccountId))
+            Return (RecordStore.GetInteger(recordIndex, posAccountId))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posAccountId, Value)
+            RecordStore.SetInteger(recordIndex, posAccountId, Value)
         End Set
     End Property
     Public Property EntryKind() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posEntryKind))
+            Return (RecordStore.GetShort(recordIndex, posEntryKind))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posEntryKind, Value)
+            RecordStore.SetShort(recordIndex, posEntryKind, Value)
         End Set
     End Property
     ''' <summary>
@@ -1406,66 +1406,66 @@ Public NotInheritable Class RecordAccessor
     End Property
     Public Property SerialNumber() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posSerialNumber, 21S))
+            Return (RecordStore.GetString(recordIndex, posSerialNumber, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posSerialNumber, Value, 21S)
+            RecordStore.SetString(recordIndex, posSerialNumber, Value, 21S)
         End Set
     End Property
     Public Property Remark() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posRemark, 21S))
+            Return (RecordStore.GetString(recordIndex, posRemark, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posRemark, Value, 21S)
+            RecordStore.SetString(recordIndex, posRemark, Value, 21S)
         End Set
     End Property
     Public Property Reversed() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posReversed))
+            Return (RecordStore.GetBoolean(recordIndex, posReversed))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posReversed, Value)
+            RecordStore.SetBoolean(recordIndex, posReversed, Value)
         End Set
     End Property
     Public Property Quantity() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posQuantity))
+            Return (RecordStore.GetInteger(recordIndex, posQuantity))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posQuantity, Value)
+            RecordStore.SetInteger(recordIndex, posQuantity, Value)
         End Set
     End Property
     Public Property Text41() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText41, 9S))
+            Return (RecordStore.GetString(recordIndex, posText41, 9S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText41, Value, 9S)
+            RecordStore.SetString(recordIndex, posText41, Value, 9S)
         End Set
     End Property
     Public Property Date11() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDate11))
+            Return (RecordStore.GetDate(recordIndex, posDate11))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDate11, Value)
+            RecordStore.PutDate(recordIndex, posDate11, Value)
         End Set
     End Property
     Public Property DueDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posDueDate))
+            Return (RecordStore.GetDate(recordIndex, posDueDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posDueDate, Value)
+            RecordStore.PutDate(recordIndex, posDueDate, Value)
         End Set
     End Property
     Public Property LinkNumber() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posLinkNumber))
+            Return (RecordStore.GetInteger(recordIndex, posLinkNumber))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posLinkNumber, Value)
+            RecordStore.SetInteger(recordIndex, posLinkNumber, Value)
         End Set
     End Property
     ''' <summary>
@@ -1475,16 +1475,16 @@ Public NotInheritable Class RecordAccessor
     Public Property AddressLine1() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine1, 31S))
+                Return (RecordStore.GetString(recordIndex, posAddressLine1, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine1, 51S))
+                Return (RecordStore.GetString(recordIndex, posAddressLine1, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posAddressLine1, Value, 31S)
+                RecordStore.SetString(recordIndex, posAddressLine1, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posAddressLine1, Value, 51S)
+                RecordStore.SetString(recordIndex, posAddressLine1, Value, 51S)
             End If
         End Set
     End Property
@@ -1494,33 +1494,33 @@ Public NotInheritable Class RecordAccessor
     Public Property AddressLine2() As String
         Get
             If fileVersion < 26.0 Then
-                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine2, 31S))
+                Return (RecordStore.GetString(recordIndex, posAddressLine2, 31S))
             Else
-                Return (RecordStore.GetString(CInt(recordIndex), posAddressLine2, 51S))
+                Return (RecordStore.GetString(recordIndex, posAddressLine2, 51S))
             End If
         End Get
         Set(ByVal Value As String)
             If fileVersion < 26.0 Then
-                RecordStore.SetString(CInt(recordIndex), posAddressLine2, Value, 31S)
+                RecordStore.SetString(recordIndex, posAddressLine2, Value, 31S)
             Else
-                RecordStore.SetString(CInt(recordIndex), posAddressLine2, Value, 51S)
+                RecordStore.SetString(recordIndex, posAddressLine2, Value, 51S)
             End If
         End Set
     End Property
     Public Property City() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posCity, 21S))
+            Return (RecordStore.GetString(recordIndex, posCity, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posCity, Value, 21S)
+            RecordStore.SetString(recordIndex, posCity, Value, 21S)
         End Set
     End Property
     Public Property Country() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posCountry, 16S))
+            Return (RecordStore.GetString(recordIndex, posCountry, 16S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posCountry, Value, 16S)
+            RecordStore.SetString(recordIndex, posCountry, Value, 16S)
         End Set
     End Property
     ''' <summary>
@@ -1528,42 +1528,42 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property AddressName() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posAddressName, 40S))
+            Return (RecordStore.GetString(recordIndex, posAddressName, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posAddressName, Value, 40S)
+            RecordStore.SetString(recordIndex, posAddressName, Value, 40S)
         End Set
     End Property
     Public Property State() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posState, 3S))
+            Return (RecordStore.GetString(recordIndex, posState, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posState, Value, 3S)
+            RecordStore.SetString(recordIndex, posState, Value, 3S)
         End Set
     End Property
     Public Property PostalCode() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posPostalCode, 13S))
+            Return (RecordStore.GetString(recordIndex, posPostalCode, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posPostalCode, Value, 13S)
+            RecordStore.SetString(recordIndex, posPostalCode, Value, 13S)
         End Set
     End Property
     Public Property Text49() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText49, 21S))
+            Return (RecordStore.GetString(recordIndex, posText49, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText49, Value, 21S)
+            RecordStore.SetString(recordIndex, posText49, Value, 21S)
         End Set
     End Property
     Public Property Text50() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText50, 3S))
+            Return (RecordStore.GetString(recordIndex, posText50, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText50, Value, 3S)
+            RecordStore.SetString(recordIndex, posText50, Value, 3S)
         End Set
     End Property
     ''' <summary>
@@ -1572,106 +1572,106 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text51() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText51, 161S))
+            Return (RecordStore.GetString(recordIndex, posText51, 161S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText51, Value, 161S)
+            RecordStore.SetString(recordIndex, posText51, Value, 161S)
         End Set
     End Property
     Public Property Byte02() As Byte
         Get
-            Return (RecordStore.GetByte(CInt(recordIndex), posByte02))
+            Return (RecordStore.GetByte(recordIndex, posByte02))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), posByte02, Value)
+            RecordStore.PutByte(recordIndex, posByte02, Value)
         End Set
     End Property
     Public Property Byte03() As Byte
         Get
-            Return (RecordStore.GetByte(CInt(recordIndex), posByte03))
+            Return (RecordStore.GetByte(recordIndex, posByte03))
         End Get
         Set(ByVal Value As Byte)
-            RecordStore.PutByte(CInt(recordIndex), posByte03, Value)
+            RecordStore.PutByte(recordIndex, posByte03, Value)
         End Set
     End Property
     Public Property Number16() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber16))
+            Return (RecordStore.GetInteger(recordIndex, posNumber16))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber16, Value)
+            RecordStore.SetInteger(recordIndex, posNumber16, Value)
         End Set
     End Property
     Public Property Text52() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText52, 31S))
+            Return (RecordStore.GetString(recordIndex, posText52, 31S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText52, Value, 31S)
+            RecordStore.SetString(recordIndex, posText52, Value, 31S)
         End Set
     End Property
     Public Property Text53() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText53, 10S))
+            Return (RecordStore.GetString(recordIndex, posText53, 10S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText53, Value, 10S)
+            RecordStore.SetString(recordIndex, posText53, Value, 10S)
         End Set
     End Property
     Public Property Text54() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText54, 22S))
+            Return (RecordStore.GetString(recordIndex, posText54, 22S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText54, Value, 22S)
+            RecordStore.SetString(recordIndex, posText54, Value, 22S)
         End Set
     End Property
     Public Property Number17() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber17))
+            Return (RecordStore.GetInteger(recordIndex, posNumber17))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber17, Value)
+            RecordStore.SetInteger(recordIndex, posNumber17, Value)
         End Set
     End Property
     Public Property Text55() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText55, 34S))
+            Return (RecordStore.GetString(recordIndex, posText55, 34S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText55, Value, 34S)
+            RecordStore.SetString(recordIndex, posText55, Value, 34S)
         End Set
     End Property
     Public Property Text56() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText56, 3S))
+            Return (RecordStore.GetString(recordIndex, posText56, 3S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText56, Value, 3S)
+            RecordStore.SetString(recordIndex, posText56, Value, 3S)
         End Set
     End Property
     Public Property Text57() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText57, 65S))
+            Return (RecordStore.GetString(recordIndex, posText57, 65S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText57, Value, 65S)
+            RecordStore.SetString(recordIndex, posText57, Value, 65S)
         End Set
     End Property
     Public Property Text58() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText58, 21S))
+            Return (RecordStore.GetString(recordIndex, posText58, 21S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText58, Value, 21S)
+            RecordStore.SetString(recordIndex, posText58, Value, 21S)
         End Set
     End Property
     Public Property Comment() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posComment, 40S))
+            Return (RecordStore.GetString(recordIndex, posComment, 40S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posComment, Value, 40S)
+            RecordStore.SetString(recordIndex, posComment, Value, 40S)
         End Set
     End Property
     ''' <summary>
@@ -1682,76 +1682,76 @@ Public NotInheritable Class RecordAccessor
     ''' </summary>
     Public Property Text60() As String
         Get
-            Return (RecordStore.LongToText(RecordStore.GetValue(CInt(recordIndex), posText60)))
+            Return (RecordStore.LongToText(RecordStore.GetValue(recordIndex, posText60)))
         End Get
         Set(ByVal Value As String)
             Dim number As Long
             RecordStore.TextToLong(Value, number)
-            RecordStore.PutValue(CInt(recordIndex), posText60, number)
+            RecordStore.PutValue(recordIndex, posText60, number)
         End Set
     End Property
     Public Property TransactionDate() As Date
         Get
-            Return (RecordStore.GetDate(CInt(recordIndex), posTransactionDate))
+            Return (RecordStore.GetDate(recordIndex, posTransactionDate))
         End Get
         Set(ByVal Value As Date)
-            RecordStore.PutDate(CInt(recordIndex), posTransactionDate, Value)
+            RecordStore.PutDate(recordIndex, posTransactionDate, Value)
         End Set
     End Property
     Public Property LinkType() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posLinkType))
+            Return (RecordStore.GetShort(recordIndex, posLinkType))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posLinkType, Value)
+            RecordStore.SetShort(recordIndex, posLinkType, Value)
         End Set
     End Property
     Public Property Number18() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber18))
+            Return (RecordStore.GetInteger(recordIndex, posNumber18))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber18, Value)
+            RecordStore.SetInteger(recordIndex, posNumber18, Value)
         End Set
     End Property
     Public Property Number19() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber19))
+            Return (RecordStore.GetInteger(recordIndex, posNumber19))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber19, Value)
+            RecordStore.SetInteger(recordIndex, posNumber19, Value)
         End Set
     End Property
     Public Property Number20() As Integer
         Get
-            Return (RecordStore.GetInteger(CInt(recordIndex), posNumber20))
+            Return (RecordStore.GetInteger(recordIndex, posNumber20))
         End Get
         Set(ByVal Value As Integer)
-            RecordStore.SetInteger(CInt(recordIndex), posNumber20, Value)
+            RecordStore.SetInteger(recordIndex, posNumber20, Value)
         End Set
     End Property
     Public Property Exported() As Boolean
         Get
-            Return (RecordStore.GetBoolean(CInt(recordIndex), posExported))
+            Return (RecordStore.GetBoolean(recordIndex, posExported))
         End Get
         Set(ByVal Value As Boolean)
-            RecordStore.SetBoolean(CInt(recordIndex), posExported, Value)
+            RecordStore.SetBoolean(recordIndex, posExported, Value)
         End Set
     End Property
     Public Property Status() As Short
         Get
-            Return (RecordStore.GetShort(CInt(recordIndex), posStatus))
+            Return (RecordStore.GetShort(recordIndex, posStatus))
         End Get
         Set(ByVal Value As Short)
-            RecordStore.SetShort(CInt(recordIndex), posStatus, Value)
+            RecordStore.SetShort(recordIndex, posStatus, Value)
         End Set
     End Property
     Public Property Text61() As String
         Get
-            Return (RecordStore.GetString(CInt(recordIndex), posText61, 13S))
+            Return (RecordStore.GetString(recordIndex, posText61, 13S))
         End Get
         Set(ByVal Value As String)
-            RecordStore.SetString(CInt(recordIndex), posText61, Value, 13S)
+            RecordStore.SetString(recordIndex, posText61, Value, 13S)
         End Set
     End Property
 

@@ -128,8 +128,8 @@ Public NotInheritable Class SlotRecord
         ' Each table is 42 strides long. At level 21, valuePos 186 plus 42 times 20 gives 1026,
         ' which is amountPos, and 1026 plus 840 gives 1866, which is expiresPos.
         For i As Short = 0 To 41
-            RecordStore.PutNumber(fileNumber, CType(amountPos + (i * rateStride), Short), 0)
-            RecordStore.PutNumber(fileNumber, CType(valuePos + (i * rateStride), Short), 0)
+            RecordStore.PutNumber(fileNumber, amountPos + (i * rateStride), 0)
+            RecordStore.PutNumber(fileNumber, valuePos + (i * rateStride), 0)
         Next
 
         Return 0
@@ -154,16 +154,16 @@ Public NotInheritable Class SlotRecord
     Public Property Title() As String
         Get
             If versionLevel < 26.0 Then
-                Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyNameLn, Short), 31))
+                Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyNameLn, 31))
             Else
-                Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyNameLn, Short), 51))
+                Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyNameLn, 51))
             End If
         End Get
         Set(value As String)
             If versionLevel < 26.0 Then
-                RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyNameLn, Short), value, 31)
+                RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 31)
             Else
-                RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyNameLn, Short), value, 51)
+                RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 51)
             End If
         End Set
     End Property
@@ -175,16 +175,16 @@ Public NotInheritable Class SlotRecord
     Public Property Subtitle() As String
         Get
             If versionLevel < 26.0 Then
-                Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.LocalLoadNameLn, Short), 31))
+                Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, 31))
             Else
-                Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.LocalLoadNameLn, Short), 51))
+                Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, 51))
             End If
         End Get
         Set(value As String)
             If versionLevel < 26.0 Then
-                RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.LocalLoadNameLn, Short), value, 31)
+                RecordStore.PutString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 31)
             Else
-                RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.LocalLoadNameLn, Short), value, 51)
+                RecordStore.PutString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 51)
             End If
         End Set
     End Property
@@ -195,19 +195,19 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Owner() As String
         Get
-            Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyAddressLn, Short), 21))
+            Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyAddressLn, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyAddressLn, Short), value, 21)
+            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyAddressLn, value, 21)
         End Set
     End Property
 
     Public Property Code() As String
         Get
-            Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyCityLn, Short), 16))
+            Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyCityLn, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyCityLn, Short), value, 16)
+            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyCityLn, value, 16)
         End Set
     End Property
 
@@ -217,28 +217,28 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Label() As String
         Get
-            Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyCountryLn, Short), RecordStore.CompanyCountrySz))
+            Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyCountryLn, RecordStore.CompanyCountrySz))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyCountryLn, Short), value, RecordStore.CompanyCountrySz)
+            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyCountryLn, value, RecordStore.CompanyCountrySz)
         End Set
     End Property
 
     Public Property Suffix() As String
         Get
-            Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyStateLn, Short), 3))
+            Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyStateLn, 3))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyStateLn, Short), value, 3)
+            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyStateLn, value, 3)
         End Set
     End Property
 
     Public Property Tag() As String
         Get
-            Return (RecordStore.GetString(fileNumber, CType(titlePos + RecordStore.CompanyZipNumberLn, Short), 13))
+            Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyZipNumberLn, 13))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, CType(titlePos + RecordStore.CompanyZipNumberLn, Short), value, 13)
+            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyZipNumberLn, value, 13)
         End Set
     End Property
 
@@ -443,11 +443,11 @@ Public NotInheritable Class SlotRecord
     Public Property EntryName(ByVal itemIndex As Short) As String
         Get
             Dim i As Short = RecordStore.CoreCo_Index(1, 5, itemIndex) - 1
-            Return (RecordStore.GetString(fileNumber, CType(entryNamePos + (i * 41), Short), 41))
+            Return (RecordStore.GetString(fileNumber, entryNamePos + (i * 41), 41))
         End Get
         Set(value As String)
             Dim i As Short = RecordStore.CoreCo_Index(1, 5, itemIndex) - 1
-            RecordStore.PutString(fileNumber, CType(entryNamePos + (i * 41), Short), value, 41)
+            RecordStore.PutString(fileNumber, entryNamePos + (i * 41), value, 41)
         End Set
     End Property
 
@@ -776,11 +776,11 @@ Public NotInheritable Class SlotRecord
     Public Property Amount(ByVal rate_index As Short) As Double
         Get
             Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            Return (RecordStore.GetNumber(fileNumber, CType(amountPos + (i * rateStride), Short)))
+            Return (RecordStore.GetNumber(fileNumber, amountPos + (i * rateStride)))
         End Get
         Set(value As Double)
             Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            RecordStore.PutNumber(fileNumber, CType(amountPos + (i * rateStride), Short), value)
+            RecordStore.PutNumber(fileNumber, amountPos + (i * rateStride), value)
         End Set
     End Property
 
@@ -800,11 +800,11 @@ Public NotInheritable Class SlotRecord
     Public Property Value(ByVal rate_index As Short) As Double
         Get
             Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            Return (RecordStore.GetNumber(fileNumber, CType(valuePos + (i * rateStride), Short)))
+            Return (RecordStore.GetNumber(fileNumber, valuePos + (i * rateStride)))
         End Get
         Set(value As Double)
             Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            RecordStore.PutNumber(fileNumber, CType(valuePos + (i * rateStride), Short), value)
+            RecordStore.PutNumber(fileNumber, valuePos + (i * rateStride), value)
         End Set
     End Property
 
@@ -869,11 +869,11 @@ Public NotInheritable Class SlotRecord
     Public Property Flag(ByVal itemIndex As Short) As Byte
         Get
             Dim i As Short = RecordStore.CoreCo_Index(1, 7, itemIndex) - 1
-            Return RecordStore.GetByte(fileNumber, CType(flagPos + i, Short))
+            Return RecordStore.GetByte(fileNumber, flagPos + i)
         End Get
         Set(value As Byte)
             Dim i As Short = RecordStore.CoreCo_Index(1, 7, itemIndex) - 1
-            RecordStore.PutByte(fileNumber, CType(flagPos + i, Short), value)
+            RecordStore.PutByte(fileNumber, flagPos + i, value)
         End Set
     End Property
 

@@ -56,7 +56,7 @@
 
         If _fileNum >= 0 Then
             ' Read the version before InitializeOffsets, which branches on it.
-            _versionNum = RecordStore.Files(CInt(_fileNum)).Version
+            _versionNum = RecordStore.Files(_fileNum).Version
             InitializeOffsets()
             Return bReturnValue
         Else
@@ -67,7 +67,7 @@
 
     Public Function ClearRecord() As Short
         ' Unlike Load, does not return a True/False value, just a signal value
-        RecordStore.ClearRecord(CInt(_fileNum))
+        RecordStore.ClearRecord(_fileNum)
         Return 0
     End Function
 
@@ -79,55 +79,55 @@
 
     Public Property Start() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Start)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Start)
         End Get
         Set(value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Start, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Start, value)
         End Set
     End Property
 
     Public Property [End]() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_End)
+            Return RecordStore.GetInteger(_fileNum, _iDX_End)
         End Get
         Set(value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_End, value)
+            RecordStore.SetInteger(_fileNum, _iDX_End, value)
         End Set
     End Property
 
     Public Property [Step]() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Step)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Step)
         End Get
         Set(value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Step, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Step, value)
         End Set
     End Property
 
     Public Property Span() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Span)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Span)
         End Get
         Set(value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Span, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Span, value)
         End Set
     End Property
 
     Public Property Title() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Title, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Title, 21S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Title, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Title, value, 21S)
         End Set
     End Property
 
     Public Property Description() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Description, 40S)
+            Return RecordStore.GetString(_fileNum, _iDX_Description, 40S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Description, value, 40S)
+            RecordStore.SetString(_fileNum, _iDX_Description, value, 40S)
         End Set
     End Property
 
@@ -137,15 +137,15 @@
             ' InitializeOffsets leaves: 77 + 31 = 108 for Note in old files, 77 + 51 = 128 in new
             ' ones.
             If _versionNum < 26 Then
-                Return RecordStore.GetString(CInt(_fileNum), _iDX_Comment, 31S)
+                Return RecordStore.GetString(_fileNum, _iDX_Comment, 31S)
             End If
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Comment, 51S)
+            Return RecordStore.GetString(_fileNum, _iDX_Comment, 51S)
         End Get
         Set(value As String)
             If _versionNum < 26 Then
-                RecordStore.SetString(CInt(_fileNum), _iDX_Comment, value, 31S)
+                RecordStore.SetString(_fileNum, _iDX_Comment, value, 31S)
             Else
-                RecordStore.SetString(CInt(_fileNum), _iDX_Comment, value, 51S)
+                RecordStore.SetString(_fileNum, _iDX_Comment, value, 51S)
             End If
         End Set
     End Property
@@ -155,79 +155,79 @@
             ' Same split as Comment: 108 + 31 = 139 and 128 + 51 = 179 give Label's offset in each
             ' format.
             If _versionNum < 26 Then
-                Return RecordStore.GetString(CInt(_fileNum), _iDX_Note, 31S)
+                Return RecordStore.GetString(_fileNum, _iDX_Note, 31S)
             End If
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Note, 51S)
+            Return RecordStore.GetString(_fileNum, _iDX_Note, 51S)
         End Get
         Set(value As String)
             If _versionNum < 26 Then
-                RecordStore.SetString(CInt(_fileNum), _iDX_Note, value, 31S)
+                RecordStore.SetString(_fileNum, _iDX_Note, value, 31S)
             Else
-                RecordStore.SetString(CInt(_fileNum), _iDX_Note, value, 51S)
+                RecordStore.SetString(_fileNum, _iDX_Note, value, 51S)
             End If
         End Set
     End Property
 
     Public Property Label() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Label, 21S)
+            Return RecordStore.GetString(_fileNum, _iDX_Label, 21S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Label, value, 21S)
+            RecordStore.SetString(_fileNum, _iDX_Label, value, 21S)
         End Set
     End Property
 
     Public Property Code() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Code, 3S)
+            Return RecordStore.GetString(_fileNum, _iDX_Code, 3S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Code, value, 3S)
+            RecordStore.SetString(_fileNum, _iDX_Code, value, 3S)
         End Set
     End Property
 
     Public Property Prefix() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Prefix, 13S)
+            Return RecordStore.GetString(_fileNum, _iDX_Prefix, 13S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Prefix, value, 13S)
+            RecordStore.SetString(_fileNum, _iDX_Prefix, value, 13S)
         End Set
     End Property
 
     Public Property Suffix() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Suffix, 16S)
+            Return RecordStore.GetString(_fileNum, _iDX_Suffix, 16S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Suffix, value, 16S)
+            RecordStore.SetString(_fileNum, _iDX_Suffix, value, 16S)
         End Set
     End Property
 
     Public Property Footer() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Footer)
+            Return RecordStore.GetString(_fileNum, _iDX_Footer)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Footer, value)
+            RecordStore.SetString(_fileNum, _iDX_Footer, value)
         End Set
     End Property
 
     Public Property Header() As String
         Get
-            Return RecordStore.GetString(CInt(_fileNum), _iDX_Header, 9S)
+            Return RecordStore.GetString(_fileNum, _iDX_Header, 9S)
         End Get
         Set(value As String)
-            RecordStore.SetString(CInt(_fileNum), _iDX_Header, value, 9S)
+            RecordStore.SetString(_fileNum, _iDX_Header, value, 9S)
         End Set
     End Property
 
     Public Property Total() As Integer
         Get
-            Return RecordStore.GetInteger(CInt(_fileNum), _iDX_Total)
+            Return RecordStore.GetInteger(_fileNum, _iDX_Total)
         End Get
         Set(value As Integer)
-            RecordStore.SetInteger(CInt(_fileNum), _iDX_Total, value)
+            RecordStore.SetInteger(_fileNum, _iDX_Total, value)
         End Set
     End Property
 
