@@ -205,7 +205,7 @@ Public NotInheritable Class BtrieveRecord
             Return RecordStore.GetShort(FileNumber, nShortValue)
         End Get
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FileNumber, nShortValue, Value)
+            RecordStore.SetShort(FileNumber, nShortValue, Value)
         End Set
     End Property
 
@@ -289,9 +289,9 @@ Public NotInheritable Class BtrieveRecord
     End Property
     Public Property Memo() As String
         Get
-            ' Memo is read with GetText and no length. Its offset differs by version, and it has
+            ' Memo is read with GetString and no length. Its offset differs by version, and it has
             ' none before version 9.
-            Return RecordStore.GetText(FileNumber, nMemo)
+            Return RecordStore.GetString(FileNumber, nMemo)
         End Get
         Set(ByVal Value As String)
             RecordStore.SetString(FileNumber, nMemo, Value)
@@ -371,7 +371,7 @@ Public NotInheritable Class BtrieveRecord
             Return RecordStore.GetShort(FileNumber, nFlagsValue)
         End Get
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FileNumber, nFlagsValue, Value)
+            RecordStore.SetShort(FileNumber, nFlagsValue, Value)
 
         End Set
     End Property
@@ -486,7 +486,7 @@ Public NotInheritable Class BtrieveRecord
             Return RecordStore.GetShort(FileNumber, nShortCode)
         End Get
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FileNumber, nShortCode, Value)
+            RecordStore.SetShort(FileNumber, nShortCode, Value)
         End Set
     End Property
 
@@ -522,7 +522,7 @@ Public NotInheritable Class BtrieveRecord
             Return RecordStore.GetShort(FileNumber, nStatusCode)
         End Get
         Set(ByVal Value As Short)
-            RecordStore.PutShort(FileNumber, nStatusCode, Value)
+            RecordStore.SetShort(FileNumber, nStatusCode, Value)
         End Set
     End Property
     ''' <summary>
@@ -671,7 +671,7 @@ Public NotInheritable Class BtrieveRecord
             nTotal = 1916
             nModifiedDate = 1936
             nRate = 1940
-            ' FlagsValue and ShortValue are 2-byte fields written with PutShort: 1960, then 1962,
+            ' FlagsValue and ShortValue are 2-byte fields written with SetShort: 1960, then 1962,
             ' with Balance following at 1964.
             nFlagsValue = 1960
             nShortValue = 1962

@@ -100,7 +100,7 @@ Public Class FolderBrowserForm
             End If
         ElseIf objPaths.DialogResult = System.Windows.Forms.DialogResult.OK Then
             ' Mapped the same way as in SelectButtonProcedures.
-            strCompanyPath = RecordStore.CompanyPath
+            strCompanyPath = RecordStore.Path
             strDataDir = RecordStore.gdataDir
             strDbName = RecordStore.gDbName
             Me.Close()
@@ -434,7 +434,7 @@ Public Class FolderBrowserForm
         ' A single click fills the outputs and the path box; a double click also closes.
         SelectButtonProcedures()
         'set access file in text box
-        txtCurDir.Text = RecordStore.CompanyPath
+        txtCurDir.Text = RecordStore.Path
 
     End Sub
 
@@ -638,18 +638,18 @@ Public Class FolderBrowserForm
         slvItems = lvCompany.SelectedItems
 
         RecordStore.gdataDir = String.Empty
-        RecordStore.CompanyPath = String.Empty
+        RecordStore.Path = String.Empty
         RecordStore.gDbName = String.Empty
 
         For Each lvItem As ListViewItem In slvItems
             'Set output directory from listview info
-            RecordStore.CompanyPath = lvItem.Text()
+            RecordStore.Path = lvItem.Text()
             RecordStore.gdataDir = lvItem.SubItems.Item(1).Text
             RecordStore.gDbName = lvItem.SubItems.Item(2).Text
-            strCompanyPath = RecordStore.CompanyPath
+            strCompanyPath = RecordStore.Path
             strDataDir = RecordStore.gdataDir
             strDbName = RecordStore.gDbName
-            RecordStore.DataVersion = RecordStore.GetDataVersion(RecordStore.CompanyPath & "\" & mSageData.GetPathFileName())
+            RecordStore.DataVersion = RecordStore.GetDataVersion(RecordStore.Path & "\" & mSageData.GetPathFileName())
         Next
     End Sub
 

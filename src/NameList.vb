@@ -26,8 +26,8 @@ Module NameList
             status = dataFile.GetFirst(CShort(0), CShort(0))
             Do While status = 0
                 ' Rows whose short at offset 86 equals 16 are left out of the list.
-                If RecordStore.ReadShort(dataFile.BufferHandle(), CShort(86)) <> 16 Then
-                    name = RecordStore.ReadText(dataFile.BufferHandle(), CShort(22), CShort(64))
+                If RecordStore.GetShort(dataFile.BufferHandle(), CShort(86)) <> 16 Then
+                    name = RecordStore.GetString(dataFile.BufferHandle(), CShort(22), CShort(64))
                     ' When the prefix matches, exactly the first two characters are dropped.
                     If name.StartsWith(StringTable.GetString(1208444228)) Then
                         name = name.Substring(2)

@@ -77,7 +77,7 @@ Public NotInheritable Class RecordAccessor2
         End If
         ' The version is read only here. After choosing another record, or after the record's
         ' version changes, call this again.
-        fileVersion = RecordStore.Records(recordIndex).Version
+        fileVersion = RecordStore.Files(recordIndex).Version
         SetOffsets()
         Return True
     End Function
@@ -104,14 +104,14 @@ Public NotInheritable Class RecordAccessor2
         Get
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                Return RecordStore.PeekString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, 11)
+                Return RecordStore.GetString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, 11)
             End If
             Return String.Empty
         End Get
         Set(ByVal value As String)
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                RecordStore.PokeString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, value, 11)
+                RecordStore.SetString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineLabelOffset, value, 11)
             End If
         End Set
     End Property
@@ -124,14 +124,14 @@ Public NotInheritable Class RecordAccessor2
         Get
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                Return RecordStore.PeekInteger(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset)
+                Return RecordStore.GetInteger(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset)
             End If
             Return 0
         End Get
         Set(ByVal value As Integer)
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                RecordStore.Poke(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset, value)
+                RecordStore.SetInteger(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineIntOffset, value)
             End If
         End Set
     End Property
@@ -143,24 +143,24 @@ Public NotInheritable Class RecordAccessor2
         Get
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                Return RecordStore.PeekString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, 2)
+                Return RecordStore.GetString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, 2)
             End If
             Return String.Empty
         End Get
         Set(ByVal value As String)
             Dim slot As Short = RecordStore.Clamp(1, 5, index)
             If fileVersion >= 11 Then
-                RecordStore.PokeString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, value, 2)
+                RecordStore.SetString(recordIndex, lineBaseOffset + (slot - 1S) * lineSize + lineTextOffset, value, 2)
             End If
         End Set
     End Property
 
     Public Property SetSequence() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, sequenceOffset)
+            Return RecordStore.GetInteger(recordIndex, sequenceOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, sequenceOffset, value)
+            RecordStore.SetInteger(recordIndex, sequenceOffset, value)
         End Set
     End Property
 
@@ -171,11 +171,11 @@ Public NotInheritable Class RecordAccessor2
     Public Property SetShortValue(ByVal index As Short) As Short
         Get
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            Return RecordStore.PeekShort(recordIndex, shortArrayOffset + slot * 2S)
+            Return RecordStore.GetShort(recordIndex, shortArrayOffset + slot * 2S)
         End Get
         Set(ByVal value As Short)
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            RecordStore.PokeShort(recordIndex, shortArrayOffset + slot * 2S, value)
+            RecordStore.SetShort(recordIndex, shortArrayOffset + slot * 2S, value)
         End Set
     End Property
 
@@ -186,83 +186,83 @@ Public NotInheritable Class RecordAccessor2
     Public Property SetFlagValue(ByVal index As Short) As Boolean
         Get
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            Return RecordStore.PeekBoolean(recordIndex, flagArrayOffset + slot)
+            Return RecordStore.GetBoolean(recordIndex, flagArrayOffset + slot)
         End Get
         Set(ByVal value As Boolean)
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            RecordStore.Poke(recordIndex, flagArrayOffset + slot, value)
+            RecordStore.SetBoolean(recordIndex, flagArrayOffset + slot, value)
         End Set
     End Property
 
     Public Property SetCounter() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, counterOffset)
+            Return RecordStore.GetInteger(recordIndex, counterOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, counterOffset, value)
+            RecordStore.SetInteger(recordIndex, counterOffset, value)
         End Set
     End Property
 
     Public Property SetStatus() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, statusOffset)
+            Return RecordStore.GetShort(recordIndex, statusOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, statusOffset, value)
+            RecordStore.SetShort(recordIndex, statusOffset, value)
         End Set
     End Property
 
     Public Property SetSerial() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, serialOffset)
+            Return RecordStore.GetInteger(recordIndex, serialOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, serialOffset, value)
+            RecordStore.SetInteger(recordIndex, serialOffset, value)
         End Set
     End Property
 
     Public Property SetActive() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, activeOffset)
+            Return RecordStore.GetBoolean(recordIndex, activeOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, activeOffset, value)
+            RecordStore.SetBoolean(recordIndex, activeOffset, value)
         End Set
     End Property
 
     Public Property SetCategory() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, categoryOffset)
+            Return RecordStore.GetShort(recordIndex, categoryOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, categoryOffset, value)
+            RecordStore.SetShort(recordIndex, categoryOffset, value)
         End Set
     End Property
 
     Public Property SetCreated() As Date
         Get
-            Return RecordStore.PeekDate(recordIndex, createdOffset)
+            Return RecordStore.GetDate(recordIndex, createdOffset)
         End Get
         Set(ByVal value As Date)
-            RecordStore.Poke(recordIndex, createdOffset, value)
+            RecordStore.PutDate(recordIndex, createdOffset, value)
         End Set
     End Property
 
     Public Property SetName() As String
         Get
-            Return RecordStore.PeekString(recordIndex, nameOffset, 6)
+            Return RecordStore.GetString(recordIndex, nameOffset, 6)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, nameOffset, value, 6)
+            RecordStore.SetString(recordIndex, nameOffset, value, 6)
         End Set
     End Property
 
     Public Property SetPath() As String
         Get
-            Return RecordStore.PeekText(recordIndex, pathOffset)
+            Return RecordStore.GetString(recordIndex, pathOffset)
         End Get
         Set(ByVal value As String)
-            RecordStore.Poke(recordIndex, pathOffset, value)
+            RecordStore.SetString(recordIndex, pathOffset, value)
         End Set
     End Property
 
@@ -273,11 +273,11 @@ Public NotInheritable Class RecordAccessor2
     Public Property SetOptionFlag(ByVal index As Short) As Boolean
         Get
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            Return RecordStore.PeekBoolean(recordIndex, optionFlagArrayOffset + slot)
+            Return RecordStore.GetBoolean(recordIndex, optionFlagArrayOffset + slot)
         End Get
         Set(ByVal value As Boolean)
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            RecordStore.Poke(recordIndex, optionFlagArrayOffset + slot, value)
+            RecordStore.SetBoolean(recordIndex, optionFlagArrayOffset + slot, value)
         End Set
     End Property
 
@@ -288,101 +288,101 @@ Public NotInheritable Class RecordAccessor2
     Public Property SetTextItem(ByVal index As Short) As String
         Get
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            Return RecordStore.PeekString(recordIndex, textItemArrayOffset + slot * 6S, 6)
+            Return RecordStore.GetString(recordIndex, textItemArrayOffset + slot * 6S, 6)
         End Get
         Set(ByVal value As String)
             Dim slot As Short = RecordStore.Clamp(0, 14, index)
-            RecordStore.PokeString(recordIndex, textItemArrayOffset + slot * 6S, value, 6)
+            RecordStore.SetString(recordIndex, textItemArrayOffset + slot * 6S, value, 6)
         End Set
     End Property
 
     Public Property SetEnabled() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, enabledOffset)
+            Return RecordStore.GetBoolean(recordIndex, enabledOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, enabledOffset, value)
+            RecordStore.SetBoolean(recordIndex, enabledOffset, value)
         End Set
     End Property
 
     Public Property SetLength() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, lengthOffset)
+            Return RecordStore.GetInteger(recordIndex, lengthOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, lengthOffset, value)
+            RecordStore.SetInteger(recordIndex, lengthOffset, value)
         End Set
     End Property
 
     Public Property SetIndex() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, indexOffset)
+            Return RecordStore.GetInteger(recordIndex, indexOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, indexOffset, value)
+            RecordStore.SetInteger(recordIndex, indexOffset, value)
         End Set
     End Property
 
     Public Property SetCount() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, countOffset)
+            Return RecordStore.GetInteger(recordIndex, countOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, countOffset, value)
+            RecordStore.SetInteger(recordIndex, countOffset, value)
         End Set
     End Property
 
     Public Property SetTotal() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, totalOffset)
+            Return RecordStore.GetInteger(recordIndex, totalOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, totalOffset, value)
+            RecordStore.SetInteger(recordIndex, totalOffset, value)
         End Set
     End Property
 
     Public Property SetLimit() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, limitOffset)
+            Return RecordStore.GetInteger(recordIndex, limitOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, limitOffset, value)
+            RecordStore.SetInteger(recordIndex, limitOffset, value)
         End Set
     End Property
 
     Public Property SetType() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, typeOffset)
+            Return RecordStore.GetShort(recordIndex, typeOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, typeOffset, value)
+            RecordStore.SetShort(recordIndex, typeOffset, value)
         End Set
     End Property
 
     Public Property SetStarted() As Date
         Get
-            Return RecordStore.PeekDate(recordIndex, startedOffset)
+            Return RecordStore.GetDate(recordIndex, startedOffset)
         End Get
         Set(ByVal value As Date)
-            RecordStore.Poke(recordIndex, startedOffset, value)
+            RecordStore.PutDate(recordIndex, startedOffset, value)
         End Set
     End Property
 
     Public Property SetUpdated() As Date
         Get
-            Return RecordStore.PeekDate(recordIndex, updatedOffset)
+            Return RecordStore.GetDate(recordIndex, updatedOffset)
         End Get
         Set(ByVal value As Date)
-            RecordStore.Poke(recordIndex, updatedOffset, value)
+            RecordStore.PutDate(recordIndex, updatedOffset, value)
         End Set
     End Property
 
     Public Property SetExpires() As Date
         Get
-            Return RecordStore.PeekDate(recordIndex, expiresOffset)
+            Return RecordStore.GetDate(recordIndex, expiresOffset)
         End Get
         Set(ByVal value As Date)
-            RecordStore.Poke(recordIndex, expiresOffset, value)
+            RecordStore.PutDate(recordIndex, expiresOffset, value)
         End Set
     End Property
 
@@ -394,67 +394,67 @@ Public NotInheritable Class RecordAccessor2
     Public Property SetDateColumn(ByVal index As Short) As Date
         Get
             Dim slot As Short = RecordStore.Clamp(0, 41, index)
-            Return RecordStore.PeekDate(recordIndex, dateColumnOffset + slot * 8S + 4S)
+            Return RecordStore.GetDate(recordIndex, dateColumnOffset + slot * 8S + 4S)
         End Get
         Set(ByVal value As Date)
             Dim slot As Short = RecordStore.Clamp(0, 41, index)
-            RecordStore.Poke(recordIndex, dateColumnOffset + slot * 8S + 4S, value)
+            RecordStore.PutDate(recordIndex, dateColumnOffset + slot * 8S + 4S, value)
         End Set
     End Property
 
     Public Property SetTimeColumn(ByVal index As Short) As Date
         Get
             Dim slot As Short = RecordStore.Clamp(0, 41, index)
-            Return RecordStore.PeekDate(recordIndex, dateColumnOffset + slot * 8S)
+            Return RecordStore.GetDate(recordIndex, dateColumnOffset + slot * 8S)
         End Get
         Set(ByVal value As Date)
             Dim slot As Short = RecordStore.Clamp(0, 41, index)
-            RecordStore.Poke(recordIndex, dateColumnOffset + slot * 8S, value)
+            RecordStore.PutDate(recordIndex, dateColumnOffset + slot * 8S, value)
         End Set
     End Property
 
     Public Property SetPriority() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, priorityOffset)
+            Return RecordStore.GetShort(recordIndex, priorityOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, priorityOffset, value)
+            RecordStore.SetShort(recordIndex, priorityOffset, value)
         End Set
     End Property
 
     Public Property SetLevel() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, levelOffset)
+            Return RecordStore.GetShort(recordIndex, levelOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, levelOffset, value)
+            RecordStore.SetShort(recordIndex, levelOffset, value)
         End Set
     End Property
 
     Public Property SetTotalCount() As Integer
         Get
-            Return RecordStore.PeekInteger(recordIndex, totalCountOffset)
+            Return RecordStore.GetInteger(recordIndex, totalCountOffset)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.Poke(recordIndex, totalCountOffset, value)
+            RecordStore.SetInteger(recordIndex, totalCountOffset, value)
         End Set
     End Property
 
     Public Property SetLocked() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, lockedOffset)
+            Return RecordStore.GetBoolean(recordIndex, lockedOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, lockedOffset, value)
+            RecordStore.SetBoolean(recordIndex, lockedOffset, value)
         End Set
     End Property
 
     Public Property SetStage() As Short
         Get
-            Return RecordStore.PeekShort(recordIndex, stageOffset)
+            Return RecordStore.GetShort(recordIndex, stageOffset)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PokeShort(recordIndex, stageOffset, value)
+            RecordStore.SetShort(recordIndex, stageOffset, value)
         End Set
     End Property
 
@@ -464,7 +464,7 @@ Public NotInheritable Class RecordAccessor2
     ''' </summary>
     Public Property SetChecked() As Boolean
         Get
-            Dim stored As Short = RecordStore.PeekShort(recordIndex, checkedOffset)
+            Dim stored As Short = RecordStore.GetShort(recordIndex, checkedOffset)
             If stored = 0 Then
                 Return False
             End If
@@ -473,12 +473,12 @@ Public NotInheritable Class RecordAccessor2
         Set(ByVal value As Boolean)
             If value Then
                 If fileVersion < 14 Then
-                    RecordStore.PokeShort(recordIndex, checkedOffset, 1)
+                    RecordStore.SetShort(recordIndex, checkedOffset, 1)
                 Else
-                    RecordStore.PokeShort(recordIndex, checkedOffset, -1)
+                    RecordStore.SetShort(recordIndex, checkedOffset, -1)
                 End If
             Else
-                RecordStore.PokeShort(recordIndex, checkedOffset, 0)
+                RecordStore.SetShort(recordIndex, checkedOffset, 0)
             End If
         End Set
     End Property
@@ -489,7 +489,7 @@ Public NotInheritable Class RecordAccessor2
     ''' </summary>
     Public Property SetSelected() As Boolean
         Get
-            Dim stored As Short = RecordStore.PeekShort(recordIndex, selectedOffset)
+            Dim stored As Short = RecordStore.GetShort(recordIndex, selectedOffset)
             If stored = 0 Then
                 Return False
             End If
@@ -498,58 +498,58 @@ Public NotInheritable Class RecordAccessor2
         Set(ByVal value As Boolean)
             If value Then
                 If fileVersion < 14 Then
-                    RecordStore.PokeShort(recordIndex, selectedOffset, 1)
+                    RecordStore.SetShort(recordIndex, selectedOffset, 1)
                 Else
-                    RecordStore.PokeShort(recordIndex, selectedOffset, -1)
+                    RecordStore.SetShort(recordIndex, selectedOffset, -1)
                 End If
             Else
-                RecordStore.PokeShort(recordIndex, selectedOffset, 0)
+                RecordStore.SetShort(recordIndex, selectedOffset, 0)
             End If
         End Set
     End Property
 
     Public Property SetCode() As String
         Get
-            Return RecordStore.PeekString(recordIndex, codeOffset, 8)
+            Return RecordStore.GetString(recordIndex, codeOffset, 8)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, codeOffset, value, 8)
+            RecordStore.SetString(recordIndex, codeOffset, value, 8)
         End Set
     End Property
 
     Public Property SetVisible() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, visibleOffset)
+            Return RecordStore.GetBoolean(recordIndex, visibleOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, visibleOffset, value)
+            RecordStore.SetBoolean(recordIndex, visibleOffset, value)
         End Set
     End Property
 
     Public Property SetReadOnly() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, readOnlyOffset)
+            Return RecordStore.GetBoolean(recordIndex, readOnlyOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, readOnlyOffset, value)
+            RecordStore.SetBoolean(recordIndex, readOnlyOffset, value)
         End Set
     End Property
 
     Public Property SetHidden() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, hiddenOffset)
+            Return RecordStore.GetBoolean(recordIndex, hiddenOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, hiddenOffset, value)
+            RecordStore.SetBoolean(recordIndex, hiddenOffset, value)
         End Set
     End Property
 
     Public Property SetDeleted() As Boolean
         Get
-            Return RecordStore.PeekBoolean(recordIndex, deletedOffset)
+            Return RecordStore.GetBoolean(recordIndex, deletedOffset)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.Poke(recordIndex, deletedOffset, value)
+            RecordStore.SetBoolean(recordIndex, deletedOffset, value)
         End Set
     End Property
 
@@ -561,91 +561,91 @@ Public NotInheritable Class RecordAccessor2
     ''' </summary>
     Public Property PrimaryTitle() As String
         Get
-            Return RecordStore.PeekString(recordIndex, primaryOffset + groupTitleOffset, 31)
+            Return RecordStore.GetString(recordIndex, primaryOffset + groupTitleOffset, 31)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, primaryOffset + groupTitleOffset, value, 31)
+            RecordStore.SetString(recordIndex, primaryOffset + groupTitleOffset, value, 31)
         End Set
     End Property
 
     Public Property PrimaryCaption() As String
         Get
-            Return RecordStore.PeekString(recordIndex, primaryOffset + groupCaptionOffset, 21)
+            Return RecordStore.GetString(recordIndex, primaryOffset + groupCaptionOffset, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, primaryOffset + groupCaptionOffset, value, 21)
+            RecordStore.SetString(recordIndex, primaryOffset + groupCaptionOffset, value, 21)
         End Set
     End Property
 
     Public Property PrimaryCode() As String
         Get
-            Return RecordStore.PeekString(recordIndex, primaryOffset + groupCodeOffset, 16)
+            Return RecordStore.GetString(recordIndex, primaryOffset + groupCodeOffset, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, primaryOffset + groupCodeOffset, value, 16)
+            RecordStore.SetString(recordIndex, primaryOffset + groupCodeOffset, value, 16)
         End Set
     End Property
 
     Public Property PrimaryKey() As String
         Get
-            Return RecordStore.PeekString(recordIndex, primaryOffset + groupKeyOffset, 16)
+            Return RecordStore.GetString(recordIndex, primaryOffset + groupKeyOffset, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, primaryOffset + groupKeyOffset, value, 16)
+            RecordStore.SetString(recordIndex, primaryOffset + groupKeyOffset, value, 16)
         End Set
     End Property
 
     Public Property PrimaryRemark() As String
         Get
-            Return RecordStore.PeekString(recordIndex, primaryOffset + groupRemarkOffset, 21)
+            Return RecordStore.GetString(recordIndex, primaryOffset + groupRemarkOffset, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, primaryOffset + groupRemarkOffset, value, 21)
+            RecordStore.SetString(recordIndex, primaryOffset + groupRemarkOffset, value, 21)
         End Set
     End Property
 
     Public Property SecondaryTitle() As String
         Get
-            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupTitleOffset, 31)
+            Return RecordStore.GetString(recordIndex, secondaryOffset + groupTitleOffset, 31)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, secondaryOffset + groupTitleOffset, value, 31)
+            RecordStore.SetString(recordIndex, secondaryOffset + groupTitleOffset, value, 31)
         End Set
     End Property
 
     Public Property SecondaryCaption() As String
         Get
-            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupCaptionOffset, 21)
+            Return RecordStore.GetString(recordIndex, secondaryOffset + groupCaptionOffset, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, secondaryOffset + groupCaptionOffset, value, 21)
+            RecordStore.SetString(recordIndex, secondaryOffset + groupCaptionOffset, value, 21)
         End Set
     End Property
 
     Public Property SecondaryCode() As String
         Get
-            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupCodeOffset, 16)
+            Return RecordStore.GetString(recordIndex, secondaryOffset + groupCodeOffset, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, secondaryOffset + groupCodeOffset, value, 16)
+            RecordStore.SetString(recordIndex, secondaryOffset + groupCodeOffset, value, 16)
         End Set
     End Property
 
     Public Property SecondaryKey() As String
         Get
-            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupKeyOffset, 16)
+            Return RecordStore.GetString(recordIndex, secondaryOffset + groupKeyOffset, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, secondaryOffset + groupKeyOffset, value, 16)
+            RecordStore.SetString(recordIndex, secondaryOffset + groupKeyOffset, value, 16)
         End Set
     End Property
 
     Public Property SecondaryRemark() As String
         Get
-            Return RecordStore.PeekString(recordIndex, secondaryOffset + groupRemarkOffset, 21)
+            Return RecordStore.GetString(recordIndex, secondaryOffset + groupRemarkOffset, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PokeString(recordIndex, secondaryOffset + groupRemarkOffset, value, 21)
+            RecordStore.SetString(recordIndex, secondaryOffset + groupRemarkOffset, value, 21)
         End Set
     End Property
 

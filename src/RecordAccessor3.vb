@@ -61,7 +61,7 @@ Public NotInheritable Class RecordAccessor3
 
     ''' <summary>
     ''' Zeroes every amount this class covers: all three columns of periods 0 to 41, series and
-    ''' start entries 0 to 55, and the three group columns 0 to 14. These bounds match the MapIndex
+    ''' start entries 0 to 55, and the three group columns 0 to 14. These bounds match the Clamp
     ''' ranges of the matching properties. Always returns 0.
     ''' </summary>
     Public Function ClearRecord() As Short
@@ -151,11 +151,11 @@ Public NotInheritable Class RecordAccessor3
     ''' </summary>
     Public Property PrimaryValue(ByVal period As Short) As Double
         Get
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             Return RecordStore.GetDouble(recordIndex, (periodBaseOffset + columnCOffset) + (3S * entry) * amountWidth)
         End Get
         Set(ByVal value As Double)
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             RecordStore.SetDouble(recordIndex, (periodBaseOffset + columnCOffset) + (3S * entry) * amountWidth, value)
         End Set
     End Property
@@ -165,7 +165,7 @@ Public NotInheritable Class RecordAccessor3
     ''' </summary>
     Public Property SeriesValue(ByVal index As Short) As Double
         Get
-            Dim entry As Short = RecordStore.MapIndex(0, 55, index)
+            Dim entry As Short = RecordStore.Clamp(0, 55, index)
             If seriesOffset < 0 Then
                 Return 0
             Else
@@ -173,7 +173,7 @@ Public NotInheritable Class RecordAccessor3
             End If
         End Get
         Set(ByVal value As Double)
-            Dim entry As Short = RecordStore.MapIndex(0, 55, index)
+            Dim entry As Short = RecordStore.Clamp(0, 55, index)
             If seriesOffset >= 0 Then
                 RecordStore.SetDouble(recordIndex, seriesOffset + entry * amountWidth, value)
             End If
@@ -182,22 +182,22 @@ Public NotInheritable Class RecordAccessor3
 
     Public Property PeriodValue(ByVal period As Short) As Double
         Get
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             Return RecordStore.GetDouble(recordIndex, (periodBaseOffset + columnBOffset) + (3S * entry) * amountWidth)
         End Get
         Set(ByVal value As Double)
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             RecordStore.SetDouble(recordIndex, (periodBaseOffset + columnBOffset) + (3S * entry) * amountWidth, value)
         End Set
     End Property
 
     Public Property TotalValue(ByVal period As Short) As Double
         Get
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             Return RecordStore.GetDouble(recordIndex, (periodBaseOffset + columnAOffset) + (3S * entry) * amountWidth)
         End Get
         Set(ByVal value As Double)
-            Dim entry As Short = RecordStore.MapIndex(0, 41, period)
+            Dim entry As Short = RecordStore.Clamp(0, 41, period)
             RecordStore.SetDouble(recordIndex, (periodBaseOffset + columnAOffset) + (3S * entry) * amountWidth, value)
         End Set
     End Property
@@ -247,10 +247,10 @@ Public NotInheritable Class RecordAccessor3
 
     Public Property Text() As String
         Get
-            Return RecordStore.GetText(recordIndex, textOffset)
+            Return RecordStore.GetString(recordIndex, textOffset)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetText(recordIndex, textOffset, value)
+            RecordStore.SetString(recordIndex, textOffset, value)
         End Set
     End Property
 
@@ -261,14 +261,14 @@ Public NotInheritable Class RecordAccessor3
     Public Property HasOption(ByVal index As Short) As Boolean
         Get
             If optionFlagArrayOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 Return RecordStore.GetBoolean(recordIndex, optionFlagArrayOffset + entry)
             End If
             Return False
         End Get
         Set(ByVal value As Boolean)
             If optionFlagArrayOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 RecordStore.SetBoolean(recordIndex, optionFlagArrayOffset + entry, value)
             End If
         End Set
@@ -348,12 +348,12 @@ Public NotInheritable Class RecordAccessor3
             If groupBaseOffset < 0 Then
                 Return 0
             End If
-            Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+            Dim entry As Short = RecordStore.Clamp(0, 14, index)
             Return RecordStore.GetDouble(recordIndex, (groupBaseOffset + columnBOffset) + (3S * entry) * amountWidth)
         End Get
         Set(ByVal value As Double)
             If groupBaseOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 RecordStore.SetDouble(recordIndex, (groupBaseOffset + columnBOffset) + (3S * entry) * amountWidth, value)
             End If
         End Set
@@ -364,12 +364,12 @@ Public NotInheritable Class RecordAccessor3
             If groupBaseOffset < 0 Then
                 Return 0
             End If
-            Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+            Dim entry As Short = RecordStore.Clamp(0, 14, index)
             Return RecordStore.GetDouble(recordIndex, (groupBaseOffset + columnAOffset) + (3S * entry) * amountWidth)
         End Get
         Set(ByVal value As Double)
             If groupBaseOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 RecordStore.SetDouble(recordIndex, (groupBaseOffset + columnAOffset) + (3S * entry) * amountWidth, value)
             End If
         End Set
@@ -378,14 +378,14 @@ Public NotInheritable Class RecordAccessor3
     Public Property GroupTotal(ByVal index As Short) As Double
         Get
             If groupBaseOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 Return RecordStore.GetDouble(recordIndex, (groupBaseOffset + columnCOffset) + (3S * entry) * amountWidth)
             End If
             Return 0
         End Get
         Set(ByVal value As Double)
             If groupBaseOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 14, index)
+                Dim entry As Short = RecordStore.Clamp(0, 14, index)
                 RecordStore.SetDouble(recordIndex, (groupBaseOffset + columnCOffset) + (3S * entry) * amountWidth, value)
             End If
         End Set
@@ -406,14 +406,14 @@ Public NotInheritable Class RecordAccessor3
     Public Property StartAmount(ByVal index As Short) As Double
         Get
             If startAmountOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 55, index)
+                Dim entry As Short = RecordStore.Clamp(0, 55, index)
                 Return RecordStore.GetDouble(recordIndex, startAmountOffset + entry * amountWidth)
             End If
             Return 0
         End Get
         Set(ByVal value As Double)
             If startAmountOffset >= 0 Then
-                Dim entry As Short = RecordStore.MapIndex(0, 55, index)
+                Dim entry As Short = RecordStore.Clamp(0, 55, index)
                 RecordStore.SetDouble(recordIndex, startAmountOffset + entry * amountWidth, value)
             End If
         End Set

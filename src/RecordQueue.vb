@@ -40,7 +40,7 @@ Public NotInheritable Class RecordQueue
         ' For a negative handle, False is returned before the period and spacing are read, but the
         ' handle is still stored.
         If lsFileHandle < 0 Then Return False
-        lfPeriod = RecordStore.FormData(lsFileHandle).Period
+        lfPeriod = RecordStore.Files(lsFileHandle).Version
 
         _SetSpacingValues()
         Return True
@@ -49,11 +49,11 @@ Public NotInheritable Class RecordQueue
     Public Function FreeSpace() As Short
 
         Dim lnAmountIndex As Short
-        Call ClearSpace(lsFileHandle)
-        ' All 56 amount slots are written with zero after ClearSpace. With spacing 12 they lie at
+        Call ClearRecord(lsFileHandle)
+        ' All 56 amount slots are written with zero after ClearRecord. With spacing 12 they lie at
         ' offsets 32, 44, … up to 32+55*12=692. The function always returns 0.
         For lnAmountIndex = 0 To 55
-            Call PutSpace(lsFileHandle, lsAmountStart + lnAmountIndex * lsAmountSpacing, 0.0)
+            Call SetDouble(lsFileHandle, lsAmountStart + lnAmountIndex * lsAmountSpacing, 0.0)
         Next lnAmountIndex
 
         Return 0
@@ -61,19 +61,19 @@ Public NotInheritable Class RecordQueue
 
     Public Property Title() As String
         Get
-            Return GetSpace(lsFileHandle, lsTitleOffset)
+            Return RecordStore.GetString(lsFileHandle, lsTitleOffset)
         End Get
         Set(ByVal value As String)
-            Call PutSpace(lsFileHandle, lsTitleOffset, value)
+            Call SetString(lsFileHandle, lsTitleOffset, value)
         End Set
     End Property
 
     Public Property Note() As String
         Get
-            Return GetSpace(lsFileHandle, lsNoteOffset)
+            Return RecordStore.GetString(lsFileHandle, lsNoteOffset)
         End Get
         Set(ByVal value As String)
-            Call PutSpace(lsFileHandle, lsNoteOffset, value)
+            Call SetString(lsFileHandle, lsNoteOffset, value)
         End Set
     End Property
 
@@ -82,13 +82,13 @@ Public NotInheritable Class RecordQueue
             Dim Idx As Short
             ' Item is checked against the range 0 to 55 before the offset is computed. For
             ' example, Item 3 with spacing 20 gives 32+3*20=92.
-            Idx = ValueChecking(0, 55, Item)
-            Return GetSpaceValue(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing)
+            Idx = Clamp(0, 55, Item)
+            Return GetDouble(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing)
         End Get
         Set(value As Double)
             Dim Idx As Short
-            Idx = ValueChecking(0, 55, Item)
-            Call PutSpace(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing, value)
+            Idx = Clamp(0, 55, Item)
+            Call SetDouble(lsFileHandle, lsAmountStart + Idx * lsAmountSpacing, value)
         End Set
     End Property
 

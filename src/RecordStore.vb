@@ -7,8 +7,7 @@
 ''' Encodings: text is single-byte, NUL-padded to its slot width (16 where no width is given);
 ''' Short, Integer and Long are little-endian; an amount is a Double in the first 8 bytes of its
 ''' slot; a Boolean is one byte (1 or 0); a Date is day, month and a 2-byte year, all zero when empty.
-''' The record classes each use their own family of names; every name calls one of the core members.
-''' The module also holds the selected company (DataPath and its other names) and the last statuses.
+''' The module also holds the selected company (DataPath, and Path without the separator) and the last statuses.
 ''' </summary>
 Public Module RecordStore
 
@@ -18,24 +17,6 @@ Public Module RecordStore
     Public Class RecordBuffer
         Public Buffer As Byte()
         Public Version As Double
-
-        Public ReadOnly Property DatVersion() As Double
-            Get
-                Return Version
-            End Get
-        End Property
-
-        Public ReadOnly Property dbb_BaseVersion() As Double
-            Get
-                Return Version
-            End Get
-        End Property
-
-        Public ReadOnly Property Period() As Double
-            Get
-                Return Version
-            End Get
-        End Property
     End Class
 
     Private ReadOnly buffers As New List(Of RecordBuffer)
@@ -48,7 +29,7 @@ Public Module RecordStore
 
     ''' <summary>
     ''' The selected company's folder, ending with the folder separator so that file names can be
-    ''' joined to it directly. Path and CompanyPath are the same value.
+    ''' joined to it directly. Path is the same folder.
     ''' </summary>
     Public Property DataPath() As String
         Get
@@ -63,15 +44,6 @@ Public Module RecordStore
     End Property
 
     Public Property Path() As String
-        Get
-            Return companyFolder
-        End Get
-        Set(ByVal value As String)
-            DataPath = value
-        End Set
-    End Property
-
-    Public Property CompanyPath() As String
         Get
             Return companyFolder
         End Get
@@ -145,26 +117,6 @@ Public Module RecordStore
         Return New RecordBuffer With {.Buffer = New Byte() {}}
     End Function
 
-    Public Function Records(ByVal h As Integer) As RecordBuffer
-        Return Files(h)
-    End Function
-
-    Public Function DataObjects(ByVal h As Integer) As RecordBuffer
-        Return Files(h)
-    End Function
-
-    Public Function rDefn(ByVal h As Integer) As RecordBuffer
-        Return Files(h)
-    End Function
-
-    Public Function dbb_Base(ByVal h As Integer) As RecordBuffer
-        Return Files(h)
-    End Function
-
-    Public Function FormData(ByVal h As Integer) As RecordBuffer
-        Return Files(h)
-    End Function
-
     ''' <summary>
     ''' The bytes from offset to offset + size - 1 of the handle's buffer, or Nothing when the
     ''' field lies outside it.
@@ -187,47 +139,11 @@ Public Module RecordStore
         Array.Clear(buffer, 0, buffer.Length)
     End Sub
 
-    Public Sub ClearFields(ByVal h As Integer)
-        ClearRecord(h)
-    End Sub
-
-    Public Sub NewClear(ByVal h As Integer)
-        ClearRecord(h)
-    End Sub
-
-    Public Sub glb_GLTable(ByVal h As Integer)
-        ClearRecord(h)
-    End Sub
-
-    Public Sub CheckIndex(ByVal h As Integer)
-        ClearRecord(h)
-    End Sub
-
-    Public Sub ClearSpace(ByVal h As Integer)
-        ClearRecord(h)
-    End Sub
-
     ''' <summary>
     ''' Returns value limited to the range low to high.
     ''' </summary>
     Public Function Clamp(ByVal low As Integer, ByVal high As Integer, ByVal value As Integer) As Short
         Return CShort(Math.Min(Math.Max(value, low), high))
-    End Function
-
-    Public Function CheckRange(ByVal low As Integer, ByVal high As Integer, ByVal value As Integer) As Short
-        Return Clamp(low, high, value)
-    End Function
-
-    Public Function MapIndex(ByVal low As Integer, ByVal high As Integer, ByVal value As Integer) As Short
-        Return Clamp(low, high, value)
-    End Function
-
-    Public Function CoreCo_Index(ByVal low As Integer, ByVal high As Integer, ByVal value As Integer) As Short
-        Return Clamp(low, high, value)
-    End Function
-
-    Public Function ValueChecking(ByVal low As Integer, ByVal high As Integer, ByVal value As Integer) As Short
-        Return Clamp(low, high, value)
     End Function
 
 #End Region
@@ -264,98 +180,6 @@ Public Module RecordStore
         SetString(h, offset, value, TextWidth)
     End Sub
 
-    Public Function GetFieldString(ByVal h As Integer, ByVal offset As Integer, ByVal width As Integer) As String
-        Return GetString(h, offset, width)
-    End Function
-
-    Public Function ReadString(ByVal h As Integer, ByVal offset As Integer, ByVal width As Integer) As String
-        Return GetString(h, offset, width)
-    End Function
-
-    Public Function PeekString(ByVal h As Integer, ByVal offset As Integer, ByVal width As Integer) As String
-        Return GetString(h, offset, width)
-    End Function
-
-    Public Function GetFixedString(ByVal h As Integer, ByVal offset As Integer, ByVal width As Integer) As String
-        Return GetString(h, offset, width)
-    End Function
-
-    Public Function ReadText(ByVal h As Integer, ByVal offset As Integer, ByVal width As Integer) As String
-        Return GetString(h, offset, width)
-    End Function
-
-    Public Sub PutString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String, ByVal width As Integer)
-        SetString(h, offset, value, width)
-    End Sub
-
-    Public Sub PutFieldString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String, ByVal width As Integer)
-        SetString(h, offset, value, width)
-    End Sub
-
-    Public Sub WriteString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String, ByVal width As Integer)
-        SetString(h, offset, value, width)
-    End Sub
-
-    Public Sub PokeString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String, ByVal width As Integer)
-        SetString(h, offset, value, width)
-    End Sub
-
-    Public Sub SetFixedString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String, ByVal width As Integer)
-        SetString(h, offset, value, width)
-    End Sub
-
-    Public Function GetFieldString(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Function GetText(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Function ReadText(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Function PeekText(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Function GetMemo(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Function GetSpace(ByVal h As Integer, ByVal offset As Integer) As String
-        Return GetString(h, offset)
-    End Function
-
-    Public Sub PutString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub PutFieldString(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub SetText(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub WriteText(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub Poke(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub PutMemo(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
-    Public Sub PutSpace(ByVal h As Integer, ByVal offset As Integer, ByVal value As String)
-        SetString(h, offset, value)
-    End Sub
-
 #End Region
 
 #Region "Short"
@@ -369,42 +193,6 @@ Public Module RecordStore
     Public Sub SetShort(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
         Dim buffer As Byte() = Slot(h, offset, 2)
         If buffer IsNot Nothing Then BitConverter.GetBytes(value).CopyTo(buffer, offset)
-    End Sub
-
-    Public Function GetFieldShort(ByVal h As Integer, ByVal offset As Integer) As Short
-        Return GetShort(h, offset)
-    End Function
-
-    Public Function ReadShort(ByVal h As Integer, ByVal offset As Integer) As Short
-        Return GetShort(h, offset)
-    End Function
-
-    Public Function PeekShort(ByVal h As Integer, ByVal offset As Integer) As Short
-        Return GetShort(h, offset)
-    End Function
-
-    Public Function GetWord(ByVal h As Integer, ByVal offset As Integer) As Short
-        Return GetShort(h, offset)
-    End Function
-
-    Public Sub PutShort(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
-        SetShort(h, offset, value)
-    End Sub
-
-    Public Sub PutFieldShort(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
-        SetShort(h, offset, value)
-    End Sub
-
-    Public Sub WriteShort(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
-        SetShort(h, offset, value)
-    End Sub
-
-    Public Sub PokeShort(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
-        SetShort(h, offset, value)
-    End Sub
-
-    Public Sub PutWord(ByVal h As Integer, ByVal offset As Integer, ByVal value As Short)
-        SetShort(h, offset, value)
     End Sub
 
 #End Region
@@ -422,42 +210,6 @@ Public Module RecordStore
         If buffer IsNot Nothing Then BitConverter.GetBytes(value).CopyTo(buffer, offset)
     End Sub
 
-    Public Function GetFieldInteger(ByVal h As Integer, ByVal offset As Integer) As Integer
-        Return GetInteger(h, offset)
-    End Function
-
-    Public Function ReadInteger(ByVal h As Integer, ByVal offset As Integer) As Integer
-        Return GetInteger(h, offset)
-    End Function
-
-    Public Function PeekInteger(ByVal h As Integer, ByVal offset As Integer) As Integer
-        Return GetInteger(h, offset)
-    End Function
-
-    Public Function GetLong(ByVal h As Integer, ByVal offset As Integer) As Integer
-        Return GetInteger(h, offset)
-    End Function
-
-    Public Sub PutFieldInteger(ByVal h As Integer, ByVal offset As Integer, ByVal value As Integer)
-        SetInteger(h, offset, value)
-    End Sub
-
-    Public Sub WriteInteger(ByVal h As Integer, ByVal offset As Integer, ByVal value As Integer)
-        SetInteger(h, offset, value)
-    End Sub
-
-    Public Sub Poke(ByVal h As Integer, ByVal offset As Integer, ByVal value As Integer)
-        SetInteger(h, offset, value)
-    End Sub
-
-    Public Sub PutLong(ByVal h As Integer, ByVal offset As Integer, ByVal value As Integer)
-        SetInteger(h, offset, value)
-    End Sub
-
-    Public Sub Put(ByVal h As Integer, ByVal offset As Integer, ByVal value As Integer)
-        SetInteger(h, offset, value)
-    End Sub
-
 #End Region
 
 #Region "Long and its text form"
@@ -471,14 +223,6 @@ Public Module RecordStore
     Public Sub PutValue(ByVal h As Integer, ByVal offset As Integer, ByVal value As Long)
         Dim buffer As Byte() = Slot(h, offset, 8)
         If buffer IsNot Nothing Then BitConverter.GetBytes(value).CopyTo(buffer, offset)
-    End Sub
-
-    Public Function GetMemoSize(ByVal h As Integer, ByVal offset As Integer) As Long
-        Return GetValue(h, offset)
-    End Function
-
-    Public Sub PutMemoSize(ByVal h As Integer, ByVal offset As Integer, ByVal value As Long)
-        PutValue(h, offset, value)
     End Sub
 
     ''' <summary>
@@ -496,22 +240,6 @@ Public Module RecordStore
         If Not Long.TryParse(text, Globalization.NumberStyles.AllowLeadingSign, Globalization.CultureInfo.InvariantCulture, value) Then value = 0
     End Sub
 
-    Public Function ConvertDateField(ByVal value As Long) As String
-        Return LongToText(value)
-    End Function
-
-    Public Function GetMemo(ByVal value As Long) As String
-        Return LongToText(value)
-    End Function
-
-    Public Sub ConvertDate(ByVal text As String, ByRef value As Long)
-        TextToLong(text, value)
-    End Sub
-
-    Public Sub PutMemo(ByVal text As String, ByRef value As Long)
-        TextToLong(text, value)
-    End Sub
-
 #End Region
 
 #Region "Amount"
@@ -527,38 +255,6 @@ Public Module RecordStore
         If buffer IsNot Nothing Then BitConverter.GetBytes(value).CopyTo(buffer, offset)
     End Sub
 
-    Public Function GetFieldDouble(ByVal h As Integer, ByVal offset As Integer) As Double
-        Return GetDouble(h, offset)
-    End Function
-
-    Public Function ReadDouble(ByVal h As Integer, ByVal offset As Integer) As Double
-        Return GetDouble(h, offset)
-    End Function
-
-    Public Function GetNumber(ByVal h As Integer, ByVal offset As Integer) As Double
-        Return GetDouble(h, offset)
-    End Function
-
-    Public Function GetSpaceValue(ByVal h As Integer, ByVal offset As Integer) As Double
-        Return GetDouble(h, offset)
-    End Function
-
-    Public Sub PutFieldDouble(ByVal h As Integer, ByVal offset As Integer, ByVal value As Double)
-        SetDouble(h, offset, value)
-    End Sub
-
-    Public Sub WriteDouble(ByVal h As Integer, ByVal offset As Integer, ByVal value As Double)
-        SetDouble(h, offset, value)
-    End Sub
-
-    Public Sub PutNumber(ByVal h As Integer, ByVal offset As Integer, ByVal value As Double)
-        SetDouble(h, offset, value)
-    End Sub
-
-    Public Sub PutSpace(ByVal h As Integer, ByVal offset As Integer, ByVal value As Double)
-        SetDouble(h, offset, value)
-    End Sub
-
 #End Region
 
 #Region "Boolean"
@@ -569,46 +265,6 @@ Public Module RecordStore
 
     Public Sub SetBoolean(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
         PutByte(h, offset, If(value, CByte(1), CByte(0)))
-    End Sub
-
-    Public Function GetFieldBoolean(ByVal h As Integer, ByVal offset As Integer) As Boolean
-        Return GetBoolean(h, offset)
-    End Function
-
-    Public Function ReadBoolean(ByVal h As Integer, ByVal offset As Integer) As Boolean
-        Return GetBoolean(h, offset)
-    End Function
-
-    Public Function PeekBoolean(ByVal h As Integer, ByVal offset As Integer) As Boolean
-        Return GetBoolean(h, offset)
-    End Function
-
-    Public Function GetBIT(ByVal h As Integer, ByVal offset As Integer) As Boolean
-        Return GetBoolean(h, offset)
-    End Function
-
-    Public Function ValueIsValid(ByVal h As Integer, ByVal offset As Integer) As Boolean
-        Return GetBoolean(h, offset)
-    End Function
-
-    Public Sub PutFieldBoolean(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
-        SetBoolean(h, offset, value)
-    End Sub
-
-    Public Sub WriteBoolean(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
-        SetBoolean(h, offset, value)
-    End Sub
-
-    Public Sub Poke(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
-        SetBoolean(h, offset, value)
-    End Sub
-
-    Public Sub PutBIT(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
-        SetBoolean(h, offset, value)
-    End Sub
-
-    Public Sub PutValue(ByVal h As Integer, ByVal offset As Integer, ByVal value As Boolean)
-        SetBoolean(h, offset, value)
     End Sub
 
 #End Region
@@ -635,22 +291,6 @@ Public Module RecordStore
         BitConverter.GetBytes(CShort(value.Year)).CopyTo(buffer, offset + 2)
     End Sub
 
-    Public Function GetFieldDate(ByVal h As Integer, ByVal offset As Integer) As Date
-        Return GetDate(h, offset)
-    End Function
-
-    Public Function PeekDate(ByVal h As Integer, ByVal offset As Integer) As Date
-        Return GetDate(h, offset)
-    End Function
-
-    Public Sub PutFieldDate(ByVal h As Integer, ByVal offset As Integer, ByVal value As Date)
-        PutDate(h, offset, value)
-    End Sub
-
-    Public Sub Poke(ByVal h As Integer, ByVal offset As Integer, ByVal value As Date)
-        PutDate(h, offset, value)
-    End Sub
-
 #End Region
 
 #Region "Byte"
@@ -664,22 +304,6 @@ Public Module RecordStore
     Public Sub PutByte(ByVal h As Integer, ByVal offset As Integer, ByVal value As Byte)
         Dim buffer As Byte() = Slot(h, offset, 1)
         If buffer IsNot Nothing Then buffer(offset) = value
-    End Sub
-
-    Public Function GetFieldByte(ByVal h As Integer, ByVal offset As Integer) As Byte
-        Return GetByte(h, offset)
-    End Function
-
-    Public Function ReadByte(ByVal h As Integer, ByVal offset As Integer) As Byte
-        Return GetByte(h, offset)
-    End Function
-
-    Public Sub PutFieldByte(ByVal h As Integer, ByVal offset As Integer, ByVal value As Byte)
-        PutByte(h, offset, value)
-    End Sub
-
-    Public Sub WriteByte(ByVal h As Integer, ByVal offset As Integer, ByVal value As Byte)
-        PutByte(h, offset, value)
     End Sub
 
 #End Region

@@ -119,7 +119,7 @@ Public NotInheritable Class RecordView
         End If
         ' The version is read per record, so each Load picks the layout from the record being
         ' loaded.
-        fileVersion = RecordStore.Records(recordIndex).Version
+        fileVersion = RecordStore.Files(recordIndex).Version
         ' ApplyLayout must run after fileVersion is set, because every accessor depends on the
         ' offsets it writes.
         ApplyLayout()
@@ -132,13 +132,13 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Function Reset() As Short
         RecordStore.ClearRecord(recordIndex)
-        RecordStore.WriteDouble(recordIndex, doubleField1Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField2Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField3Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField4Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField5Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField6Offset, 0.0)
-        RecordStore.WriteDouble(recordIndex, doubleField7Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField1Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField2Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField3Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField4Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField5Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField6Offset, 0.0)
+        RecordStore.SetDouble(recordIndex, doubleField7Offset, 0.0)
         Return 0
     End Function
 
@@ -152,10 +152,10 @@ Public NotInheritable Class RecordView
 
     Public Property BooleanField1 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField1Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField1Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField1Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField1Offset, value)
         End Set
     End Property
 
@@ -168,95 +168,95 @@ Public NotInheritable Class RecordView
         Dim position As Short = RecordStore.Clamp(1, 4, index)
         ' For version 21 and slot 3: 4183 + 2 * 18 = 4219. The four slots end at 4183 + 72 = 4255,
         ' where booleanField1Offset starts.
-        Return RecordStore.ReadShort(recordIndex, CShort(entryOffset + (position - 1) * 18))
+        Return RecordStore.GetShort(recordIndex, CShort(entryOffset + (position - 1) * 18))
     End Function
 
     Public Sub SetNumber(index As Short, value As Short)
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        RecordStore.WriteShort(recordIndex, CShort(entryOffset + (position - 1) * 18), value)
+        RecordStore.SetShort(recordIndex, CShort(entryOffset + (position - 1) * 18), value)
     End Sub
 
     Public Function GetText(index As Short) As String
         Dim position As Short = RecordStore.Clamp(1, 4, index)
         ' The +2 skips the slot's number. 2 + 16 fills the 18-byte stride exactly, so a longer
         ' text length would run into the next slot.
-        Return RecordStore.ReadString(recordIndex, CShort(entryOffset + (position - 1) * 18 + 2), 16)
+        Return RecordStore.GetString(recordIndex, CShort(entryOffset + (position - 1) * 18 + 2), 16)
     End Function
 
     Public Sub SetText(index As Short, value As String)
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        RecordStore.WriteString(recordIndex, CShort(entryOffset + (position - 1) * 18 + 2), value, 16)
+        RecordStore.SetString(recordIndex, CShort(entryOffset + (position - 1) * 18 + 2), value, 16)
     End Sub
 
     Public Property IntegerField1 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField1Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField1Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField1Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField1Offset, value)
         End Set
     End Property
 
     Public Property BooleanField2 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField2Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField2Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField2Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField2Offset, value)
         End Set
     End Property
 
     Public Property IntegerField2 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField2Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField2Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField2Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField2Offset, value)
         End Set
     End Property
 
     Public Property BooleanField3 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField3Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField3Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField3Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField3Offset, value)
         End Set
     End Property
 
     Public Property BooleanField4 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField4Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField4Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField4Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField4Offset, value)
         End Set
     End Property
 
     Public Property DoubleField1 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField1Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField1Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField1Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField1Offset, value)
         End Set
     End Property
 
     Public Property IntegerField3 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField3Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField3Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField3Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField3Offset, value)
         End Set
     End Property
 
     Public Property StringField2 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField2Offset, 251)
+            Return RecordStore.GetString(recordIndex, stringField2Offset, 251)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField2Offset, value, 251)
+            RecordStore.SetString(recordIndex, stringField2Offset, value, 251)
         End Set
     End Property
 
@@ -268,95 +268,95 @@ Public NotInheritable Class RecordView
         Dim position As Short = RecordStore.Clamp(1, 5, index)
         ' For version 21 and slot 2: 5507 + 18 + 17 = 5542. Five slots take 90 bytes and end at
         ' 5597, where stringField17Offset starts.
-        Return RecordStore.ReadBoolean(recordIndex, CShort(labelOffset + (position - 1) * 18 + 17))
+        Return RecordStore.GetBoolean(recordIndex, CShort(labelOffset + (position - 1) * 18 + 17))
     End Function
 
     Public Sub SetFlag(index As Short, value As Boolean)
         Dim position As Short = RecordStore.Clamp(1, 5, index)
-        RecordStore.WriteBoolean(recordIndex, CShort(labelOffset + (position - 1) * 18 + 17), value)
+        RecordStore.SetBoolean(recordIndex, CShort(labelOffset + (position - 1) * 18 + 17), value)
     End Sub
 
     Public Function GetLabel(index As Short) As String
         Dim position As Short = RecordStore.Clamp(1, 5, index)
         ' The 17-byte length stops just before the flag byte. A longer length would overwrite the
         ' slot's flag.
-        Return RecordStore.ReadString(recordIndex, CShort(labelOffset + (position - 1) * 18), 17)
+        Return RecordStore.GetString(recordIndex, CShort(labelOffset + (position - 1) * 18), 17)
     End Function
 
     Public Sub SetLabel(index As Short, value As String)
         Dim position As Short = RecordStore.Clamp(1, 5, index)
-        RecordStore.WriteString(recordIndex, CShort(labelOffset + (position - 1) * 18), value, 17)
+        RecordStore.SetString(recordIndex, CShort(labelOffset + (position - 1) * 18), value, 17)
     End Sub
 
     Public Property StringField3 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField3Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField3Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField3Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField3Offset, value, 21)
         End Set
     End Property
 
     Public Property IntegerField4 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField4Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField4Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField4Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField4Offset, value)
         End Set
     End Property
 
     Public Property IntegerField5 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField5Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField5Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField5Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField5Offset, value)
         End Set
     End Property
 
     Public Property ShortField1 As Short
         Get
-            Return RecordStore.ReadShort(recordIndex, shortField1Offset)
+            Return RecordStore.GetShort(recordIndex, shortField1Offset)
         End Get
         Set(value As Short)
-            RecordStore.WriteShort(recordIndex, shortField1Offset, value)
+            RecordStore.SetShort(recordIndex, shortField1Offset, value)
         End Set
     End Property
 
     Public Property IntegerField6 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField6Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField6Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField6Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField6Offset, value)
         End Set
     End Property
 
     Public Property DoubleField2 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField2Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField2Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField2Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField2Offset, value)
         End Set
     End Property
 
     Public Property BooleanField5 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField5Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField5Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField5Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField5Offset, value)
         End Set
     End Property
 
     Public Property BooleanField6 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField6Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField6Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField6Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField6Offset, value)
         End Set
     End Property
 
@@ -366,12 +366,12 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Function GetCode(index As Short) As Short
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        Return RecordStore.ReadShort(recordIndex, CShort(codeOffset + (position - 1) * 2))
+        Return RecordStore.GetShort(recordIndex, CShort(codeOffset + (position - 1) * 2))
     End Function
 
     Public Sub SetCode(index As Short, value As Short)
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        RecordStore.WriteShort(recordIndex, CShort(codeOffset + (position - 1) * 2), value)
+        RecordStore.SetShort(recordIndex, CShort(codeOffset + (position - 1) * 2), value)
     End Sub
 
     ''' <summary>
@@ -380,119 +380,119 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Function GetDescription(index As Short) As String
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        Return RecordStore.ReadString(recordIndex, CShort(descriptionOffset + (position - 1) * 80), 16)
+        Return RecordStore.GetString(recordIndex, CShort(descriptionOffset + (position - 1) * 80), 16)
     End Function
 
     Public Sub SetDescription(index As Short, value As String)
         Dim position As Short = RecordStore.Clamp(1, 4, index)
-        RecordStore.WriteString(recordIndex, CShort(descriptionOffset + (position - 1) * 80), value, 16)
+        RecordStore.SetString(recordIndex, CShort(descriptionOffset + (position - 1) * 80), value, 16)
     End Sub
 
     Public Property DoubleField3 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField3Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField3Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField3Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField3Offset, value)
         End Set
     End Property
 
     Public Property StringField4 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField4Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField4Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField4Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField4Offset, value, 21)
         End Set
     End Property
 
     Public Property BooleanField7 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField7Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField7Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField7Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField7Offset, value)
         End Set
     End Property
 
     Public Property ShortField2 As Short
         Get
-            Return RecordStore.ReadShort(recordIndex, shortField2Offset)
+            Return RecordStore.GetShort(recordIndex, shortField2Offset)
         End Get
         Set(value As Short)
-            RecordStore.WriteShort(recordIndex, shortField2Offset, value)
+            RecordStore.SetShort(recordIndex, shortField2Offset, value)
         End Set
     End Property
 
     Public Property IntegerField7 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField7Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField7Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField7Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField7Offset, value)
         End Set
     End Property
 
     Public Property DoubleField4 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField4Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField4Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField4Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField4Offset, value)
         End Set
     End Property
 
     Public Property DoubleField5 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField5Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField5Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField5Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField5Offset, value)
         End Set
     End Property
 
     Public Property DoubleField6 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField6Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField6Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField6Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField6Offset, value)
         End Set
     End Property
 
     Public Property StringField5 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField5Offset, 80)
+            Return RecordStore.GetString(recordIndex, stringField5Offset, 80)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField5Offset, value, 80)
+            RecordStore.SetString(recordIndex, stringField5Offset, value, 80)
         End Set
     End Property
 
     Public Property IntegerField8 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField8Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField8Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField8Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField8Offset, value)
         End Set
     End Property
 
     Public Property StringField6 As String
         Get
-            Return RecordStore.ReadText(recordIndex, stringField6Offset)
+            Return RecordStore.GetString(recordIndex, stringField6Offset)
         End Get
         Set(value As String)
-            RecordStore.WriteText(recordIndex, stringField6Offset, value)
+            RecordStore.SetString(recordIndex, stringField6Offset, value)
         End Set
     End Property
 
     Public Property ShortField3 As Short
         Get
-            Return RecordStore.ReadShort(recordIndex, shortField3Offset)
+            Return RecordStore.GetShort(recordIndex, shortField3Offset)
         End Get
         Set(value As Short)
-            RecordStore.WriteShort(recordIndex, shortField3Offset, value)
+            RecordStore.SetShort(recordIndex, shortField3Offset, value)
         End Set
     End Property
 
@@ -509,7 +509,7 @@ Public NotInheritable Class RecordView
         Dim position As Short = RecordStore.Clamp(1, count, index)
         ' For version 21 and slot 27: 4886 + 26 * 23 + 0 = 5484. The text covers 5484 to 5504,
         ' inside the note block that ends at 4886 + 621 = 5507.
-        Return RecordStore.ReadString(recordIndex, CShort(noteOffset + (position - 1) * 23 + noteTextPosition), 21)
+        Return RecordStore.GetString(recordIndex, CShort(noteOffset + (position - 1) * 23 + noteTextPosition), 21)
     End Function
 
     Public Sub SetNote(index As Short, value As String)
@@ -518,7 +518,7 @@ Public NotInheritable Class RecordView
             count = 26
         End If
         Dim position As Short = RecordStore.Clamp(1, count, index)
-        RecordStore.WriteString(recordIndex, CShort(noteOffset + (position - 1) * 23 + noteTextPosition), value, 21)
+        RecordStore.SetString(recordIndex, CShort(noteOffset + (position - 1) * 23 + noteTextPosition), value, 21)
     End Sub
 
     Public Function GetActive(index As Short) As Boolean
@@ -529,7 +529,7 @@ Public NotInheritable Class RecordView
         Dim position As Short = RecordStore.Clamp(1, count, index)
         ' The flag sits at position 21 of the same slot, right after the 21-byte text. For slot 1
         ' in version 21 that is 4886 + 21 = 4907.
-        Return RecordStore.ReadBoolean(recordIndex, CShort(noteOffset + (position - 1) * 23 + activeFlagPosition))
+        Return RecordStore.GetBoolean(recordIndex, CShort(noteOffset + (position - 1) * 23 + activeFlagPosition))
     End Function
 
     Public Sub SetActive(index As Short, value As Boolean)
@@ -538,24 +538,24 @@ Public NotInheritable Class RecordView
             count = 26
         End If
         Dim position As Short = RecordStore.Clamp(1, count, index)
-        RecordStore.WriteBoolean(recordIndex, CShort(noteOffset + (position - 1) * 23 + activeFlagPosition), value)
+        RecordStore.SetBoolean(recordIndex, CShort(noteOffset + (position - 1) * 23 + activeFlagPosition), value)
     End Sub
 
     Public Property IntegerField9 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField9Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField9Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField9Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField9Offset, value)
         End Set
     End Property
 
     Public Property IntegerField10 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField10Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField10Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField10Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField10Offset, value)
         End Set
     End Property
 
@@ -577,127 +577,127 @@ Public NotInheritable Class RecordView
 
     Public Property IntegerField11 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField11Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField11Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField11Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField11Offset, value)
         End Set
     End Property
 
     Public Property StringField9 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField9Offset, 32)
+            Return RecordStore.GetString(recordIndex, stringField9Offset, 32)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField9Offset, value, 32)
+            RecordStore.SetString(recordIndex, stringField9Offset, value, 32)
         End Set
     End Property
 
     Public Property ByteField1 As Byte
         Get
-            Return RecordStore.ReadByte(recordIndex, byteField1Offset)
+            Return RecordStore.GetByte(recordIndex, byteField1Offset)
         End Get
         Set(value As Byte)
-            RecordStore.WriteByte(recordIndex, byteField1Offset, value)
+            RecordStore.PutByte(recordIndex, byteField1Offset, value)
         End Set
     End Property
 
     Public Property StringField10 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField10Offset, 32)
+            Return RecordStore.GetString(recordIndex, stringField10Offset, 32)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField10Offset, value, 32)
+            RecordStore.SetString(recordIndex, stringField10Offset, value, 32)
         End Set
     End Property
 
     Public Property ByteField2 As Byte
         Get
-            Return RecordStore.ReadByte(recordIndex, byteField2Offset)
+            Return RecordStore.GetByte(recordIndex, byteField2Offset)
         End Get
         Set(value As Byte)
-            RecordStore.WriteByte(recordIndex, byteField2Offset, value)
+            RecordStore.PutByte(recordIndex, byteField2Offset, value)
         End Set
     End Property
 
     Public Property ShortField4 As Short
         Get
-            Return RecordStore.ReadShort(recordIndex, shortField4Offset)
+            Return RecordStore.GetShort(recordIndex, shortField4Offset)
         End Get
         Set(value As Short)
-            RecordStore.WriteShort(recordIndex, shortField4Offset, value)
+            RecordStore.SetShort(recordIndex, shortField4Offset, value)
         End Set
     End Property
 
     Public Property StringField11 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField11Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField11Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField11Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField11Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField12 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField12Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField12Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField12Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField12Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField13 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField13Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField13Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField13Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField13Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField14 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField14Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField14Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField14Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField14Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField15 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField15Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField15Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField15Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField15Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField16 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField16Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField16Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField16Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField16Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField17 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField17Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField17Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField17Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField17Offset, value, 21)
         End Set
     End Property
 
     Public Property StringField18 As String
         Get
-            Return RecordStore.ReadString(recordIndex, stringField18Offset, 21)
+            Return RecordStore.GetString(recordIndex, stringField18Offset, 21)
         End Get
         Set(value As String)
-            RecordStore.WriteString(recordIndex, stringField18Offset, value, 21)
+            RecordStore.SetString(recordIndex, stringField18Offset, value, 21)
         End Set
     End Property
 
@@ -706,7 +706,7 @@ Public NotInheritable Class RecordView
             Dim index As Short
             Dim count As Short = 0
             For index = 1 To 5
-                If RecordStore.ReadBoolean(recordIndex, CShort(labelOffset + (index - 1) * 18 + 17)) Then
+                If RecordStore.GetBoolean(recordIndex, CShort(labelOffset + (index - 1) * 18 + 17)) Then
                     count += 1S
                 End If
             Next
@@ -720,83 +720,83 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Function GetTitle(index As Short) As String
         Dim position As Short = RecordStore.Clamp(1, 10, index)
-        Return RecordStore.ReadString(recordIndex, CShort(titleOffset + (position - 1) * 21), 21)
+        Return RecordStore.GetString(recordIndex, CShort(titleOffset + (position - 1) * 21), 21)
     End Function
 
     Public Sub SetTitle(index As Short, value As String)
         Dim position As Short = RecordStore.Clamp(1, 10, index)
-        RecordStore.WriteString(recordIndex, CShort(titleOffset + (position - 1) * 21), value, 21)
+        RecordStore.SetString(recordIndex, CShort(titleOffset + (position - 1) * 21), value, 21)
     End Sub
 
     Public Property BooleanField8 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField8Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField8Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField8Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField8Offset, value)
         End Set
     End Property
 
     Public Property BooleanField9 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField9Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField9Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField9Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField9Offset, value)
         End Set
     End Property
 
     Public Property BooleanField10 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField10Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField10Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField10Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField10Offset, value)
         End Set
     End Property
 
     Public Property BooleanField11 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField11Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField11Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField11Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField11Offset, value)
         End Set
     End Property
 
     Public Property BooleanField12 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField12Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField12Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField12Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField12Offset, value)
         End Set
     End Property
 
     Public Property BooleanField13 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField13Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField13Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField13Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField13Offset, value)
         End Set
     End Property
 
     Public Property DoubleField7 As Double
         Get
-            Return RecordStore.ReadDouble(recordIndex, doubleField7Offset)
+            Return RecordStore.GetDouble(recordIndex, doubleField7Offset)
         End Get
         Set(value As Double)
-            RecordStore.WriteDouble(recordIndex, doubleField7Offset, value)
+            RecordStore.SetDouble(recordIndex, doubleField7Offset, value)
         End Set
     End Property
 
     Public Property BooleanField14 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField14Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField14Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField14Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField14Offset, value)
         End Set
     End Property
 
@@ -808,7 +808,7 @@ Public NotInheritable Class RecordView
         Get
             ' ChrW turns the stored byte into a single character. The getter returns whatever code
             ' the setter last wrote, or whatever other byte the file holds there.
-            Return ChrW(RecordStore.ReadByte(recordIndex, booleanField14Offset)).ToString()
+            Return ChrW(RecordStore.GetByte(recordIndex, booleanField14Offset)).ToString()
         End Get
         Set(value As String)
             Dim code As Byte
@@ -819,25 +819,25 @@ Public NotInheritable Class RecordView
             Else
                 code = 78
             End If
-            RecordStore.WriteByte(recordIndex, booleanField14Offset, code)
+            RecordStore.PutByte(recordIndex, booleanField14Offset, code)
         End Set
     End Property
 
     Public Property ShortField5 As Short
         Get
-            Return RecordStore.ReadShort(recordIndex, shortField5Offset)
+            Return RecordStore.GetShort(recordIndex, shortField5Offset)
         End Get
         Set(value As Short)
-            RecordStore.WriteShort(recordIndex, shortField5Offset, value)
+            RecordStore.SetShort(recordIndex, shortField5Offset, value)
         End Set
     End Property
 
     Public Property BooleanField15 As Boolean
         Get
-            Return RecordStore.ReadBoolean(recordIndex, booleanField15Offset)
+            Return RecordStore.GetBoolean(recordIndex, booleanField15Offset)
         End Get
         Set(value As Boolean)
-            RecordStore.WriteBoolean(recordIndex, booleanField15Offset, value)
+            RecordStore.SetBoolean(recordIndex, booleanField15Offset, value)
         End Set
     End Property
 
@@ -846,7 +846,7 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Property BooleanField15Letter As String
         Get
-            Return ChrW(RecordStore.ReadByte(recordIndex, booleanField15Offset)).ToString()
+            Return ChrW(RecordStore.GetByte(recordIndex, booleanField15Offset)).ToString()
         End Get
         Set(value As String)
             Dim code As Byte
@@ -855,16 +855,16 @@ Public NotInheritable Class RecordView
             Else
                 code = 78
             End If
-            RecordStore.WriteByte(recordIndex, booleanField15Offset, code)
+            RecordStore.PutByte(recordIndex, booleanField15Offset, code)
         End Set
     End Property
 
     Public Property IntegerField12 As Integer
         Get
-            Return RecordStore.ReadInteger(recordIndex, integerField12Offset)
+            Return RecordStore.GetInteger(recordIndex, integerField12Offset)
         End Get
         Set(value As Integer)
-            RecordStore.WriteInteger(recordIndex, integerField12Offset, value)
+            RecordStore.SetInteger(recordIndex, integerField12Offset, value)
         End Set
     End Property
 
@@ -874,12 +874,12 @@ Public NotInheritable Class RecordView
     ''' </summary>
     Public Function GetKind(index As Short) As Byte
         Dim position As Short = RecordStore.Clamp(1, 20, index)
-        Return RecordStore.ReadByte(recordIndex, CShort(kindOffset + (position - 1)))
+        Return RecordStore.GetByte(recordIndex, CShort(kindOffset + (position - 1)))
     End Function
 
     Public Sub SetKind(index As Short, value As Byte)
         Dim position As Short = RecordStore.Clamp(1, 20, index)
-        RecordStore.WriteByte(recordIndex, kindOffset + (position - 1), value)
+        RecordStore.PutByte(recordIndex, kindOffset + (position - 1), value)
     End Sub
 
     Public Property StringField20 As String

@@ -267,7 +267,7 @@ Public NotInheritable Class RecordView2
         End If
 
         ' Get the version number to be used to set proper field numbers and lengths
-        Me.m_dVersion = RecordStore.DataObjects(Me.m_iFileNum).DatVersion
+        Me.m_dVersion = RecordStore.Files(Me.m_iFileNum).Version
         ' Every field position depends on m_dVersion, so the version must be read before this
         ' call. Until SetFileNumber has succeeded once, every position and the version are 0, and
         ' all accessors address position 0.
@@ -282,15 +282,15 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Function ClearFields() As Short
         ' Purpose : To clear all the fields
-        RecordStore.ClearFields(Me.m_iFileNum)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount1, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount2, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount3, 0)
+        RecordStore.ClearRecord(Me.m_iFileNum)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount1, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount2, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount3, 0)
 
         Dim index As Short = 0
         Do
             ' Groups 0 to 3 cover all four group entries. Only their real part is written here.
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iGroupBlock + index * Me.m_iGroupSize + Me.m_iGroupRealOffset, 0)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iGroupBlock + index * Me.m_iGroupSize + Me.m_iGroupRealOffset, 0)
             index = CShort(index + 1)
         Loop While (index <= 3)
         ' Lines, items and sets exist only below version 19. From version 19 their block positions
@@ -298,36 +298,36 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 19 Then
             index = 0
             Do
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iLineBlock + index * Me.m_iLineSize + Me.m_iLineAmountOffset, 0)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iLineBlock + index * Me.m_iLineSize + Me.m_iLineAmountOffset, 0)
                 index = CShort(index + 1)
             Loop While (index <= 30)
             index = 0
             Do
                 ' Items 0 to 9, matching the 1 to 10 indexes minus one used by the item accessors.
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iItemBlock + index * Me.m_iItemSize + Me.m_iItemAmountOffset, 0)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iItemBlock + index * Me.m_iItemSize + Me.m_iItemAmountOffset, 0)
                 index = CShort(index + 1)
             Loop While (index <= 9)
         End If
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount4, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount5, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount6, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount7, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount8, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount9, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount10, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount11, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount12, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount13, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount14, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount15, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount16, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount17, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount18, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount25, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount26, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount4, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount5, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount6, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount7, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount8, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount9, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount10, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount11, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount12, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount13, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount14, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount15, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount16, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount17, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount18, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount25, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount26, 0)
         index = 0
         Do
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iRateBlock + index * Me.m_iRateSize, 0)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iRateBlock + index * Me.m_iRateSize, 0)
             index = CShort(index + 1)
         Loop While (index <= 19)
         ' Sets 0 to 8. Index 0 covers set 0 through the backward step explained below.
@@ -341,31 +341,31 @@ Public NotInheritable Class RecordView2
                     ' m_iFirst* positions, because setDatFieldNums puts set 0 exactly one
                     ' m_iSetSize before m_iSetBlock. Worked example for version 16: 1403 + 12 + 0
                     ' * 12 + (0 - 1) * 974 = 441, which is m_iFirstScaled.
-                    RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
+                    RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
                     line = CShort(line + 1)
                 Loop While (line <= 30)
                 line = 0
                 Do
-                    RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
+                    RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
                     line = CShort(line + 1)
                 Loop While (line <= 9)
                 line = 0
                 Do
                     ' Third and word reals have 20 entries each, matching the 1 to 20 range in
                     ' GetScaledThirdAt and GetWordAt.
-                    RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
-                    RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
+                    RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
+                    RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + line * Me.m_iRateSize + (index - 1S) * Me.m_iSetSize, 0)
                     line = CShort(line + 1)
                 Loop While (line <= 19)
                 ' Base amount sits at offset 0 of each set, so it needs no line term.
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (index - 1S) * Me.m_iSetSize, 0)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (index - 1S) * Me.m_iSetSize, 0)
                 index = CShort(index + 1)
             Loop While (index <= 8)
         End If
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount27, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount28, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount29, 0)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount30, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount27, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount28, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount29, 0)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount30, 0)
         Return 0
     End Function ' ClearFields()
 
@@ -381,14 +381,14 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
-        Dim slot As Short = CShort(RecordStore.CheckRange(1, 20, index) - 1)
-        Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iFlagBlock + 1S + slot * Me.m_iFlagSize)
+        Dim slot As Short = CShort(RecordStore.Clamp(1, 20, index) - 1)
+        Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iFlagBlock + 1S + slot * Me.m_iFlagSize)
     End Function
 
     Public Sub SetNumberAt(ByVal index As Short, ByVal value As Integer)
         If Me.m_dVersion < 19 Then
-            Dim slot As Short = CShort(RecordStore.CheckRange(1, 20, index) - 1)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iFlagBlock + 1S + slot * Me.m_iFlagSize, value)
+            Dim slot As Short = CShort(RecordStore.Clamp(1, 20, index) - 1)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iFlagBlock + 1S + slot * Me.m_iFlagSize, value)
         End If
     End Sub
 
@@ -399,41 +399,41 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion >= 19 Then
             Return False
         End If
-        Dim slot As Short = CShort(RecordStore.CheckRange(1, 20, index) - 1)
-        Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlagBlock + slot * Me.m_iFlagSize)
+        Dim slot As Short = CShort(RecordStore.Clamp(1, 20, index) - 1)
+        Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlagBlock + slot * Me.m_iFlagSize)
     End Function
 
     Public Sub SetFlagAt(ByVal index As Short, ByVal value As Boolean)
         If Me.m_dVersion < 19 Then
-            Dim slot As Short = CShort(RecordStore.CheckRange(1, 20, index) - 1)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlagBlock + slot * Me.m_iFlagSize, value)
+            Dim slot As Short = CShort(RecordStore.Clamp(1, 20, index) - 1)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlagBlock + slot * Me.m_iFlagSize, value)
         End If
     End Sub
 
     Public Property Amount1() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount1)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount1)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount1, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount1, value)
         End Set
     End Property
 
     Public Property Amount2() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount2)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount2)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount2, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount2, value)
         End Set
     End Property
 
     Public Property Amount3() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount3)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount3)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount3, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount3, value)
         End Set
     End Property
 
@@ -444,15 +444,15 @@ Public NotInheritable Class RecordView2
     Public Property Name1() As String
         Get
             If Me.m_dVersion < 26 Then
-                Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iName1, 31)
+                Return RecordStore.GetString(Me.m_iFileNum, Me.m_iName1, 31)
             End If
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iName1, 51)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iName1, 51)
         End Get
         Set(ByVal value As String)
             If Me.m_dVersion < 26 Then
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iName1, value, 31)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iName1, value, 31)
             Else
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iName1, value, 51)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iName1, value, 51)
             End If
         End Set
     End Property
@@ -463,52 +463,52 @@ Public NotInheritable Class RecordView2
     Public Property Name2() As String
         Get
             If Me.m_dVersion < 26 Then
-                Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iName2, 31)
+                Return RecordStore.GetString(Me.m_iFileNum, Me.m_iName2, 31)
             End If
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iName2, 51)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iName2, 51)
         End Get
         Set(ByVal value As String)
             If Me.m_dVersion < 26 Then
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iName2, value, 31)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iName2, value, 31)
             Else
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iName2, value, 51)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iName2, value, 51)
             End If
         End Set
     End Property
 
     Public Property Number1() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber1)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber1)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber1, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber1, value)
         End Set
     End Property
 
     Public Property Date1() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate1)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate1)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate1, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate1, value)
         End Set
     End Property
 
     Public Property Text1() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText1, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText1, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText1, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText1, value, 21)
         End Set
     End Property
 
     Public Property Text2() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText2, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText2, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText2, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText2, value, 16)
         End Set
     End Property
 
@@ -517,75 +517,75 @@ Public NotInheritable Class RecordView2
     ''' * 41 = 388.
     ''' </summary>
     Public Function GetTextAt(ByVal index As Short) As String
-        Dim slot As Short = CShort(RecordStore.CheckRange(1, 5, index) - 1)
-        Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iTextBlock + slot * 41S, 41)
+        Dim slot As Short = CShort(RecordStore.Clamp(1, 5, index) - 1)
+        Return RecordStore.GetString(Me.m_iFileNum, Me.m_iTextBlock + slot * 41S, 41)
     End Function
 
     Public Sub SetTextAt(ByVal index As Short, ByVal value As String)
-        Dim slot As Short = CShort(RecordStore.CheckRange(1, 5, index) - 1)
-        RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iTextBlock + slot * 41S, value, 41)
+        Dim slot As Short = CShort(RecordStore.Clamp(1, 5, index) - 1)
+        RecordStore.SetString(Me.m_iFileNum, Me.m_iTextBlock + slot * 41S, value, 41)
     End Sub
 
     Public Property Date2() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate2)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate2)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate2, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate2, value)
         End Set
     End Property
 
     Public Property Date3() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate3)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate3)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate3, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate3, value)
         End Set
     End Property
 
     Public Property Date4() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate4)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate4)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate4, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate4, value)
         End Set
     End Property
 
     Public Property Flag1() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag1)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag1)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag1, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag1, value)
         End Set
     End Property
 
     Public Property Text3() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText3, 51)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText3, 51)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText3, value, 51)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText3, value, 51)
         End Set
     End Property
 
     Public Property Number2() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber2)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber2)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber2, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber2, value)
         End Set
     End Property
 
     Public Property Flag2() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag2)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag2)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag2, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag2, value)
         End Set
     End Property
 
@@ -594,13 +594,13 @@ Public NotInheritable Class RecordView2
     ''' 26, group 3 kind is at 928 + 2 * 122 + 0 = 1172.
     ''' </summary>
     Public Function GetKindAt(ByVal index As Short) As Short
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupKindOffset)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupKindOffset)
     End Function
 
     Public Sub SetKindAt(ByVal index As Short, ByVal value As Short)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupKindOffset, value)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        RecordStore.SetShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupKindOffset, value)
     End Sub
 
     ''' <summary>
@@ -609,8 +609,8 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Function GetIntAt(ByVal index As Short) As Integer
         If Me.m_dVersion >= 11 Then
-            Dim group As Short = RecordStore.CheckRange(1, 4, index)
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupIntOffset)
+            Dim group As Short = RecordStore.Clamp(1, 4, index)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupIntOffset)
         End If
         Return 0
     End Function
@@ -620,8 +620,8 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Sub SetIntAt(ByVal index As Short, ByVal value As Integer)
         If Me.m_dVersion >= 11 Then
-            Dim group As Short = RecordStore.CheckRange(1, 4, index)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupIntOffset, value)
+            Dim group As Short = RecordStore.Clamp(1, 4, index)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupIntOffset, value)
         End If
     End Sub
 
@@ -630,43 +630,43 @@ Public NotInheritable Class RecordView2
     ''' 1270.
     ''' </summary>
     Public Function GetRealAt(ByVal index As Short) As Double
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupRealOffset)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupRealOffset)
     End Function
 
     Public Sub SetRealAt(ByVal index As Short, ByVal value As Double)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupRealOffset, value)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        RecordStore.SetDouble(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupRealOffset, value)
     End Sub
 
     Public Function GetTextAtAlt(ByVal index As Short) As String
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupTextOffset)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        Return RecordStore.GetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupTextOffset)
     End Function
 
     Public Sub SetTextAtAlt(ByVal index As Short, ByVal value As String)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupTextOffset, value)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        RecordStore.SetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupTextOffset, value)
     End Sub
 
     Public Function GetModeAt(ByVal index As Short) As Short
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupModeOffset)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupModeOffset)
     End Function
 
     Public Sub SetModeAt(ByVal index As Short, ByVal value As Short)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupModeOffset, value)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        RecordStore.SetShort(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupModeOffset, value)
     End Sub
 
     Public Function GetDateAt(ByVal index As Short) As Date
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupDateOffset)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupDateOffset)
     End Function
 
     Public Sub SetDateAt(ByVal index As Short, ByVal value As Date)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
-        RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupDateOffset, value)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
+        RecordStore.PutDate(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupDateOffset, value)
     End Sub
 
     ''' <summary>
@@ -674,19 +674,19 @@ Public NotInheritable Class RecordView2
     ''' and note offsets: 2 to 20 and 2 to 51.
     ''' </summary>
     Public Function GetCodeAt(ByVal index As Short) As String
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
         If Me.m_dVersion < 26 Then
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, 18)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, 18)
         End If
-        Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, 49)
+        Return RecordStore.GetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, 49)
     End Function
 
     Public Sub SetCodeAt(ByVal index As Short, ByVal value As String)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
         If Me.m_dVersion < 26 Then
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, value, 18)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, value, 18)
         Else
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, value, 49)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupCodeOffset, value, 49)
         End If
     End Sub
 
@@ -695,28 +695,28 @@ Public NotInheritable Class RecordView2
     ''' and mode offsets: 20 to 30 and 51 to 76.
     ''' </summary>
     Public Function GetNoteAt(ByVal index As Short) As String
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
         If Me.m_dVersion < 26 Then
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, 10)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, 10)
         End If
-        Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, 25)
+        Return RecordStore.GetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, 25)
     End Function
 
     Public Sub SetNoteAt(ByVal index As Short, ByVal value As String)
-        Dim group As Short = RecordStore.CheckRange(1, 4, index)
+        Dim group As Short = RecordStore.Clamp(1, 4, index)
         If Me.m_dVersion < 26 Then
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, value, 10)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, value, 10)
         Else
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, value, 25)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iGroupBlock + (group - 1S) * Me.m_iGroupSize + Me.m_iGroupNoteOffset, value, 25)
         End If
     End Sub
 
     Public Property Text4() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText4, 51)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText4, 51)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText4, value, 51)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText4, value, 51)
         End Set
     End Property
 
@@ -728,37 +728,37 @@ Public NotInheritable Class RecordView2
         ' The accepted line indexes are 1 to 30 below version 14 and 0 to 30 from 14. The line
         ' number multiplies m_iLineSize directly, with no minus one.
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
-        Dim part As Short = CShort(RecordStore.CheckRange(1, 6, subIndex) - 1)
-        Return RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + part + Me.m_iLineChoiceOffset)
+        Dim part As Short = CShort(RecordStore.Clamp(1, 6, subIndex) - 1)
+        Return RecordStore.GetByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + part + Me.m_iLineChoiceOffset)
     End Function
 
     Public Sub SetChoiceAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Byte)
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
-            Dim part As Short = CShort(RecordStore.CheckRange(1, 6, subIndex) - 1)
-            RecordStore.PutFieldByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + part + Me.m_iLineChoiceOffset, value)
+            Dim part As Short = CShort(RecordStore.Clamp(1, 6, subIndex) - 1)
+            RecordStore.PutByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + part + Me.m_iLineChoiceOffset, value)
         End If
     End Sub
 
     Public Function GetAmountAt(ByVal index As Short) As Double
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
         ' The toggle byte decides what the line slot holds. A value of 0 means an amount, and 1
         ' means a label (see GetLabelAt). For any other toggle value this returns 0.
-        If RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 0 Then
+        If RecordStore.GetByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 0 Then
             ' From version 19 the result is 0 whatever the toggle byte holds.
             If Me.m_dVersion >= 19 Then
                 Return 0
@@ -766,11 +766,11 @@ Public NotInheritable Class RecordView2
             ' From version 13 the amount has its own 12-byte field after the label. For example,
             ' in version 16 it sits at offset 37 on a 61-byte line.
             If Me.m_dVersion >= 13 Then
-                Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineAmountOffset)
+                Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineAmountOffset)
             End If
             ' Before version 13 a line has no separate amount field, so the amount is stored in
             ' the bytes that otherwise hold the label.
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset)
         End If
         Return 0
     End Function
@@ -779,16 +779,16 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
             ' This write does not check the toggle byte, unlike SetLabelAt. Below version 13 it
             ' writes into the bytes that GetLabelAt reads as text.
             If Me.m_dVersion >= 13 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineAmountOffset, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineAmountOffset, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, value)
             End If
         End If
     End Sub
@@ -803,11 +803,11 @@ Public NotInheritable Class RecordView2
         End If
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
-        If RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 1 Then
+        If RecordStore.GetByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 1 Then
             Dim textSize As Short = 0
             ' The label width matches the line layout: 31 bytes from version 16 (offsets 6 to 37),
             ' 16 bytes before it (6 to 22, or 18 to 34 below 11).
@@ -816,7 +816,7 @@ Public NotInheritable Class RecordView2
             Else
                 textSize = 16
             End If
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, textSize)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, textSize)
         End If
         Return String.Empty
     End Function
@@ -825,9 +825,9 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
             Dim textSize As Short = 0
             If Me.m_dVersion >= 16 Then
@@ -838,8 +838,8 @@ Public NotInheritable Class RecordView2
             ' The label is written only when the toggle byte is 1. Before version 13 a line with
             ' toggle 0 keeps its amount in these same bytes, so writing a label there would
             ' replace the amount.
-            If RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 1 Then
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, value, textSize)
+            If RecordStore.GetByte(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset) = 1 Then
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineLabelOffset, value, textSize)
             End If
         End If
     End Sub
@@ -850,22 +850,22 @@ Public NotInheritable Class RecordView2
         End If
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
-        Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset)
+        Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset)
     End Function
 
     Public Sub SetToggleAt(ByVal index As Short, ByVal value As Boolean)
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineToggleOffset, value)
         End If
     End Sub
 
@@ -879,12 +879,12 @@ Public NotInheritable Class RecordView2
         End If
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
         If Me.m_dVersion >= 11 Then
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineCountOffset)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineCountOffset)
         End If
         Return 0
     End Function
@@ -893,12 +893,12 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
             If Me.m_dVersion >= 11 Then
-                RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineCountOffset, value)
+                RecordStore.SetInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineCountOffset, value)
             End If
         End If
     End Sub
@@ -913,12 +913,12 @@ Public NotInheritable Class RecordView2
         End If
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
         If Me.m_dVersion >= 11 Then
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineTotalOffset)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineTotalOffset)
         End If
         Return 0
     End Function
@@ -927,12 +927,12 @@ Public NotInheritable Class RecordView2
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
             If Me.m_dVersion >= 11 Then
-                RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineTotalOffset, value)
+                RecordStore.SetInteger(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineTotalOffset, value)
             End If
         End If
     End Sub
@@ -946,112 +946,112 @@ Public NotInheritable Class RecordView2
         End If
         Dim line As Short = 0
         If Me.m_dVersion < 14 Then
-            line = RecordStore.CheckRange(1, 30, index)
+            line = RecordStore.Clamp(1, 30, index)
         Else
-            line = RecordStore.CheckRange(0, 30, index)
+            line = RecordStore.Clamp(0, 30, index)
         End If
-        Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset)
+        Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset)
     End Function
 
     Public Sub SetOptionAt(ByVal index As Short, ByVal value As Boolean)
         If Me.m_dVersion < 19 Then
             Dim line As Short = 0
             If Me.m_dVersion < 14 Then
-                line = RecordStore.CheckRange(1, 30, index)
+                line = RecordStore.Clamp(1, 30, index)
             Else
-                line = RecordStore.CheckRange(0, 30, index)
+                line = RecordStore.Clamp(0, 30, index)
             End If
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iLineBlock + line * Me.m_iLineSize + Me.m_iLineOptionOffset, value)
         End If
     End Sub
 
     Public Property Text5() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText5, 65)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText5, 65)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText5, value, 65)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText5, value, 65)
         End Set
     End Property
 
     Public Property Text6() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText6, 65)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText6, 65)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText6, value, 65)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText6, value, 65)
         End Set
     End Property
 
     Public Property Text7() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText7, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText7, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText7, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText7, value, 16)
         End Set
     End Property
 
     Public Property Text8() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText8, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText8, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText8, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText8, value, 21)
         End Set
     End Property
 
     Public Property Text9() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText9, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText9, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText9, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText9, value, 21)
         End Set
     End Property
 
     Public Property Text10() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText10, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText10, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText10, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText10, value, 16)
         End Set
     End Property
 
     Public Property Text11() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText11, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText11, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText11, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText11, value, 21)
         End Set
     End Property
 
     Public Property Text12() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText12, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText12, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText12, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText12, value, 16)
         End Set
     End Property
 
     Public Property Text13() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText13, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText13, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText13, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText13, value, 21)
         End Set
     End Property
 
     Public Property Text14() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText14, 2)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText14, 2)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText14, value, 2)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText14, value, 2)
         End Set
     End Property
 
@@ -1060,37 +1060,37 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Property Text15() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText15, Me.m_iText15Length)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText15, Me.m_iText15Length)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText15, value, Me.m_iText15Length)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText15, value, Me.m_iText15Length)
         End Set
     End Property
 
     Public Property Text16() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText16, 5)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText16, 5)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText16, value, 5)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText16, value, 5)
         End Set
     End Property
 
     Public Property Text17() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText17, 9)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText17, 9)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText17, value, 9)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText17, value, 9)
         End Set
     End Property
 
     Public Property Code1() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode1)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode1)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode1, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode1, value)
         End Set
     End Property
 
@@ -1103,17 +1103,17 @@ Public NotInheritable Class RecordView2
             Return 0
         End If
         Dim item As Short = 0
-        item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
-        Dim part As Short = CShort(RecordStore.CheckRange(1, 6, subIndex) - 1)
-        Return RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + part + Me.m_iItemChoiceOffset)
+        item = CShort(RecordStore.Clamp(1, 10, index) - 1)
+        Dim part As Short = CShort(RecordStore.Clamp(1, 6, subIndex) - 1)
+        Return RecordStore.GetByte(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + part + Me.m_iItemChoiceOffset)
     End Function
 
     Public Sub SetPairChoiceAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Byte)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
-            Dim part As Short = CShort(RecordStore.CheckRange(1, 6, subIndex) - 1)
-            RecordStore.PutFieldByte(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + part + Me.m_iItemChoiceOffset, value)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
+            Dim part As Short = CShort(RecordStore.Clamp(1, 6, subIndex) - 1)
+            RecordStore.PutByte(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + part + Me.m_iItemChoiceOffset, value)
         End If
     End Sub
 
@@ -1126,27 +1126,27 @@ Public NotInheritable Class RecordView2
             Return String.Empty
         End If
         Dim item As Short = 0
-        item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+        item = CShort(RecordStore.Clamp(1, 10, index) - 1)
         Dim textSize As Short
         If Me.m_dVersion >= 16 Then
             textSize = 31
         Else
             textSize = 16
         End If
-        Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemRemarkOffset, textSize)
+        Return RecordStore.GetString(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemRemarkOffset, textSize)
     End Function
 
     Public Sub SetRemarkAt(ByVal index As Short, ByVal value As String)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
             Dim textSize As Short = 0
             If Me.m_dVersion >= 16 Then
                 textSize = 31
             Else
                 textSize = 16
             End If
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemRemarkOffset, value, textSize)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemRemarkOffset, value, textSize)
         End If
     End Sub
 
@@ -1156,22 +1156,22 @@ Public NotInheritable Class RecordView2
         End If
         Dim item As Short = 0
         If Me.m_dVersion < 14 Then
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
         Else
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
         End If
-        Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset)
+        Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset)
     End Function
 
     Public Sub SetMarkAt(ByVal index As Short, ByVal value As Boolean)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
             If Me.m_dVersion < 14 Then
-                item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+                item = CShort(RecordStore.Clamp(1, 10, index) - 1)
             Else
-                item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+                item = CShort(RecordStore.Clamp(1, 10, index) - 1)
             End If
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemMarkOffset, value)
         End If
     End Sub
 
@@ -1183,9 +1183,9 @@ Public NotInheritable Class RecordView2
             Return 0
         End If
         Dim item As Short = 0
-        item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+        item = CShort(RecordStore.Clamp(1, 10, index) - 1)
         If Me.m_dVersion >= 11 Then
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSerialOffset)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSerialOffset)
         End If
         Return 0
     End Function
@@ -1193,9 +1193,9 @@ Public NotInheritable Class RecordView2
     Public Sub SetSerialAt(ByVal index As Short, ByVal value As Integer)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
             If Me.m_dVersion >= 11 Then
-                RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSerialOffset, value)
+                RecordStore.SetInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSerialOffset, value)
             End If
         End If
     End Sub
@@ -1208,9 +1208,9 @@ Public NotInheritable Class RecordView2
             Return 0
         End If
         Dim item As Short = 0
-        item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+        item = CShort(RecordStore.Clamp(1, 10, index) - 1)
         If Me.m_dVersion >= 11 Then
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSequenceOffset)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSequenceOffset)
         End If
         Return 0
     End Function
@@ -1218,9 +1218,9 @@ Public NotInheritable Class RecordView2
     Public Sub SetSequenceAt(ByVal index As Short, ByVal value As Integer)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
             If Me.m_dVersion >= 11 Then
-                RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSequenceOffset, value)
+                RecordStore.SetInteger(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemSequenceOffset, value)
             End If
         End If
     End Sub
@@ -1233,312 +1233,312 @@ Public NotInheritable Class RecordView2
             Return False
         End If
         Dim item As Short = 0
-        item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
-        Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemCheckedOffset)
+        item = CShort(RecordStore.Clamp(1, 10, index) - 1)
+        Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemCheckedOffset)
     End Function
 
     Public Sub SetCheckedAt(ByVal index As Short, ByVal value As Boolean)
         If Me.m_dVersion < 19 Then
             Dim item As Short = 0
-            item = CShort(RecordStore.CheckRange(1, 10, index) - 1)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemCheckedOffset, value)
+            item = CShort(RecordStore.Clamp(1, 10, index) - 1)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iItemBlock + item * Me.m_iItemSize + Me.m_iItemCheckedOffset, value)
         End If
     End Sub
 
     Public Property Code2() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode2)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode2)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode2, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode2, value)
         End Set
     End Property
 
     Public Property Text18() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText18, 10)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText18, 10)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText18, value, 10)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText18, value, 10)
         End Set
     End Property
 
     Public Property Text19() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText19, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText19, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText19, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText19, value, 21)
         End Set
     End Property
 
     Public Property Text20() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText20, 8)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText20, 8)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText20, value, 8)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText20, value, 8)
         End Set
     End Property
 
     Public Property Text21() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText21, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText21, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText21, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText21, value, 16)
         End Set
     End Property
 
     Public Property Text22() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText22, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText22, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText22, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText22, value, 16)
         End Set
     End Property
 
     Public Property Text23() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText23, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText23, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText23, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText23, value, 16)
         End Set
     End Property
 
     Public Property Amount4() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount4)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount4)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount4, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount4, value)
         End Set
     End Property
 
     Public Property Amount5() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount5)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount5)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount5, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount5, value)
         End Set
     End Property
 
     Public Property Amount6() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount6)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount6)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount6, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount6, value)
         End Set
     End Property
 
     Public Property Amount7() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount7)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount7)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount7, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount7, value)
         End Set
     End Property
 
     Public Property Amount8() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount8)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount8)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount8, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount8, value)
         End Set
     End Property
 
     Public Property Amount9() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount9)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount9)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount9, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount9, value)
         End Set
     End Property
 
     Public Property Amount10() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount10)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount10)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount10, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount10, value)
         End Set
     End Property
 
     Public Property Amount11() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount11)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount11)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount11, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount11, value)
         End Set
     End Property
 
     Public Property Amount12() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount12)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount12)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount12, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount12, value)
         End Set
     End Property
 
     Public Property Amount13() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount13)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount13)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount13, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount13, value)
         End Set
     End Property
 
     Public Property Amount14() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount14)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount14)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount14, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount14, value)
         End Set
     End Property
 
     Public Property Amount15() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount15)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount15)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount15, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount15, value)
         End Set
     End Property
 
     Public Property Amount16() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount16)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount16)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount16, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount16, value)
         End Set
     End Property
 
     Public Property Amount17() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount17)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount17)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount17, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount17, value)
         End Set
     End Property
 
     Public Property Amount18() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount18)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount18)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount18, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount18, value)
         End Set
     End Property
 
     Public Property Amount19() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount19)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount19)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount19, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount19, value)
         End Set
     End Property
 
     Public Property Amount20() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount20)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount20)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount20, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount20, value)
         End Set
     End Property
 
     Public Property Amount21() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount21)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount21)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount21, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount21, value)
         End Set
     End Property
 
     Public Property Number3() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber3)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber3)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber3, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber3, value)
         End Set
     End Property
 
     Public Property Number4() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber4)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber4)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber4, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber4, value)
         End Set
     End Property
 
     Public Property Code3() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode3)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode3)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode3, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode3, value)
         End Set
     End Property
 
     Public Property Amount22() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount22)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount22)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount22, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount22, value)
         End Set
     End Property
 
     Public Property Amount23() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount23)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount23)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount23, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount23, value)
         End Set
     End Property
 
     Public Property Amount24() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount24)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount24)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount24, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount24, value)
         End Set
     End Property
 
     Public Property Flag3() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag3)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag3)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag3, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag3, value)
         End Set
     End Property
 
     Public Property Code4() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode4)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode4)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode4, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode4, value)
         End Set
     End Property
 
@@ -1588,226 +1588,226 @@ Public NotInheritable Class RecordView2
 
     Public Property Code5() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode5)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode5)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode5, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode5, value)
         End Set
     End Property
 
     Public Property Text24() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText24)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText24)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText24, value)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText24, value)
         End Set
     End Property
 
     Public Property Amount25() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount25)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount25)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount25, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount25, value)
         End Set
     End Property
 
     Public Property Amount26() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount26)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount26)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount26, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount26, value)
         End Set
     End Property
 
     Public Property Date5() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate5)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate5)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate5, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate5, value)
         End Set
     End Property
 
     Public Property Code6() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode6)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode6)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode6, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode6, value)
         End Set
     End Property
 
     Public Property Flag4() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag4)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag4)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag4, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag4, value)
         End Set
     End Property
 
     Public Property Number5() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber5)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber5)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber5, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber5, value)
         End Set
     End Property
 
     Public Property Flag5() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag5)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag5)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag5, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag5, value)
         End Set
     End Property
 
     Public Property Flag6() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag6)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag6)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag6, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag6, value)
         End Set
     End Property
 
     Public Property Flag7() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag7)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag7)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag7, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag7, value)
         End Set
     End Property
 
     Public Property Text25() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText25, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText25, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText25, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText25, value, 21)
         End Set
     End Property
 
     Public Property Text26() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText26, 41)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText26, 41)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText26, value, 41)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText26, value, 41)
         End Set
     End Property
 
     Public Property Date6() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate6)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate6)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate6, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate6, value)
         End Set
     End Property
 
     Public Property Number6() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber6)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber6)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber6, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber6, value)
         End Set
     End Property
 
     Public Property Date7() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate7)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate7)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate7, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate7, value)
         End Set
     End Property
 
     Public Property Code7() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode7)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode7)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode7, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode7, value)
         End Set
     End Property
 
     Public Property Number7() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber7)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber7)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber7, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber7, value)
         End Set
     End Property
 
     Public Property Code8() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode8)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode8)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode8, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode8, value)
         End Set
     End Property
 
     Public Property Text27() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText27, 51)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText27, 51)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText27, value, 51)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText27, value, 51)
         End Set
     End Property
 
     Public Property Code9() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode9)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode9)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode9, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode9, value)
         End Set
     End Property
 
     Public Property Text28() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText15, Me.m_iText15Length)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText15, Me.m_iText15Length)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText15, value, Me.m_iText15Length)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText15, value, Me.m_iText15Length)
         End Set
     End Property
 
     Public Property Date8() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate8)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate8)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate8, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate8, value)
         End Set
     End Property
 
     Public Property Text29() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText29, 16)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText29, 16)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText29, value, 16)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText29, value, 16)
         End Set
     End Property
 
     Public Property Choice1() As Byte
         Get
-            Return RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iChoice1)
+            Return RecordStore.GetByte(Me.m_iFileNum, Me.m_iChoice1)
         End Get
         Set(ByVal value As Byte)
-            RecordStore.PutFieldByte(Me.m_iFileNum, Me.m_iChoice1, value)
+            RecordStore.PutByte(Me.m_iFileNum, Me.m_iChoice1, value)
         End Set
     End Property
 
@@ -1835,10 +1835,10 @@ Public NotInheritable Class RecordView2
 
     Public Property Code10() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode10)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode10)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode10, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode10, value)
         End Set
     End Property
 
@@ -1869,42 +1869,42 @@ Public NotInheritable Class RecordView2
     ''' Index 20 in version 16 reads at 11791 + 19 * 12 = 12019.
     ''' </summary>
     Public Function GetRateAt(ByVal index As Short) As Double
-        Dim rate As Short = RecordStore.CheckRange(1, 20, index)
+        Dim rate As Short = RecordStore.Clamp(1, 20, index)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iRateBlock + (rate - 1S) * Me.m_iRateSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iRateBlock + (rate - 1S) * Me.m_iRateSize)
     End Function
 
     Public Sub SetRateAt(ByVal index As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
-            Dim rate As Short = RecordStore.CheckRange(1, 20, index)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iRateBlock + (rate - 1S) * Me.m_iRateSize, value)
+            Dim rate As Short = RecordStore.Clamp(1, 20, index)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iRateBlock + (rate - 1S) * Me.m_iRateSize, value)
         End If
     End Sub
 
     Public Function GetScaledAt(ByVal index As Short, ByVal subIndex As Short) As Double
         Dim line As Short
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-        line = RecordStore.CheckRange(1, 30, subIndex)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+        line = RecordStore.Clamp(1, 30, subIndex)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iFirstScaled + (line - 1S) * Me.m_iRateSize)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iFirstScaled + (line - 1S) * Me.m_iRateSize)
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetScaledAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
             Dim line As Short
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-            line = RecordStore.CheckRange(1, 30, subIndex)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+            line = RecordStore.Clamp(1, 30, subIndex)
             If setIndex = 0 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iFirstScaled + (line - 1S) * Me.m_iRateSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iFirstScaled + (line - 1S) * Me.m_iRateSize, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
@@ -1914,26 +1914,26 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Function GetScaledAltAt(ByVal index As Short, ByVal subIndex As Short) As Double
         Dim line As Short
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-        line = RecordStore.CheckRange(1, 10, subIndex)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+        line = RecordStore.Clamp(1, 10, subIndex)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iFirstScaledAlt + (line - 1S) * Me.m_iRateSize)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iFirstScaledAlt + (line - 1S) * Me.m_iRateSize)
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetScaledAltAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
             Dim line As Short
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-            line = RecordStore.CheckRange(1, 10, subIndex)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+            line = RecordStore.Clamp(1, 10, subIndex)
             If setIndex = 0 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iFirstScaledAlt + (line - 1S) * Me.m_iRateSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iFirstScaledAlt + (line - 1S) * Me.m_iRateSize, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledAltOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
@@ -1943,26 +1943,26 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Function GetScaledThirdAt(ByVal index As Short, ByVal subIndex As Short) As Double
         Dim line As Short
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-        line = RecordStore.CheckRange(1, 20, subIndex)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+        line = RecordStore.Clamp(1, 20, subIndex)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iFirstScaledThird + (line - 1S) * Me.m_iRateSize)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iFirstScaledThird + (line - 1S) * Me.m_iRateSize)
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetScaledThirdAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
             Dim line As Short
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-            line = RecordStore.CheckRange(1, 20, subIndex)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+            line = RecordStore.Clamp(1, 20, subIndex)
             If setIndex = 0 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iFirstScaledThird + (line - 1S) * Me.m_iRateSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iFirstScaledThird + (line - 1S) * Me.m_iRateSize, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetScaledThirdOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
@@ -1973,26 +1973,26 @@ Public NotInheritable Class RecordView2
     ''' </summary>
     Public Function GetWordAt(ByVal index As Short, ByVal subIndex As Short) As Double
         Dim line As Short
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-        line = RecordStore.CheckRange(1, 20, subIndex)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+        line = RecordStore.Clamp(1, 20, subIndex)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iFirstWord + (line - 1S) * Me.m_iRateSize)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iFirstWord + (line - 1S) * Me.m_iRateSize)
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetWordAmountAt(ByVal index As Short, ByVal subIndex As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
             Dim line As Short
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
-            line = RecordStore.CheckRange(1, 20, subIndex)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
+            line = RecordStore.Clamp(1, 20, subIndex)
             If setIndex = 0 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iFirstWord + (line - 1S) * Me.m_iRateSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iFirstWord + (line - 1S) * Me.m_iRateSize, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetWordOffset + (line - 1S) * Me.m_iRateSize + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
@@ -2001,23 +2001,23 @@ Public NotInheritable Class RecordView2
     ''' There is one base amount per set, at set offset 0. Set 0 reads m_iFirstBaseAmount.
     ''' </summary>
     Public Function GetBaseAmountAt(ByVal index As Short) As Double
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iFirstBaseAmount)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iFirstBaseAmount)
         End If
-        Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetBaseAmountAt(ByVal index As Short, ByVal value As Double)
         If Me.m_dVersion < 19 Then
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
             If setIndex = 0 Then
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iFirstBaseAmount, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iFirstBaseAmount, value)
             Else
-                RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetDouble(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetBaseAmountOffset + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
@@ -2027,33 +2027,33 @@ Public NotInheritable Class RecordView2
     ''' from version 13, and 328 to 330 before.
     ''' </summary>
     Public Function GetUnitAt(ByVal index As Short) As Short
-        Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
+        Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
         If Me.m_dVersion >= 19 Then
             Return 0
         End If
         If setIndex = 0 Then
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iFirstUnit)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iFirstUnit)
         End If
-        Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetUnitOffset + (setIndex - 1S) * Me.m_iSetSize)
+        Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetUnitOffset + (setIndex - 1S) * Me.m_iSetSize)
     End Function
 
     Public Sub SetUnitAt(ByVal index As Short, ByVal value As Short)
         If Me.m_dVersion < 19 Then
-            Dim setIndex As Short = RecordStore.CheckRange(0, 8, index)
+            Dim setIndex As Short = RecordStore.Clamp(0, 8, index)
             If setIndex = 0 Then
-                RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iFirstUnit, value)
+                RecordStore.SetShort(Me.m_iFileNum, Me.m_iFirstUnit, value)
             Else
-                RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetUnitOffset + (setIndex - 1S) * Me.m_iSetSize, value)
+                RecordStore.SetShort(Me.m_iFileNum, Me.m_iSetBlock + Me.m_iSetUnitOffset + (setIndex - 1S) * Me.m_iSetSize, value)
             End If
         End If
     End Sub
 
     Public Property Choice2() As Byte
         Get
-            Return RecordStore.GetFieldByte(Me.m_iFileNum, Me.m_iChoice2)
+            Return RecordStore.GetByte(Me.m_iFileNum, Me.m_iChoice2)
         End Get
         Set(ByVal value As Byte)
-            RecordStore.PutFieldByte(Me.m_iFileNum, Me.m_iChoice2, value)
+            RecordStore.PutByte(Me.m_iFileNum, Me.m_iChoice2, value)
         End Set
     End Property
 
@@ -2075,73 +2075,73 @@ Public NotInheritable Class RecordView2
 
     Public Property Flag8() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag8)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag8)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag8, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag8, value)
         End Set
     End Property
 
     Public Property Text30() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText30, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText30, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText30, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText30, value, 21)
         End Set
     End Property
 
     Public Property Text31() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText31, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText31, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText31, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText31, value, 21)
         End Set
     End Property
 
     Public Property Text32() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText32)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText32)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText32, value)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText32, value)
         End Set
     End Property
 
     Public Property Date9() As Date
         Get
-            Return RecordStore.GetFieldDate(Me.m_iFileNum, Me.m_iDate9)
+            Return RecordStore.GetDate(Me.m_iFileNum, Me.m_iDate9)
         End Get
         Set(ByVal value As Date)
-            RecordStore.PutFieldDate(Me.m_iFileNum, Me.m_iDate9, value)
+            RecordStore.PutDate(Me.m_iFileNum, Me.m_iDate9, value)
         End Set
     End Property
 
     Public Property Flag9() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag9)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag9)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag9, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag9, value)
         End Set
     End Property
 
     Public Property Amount27() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount27)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount27)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount27, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount27, value)
         End Set
     End Property
 
     Public Property Amount28() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount28)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount28)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount28, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount28, value)
         End Set
     End Property
 
@@ -2152,241 +2152,241 @@ Public NotInheritable Class RecordView2
     Public Property Text33() As String
         Get
             If Me.m_dVersion < 26 Then
-                Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText33, 12)
+                Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText33, 12)
             End If
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText33, 25)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText33, 25)
         End Get
         Set(ByVal value As String)
             If Me.m_dVersion < 26 Then
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText33, value, 12)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iText33, value, 12)
             Else
-                RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText33, value, 25)
+                RecordStore.SetString(Me.m_iFileNum, Me.m_iText33, value, 25)
             End If
         End Set
     End Property
 
     Public Property Code11() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode11)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode11)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode11, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode11, value)
         End Set
     End Property
 
     Public Property Code12() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode12)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode12)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode12, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode12, value)
         End Set
     End Property
 
     Public Property Code13() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode13)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode13)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode13, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode13, value)
         End Set
     End Property
 
     Public Property Code14() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode14)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode14)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode14, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode14, value)
         End Set
     End Property
 
     Public Property Code15() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode15)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode15)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode15, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode15, value)
         End Set
     End Property
 
     Public Property Text34() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText34, 3)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText34, 3)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText34, value, 3)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText34, value, 3)
         End Set
     End Property
 
     Public Property Code16() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode16)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode16)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode16, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode16, value)
         End Set
     End Property
 
     Public Property Number8() As Integer
         Get
-            Return RecordStore.GetFieldInteger(Me.m_iFileNum, Me.m_iNumber8)
+            Return RecordStore.GetInteger(Me.m_iFileNum, Me.m_iNumber8)
         End Get
         Set(ByVal value As Integer)
-            RecordStore.PutFieldInteger(Me.m_iFileNum, Me.m_iNumber8, value)
+            RecordStore.SetInteger(Me.m_iFileNum, Me.m_iNumber8, value)
         End Set
     End Property
 
     Public Property Code17() As Short
         Get
-            Return RecordStore.GetFieldShort(Me.m_iFileNum, Me.m_iCode17)
+            Return RecordStore.GetShort(Me.m_iFileNum, Me.m_iCode17)
         End Get
         Set(ByVal value As Short)
-            RecordStore.PutFieldShort(Me.m_iFileNum, Me.m_iCode17, value)
+            RecordStore.SetShort(Me.m_iFileNum, Me.m_iCode17, value)
         End Set
     End Property
 
     Public Property Text35() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText35)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText35)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText35, value)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText35, value)
         End Set
     End Property
 
     Public Property Text36() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText36, 21)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText36, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText36, value, 21)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText36, value, 21)
         End Set
     End Property
 
     Public Property Flag10() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag10)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag10)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag10, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag10, value)
         End Set
     End Property
 
     Public Property Flag11() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag11)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag11)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag11, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag11, value)
         End Set
     End Property
 
     Public Property Flag12() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag12)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag12)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag12, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag12, value)
         End Set
     End Property
 
     Public Property Flag13() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag13)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag13)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag13, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag13, value)
         End Set
     End Property
 
     Public Property Flag14() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag14)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag14)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag14, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag14, value)
         End Set
     End Property
 
     Public Property Flag15() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag15)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag15)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag15, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag15, value)
         End Set
     End Property
 
     Public Property Flag16() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag16)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag16)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag16, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag16, value)
         End Set
     End Property
 
     Public Property Flag17() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag17)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag17)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag17, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag17, value)
         End Set
     End Property
 
     Public Property Flag18() As Boolean
         Get
-            Return RecordStore.GetFieldBoolean(Me.m_iFileNum, Me.m_iFlag18)
+            Return RecordStore.GetBoolean(Me.m_iFileNum, Me.m_iFlag18)
         End Get
         Set(ByVal value As Boolean)
-            RecordStore.PutFieldBoolean(Me.m_iFileNum, Me.m_iFlag18, value)
+            RecordStore.SetBoolean(Me.m_iFileNum, Me.m_iFlag18, value)
         End Set
     End Property
 
     Public Property Amount29() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount29)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount29)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount29, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount29, value)
         End Set
     End Property
 
     Public Property Amount30() As Double
         Get
-            Return RecordStore.GetFieldDouble(Me.m_iFileNum, Me.m_iAmount30)
+            Return RecordStore.GetDouble(Me.m_iFileNum, Me.m_iAmount30)
         End Get
         Set(ByVal value As Double)
-            RecordStore.PutFieldDouble(Me.m_iFileNum, Me.m_iAmount30, value)
+            RecordStore.SetDouble(Me.m_iFileNum, Me.m_iAmount30, value)
         End Set
     End Property
 
     Public Property Text37() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText37, 9)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText37, 9)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText37, value, 9)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText37, value, 9)
         End Set
     End Property
 
     Public Property Text38() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText38, 3)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText38, 3)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText38, value, 3)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText38, value, 3)
         End Set
     End Property
 
     Public Property Text39() As String
         Get
-            Return RecordStore.GetFieldString(Me.m_iFileNum, Me.m_iText39, 13)
+            Return RecordStore.GetString(Me.m_iFileNum, Me.m_iText39, 13)
         End Get
         Set(ByVal value As String)
-            RecordStore.PutFieldString(Me.m_iFileNum, Me.m_iText39, value, 13)
+            RecordStore.SetString(Me.m_iFileNum, Me.m_iText39, value, 13)
         End Set
     End Property
 

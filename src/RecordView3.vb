@@ -44,7 +44,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End If
         ' The version must be read before SetFieldPositions, because the position of one field
         ' depends on it.
-        version = RecordStore.rDefn(fileNumber).version
+        version = RecordStore.Files(fileNumber).version
 
         SetFieldPositions()
 
@@ -52,18 +52,18 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
     End Function
 
     Public Function OpenCheckIndex() As Short
-        ' This always returns 0, whatever CheckIndex finds.
-        RecordStore.CheckIndex(fileNumber)
+        ' This always returns 0.
+        RecordStore.ClearRecord(fileNumber)
         Return 0
     End Function
 
     Public Property Flags() As Integer
         Get
-            Return RecordStore.GetLong(fileNumber, flagsPosition)
+            Return RecordStore.GetInteger(fileNumber, flagsPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(fileNumber, flagsPosition, Value)
+            RecordStore.SetInteger(fileNumber, flagsPosition, Value)
         End Set
     End Property
 
@@ -73,17 +73,17 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, titlePosition, Value, 40)
+            RecordStore.SetString(fileNumber, titlePosition, Value, 40)
         End Set
     End Property
 
     Public Property Priority() As Integer
         Get
-            Return RecordStore.GetLong(fileNumber, priorityPosition)
+            Return RecordStore.GetInteger(fileNumber, priorityPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(fileNumber, priorityPosition, Value)
+            RecordStore.SetInteger(fileNumber, priorityPosition, Value)
         End Set
     End Property
 
@@ -93,7 +93,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, descriptionPosition, Value, 65)
+            RecordStore.SetString(fileNumber, descriptionPosition, Value, 65)
         End Set
     End Property
 
@@ -103,7 +103,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, codePosition, Value, 21)
+            RecordStore.SetString(fileNumber, codePosition, Value, 21)
         End Set
     End Property
 
@@ -113,7 +113,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, labelPosition, Value, 16)
+            RecordStore.SetString(fileNumber, labelPosition, Value, 16)
         End Set
     End Property
 
@@ -123,7 +123,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As Short)
-            RecordStore.PutShort(fileNumber, rankPosition, Value)
+            RecordStore.SetShort(fileNumber, rankPosition, Value)
         End Set
     End Property
 
@@ -133,27 +133,27 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, aliasPosition, Value)
+            RecordStore.SetString(fileNumber, aliasPosition, Value)
         End Set
     End Property
 
     Public Property Visible() As Boolean
         Get
-            Return RecordStore.ValueIsValid(fileNumber, visiblePosition)
+            Return RecordStore.GetBoolean(fileNumber, visiblePosition)
         End Get
 
         Set(ByVal Value As Boolean)
-            RecordStore.PutValue(fileNumber, visiblePosition, Value)
+            RecordStore.SetBoolean(fileNumber, visiblePosition, Value)
         End Set
     End Property
 
     Public Property Enabled() As Boolean
         Get
-            Return RecordStore.ValueIsValid(fileNumber, enabledPosition)
+            Return RecordStore.GetBoolean(fileNumber, enabledPosition)
         End Get
 
         Set(ByVal Value As Boolean)
-            RecordStore.PutValue(fileNumber, enabledPosition, Value)
+            RecordStore.SetBoolean(fileNumber, enabledPosition, Value)
         End Set
     End Property
 
@@ -163,32 +163,32 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, tagPosition, Value, 21)
+            RecordStore.SetString(fileNumber, tagPosition, Value, 21)
         End Set
     End Property
 
     Public Property Timestamp() As String
         Get
             ' The position is -1 for files below version 25.
-            Return RecordStore.ConvertDateField(RecordStore.GetValue(fileNumber, timestampPosition))
+            Return RecordStore.LongToText(RecordStore.GetValue(fileNumber, timestampPosition))
         End Get
 
         Set(ByVal Value As String)
             Dim val As Long
-            ' ConvertDate fills val through its second argument. Only that converted number is
+            ' TextToLong fills val through its second argument. Only that converted number is
             ' stored, not the text.
-            RecordStore.ConvertDate(Value, val)
+            RecordStore.TextToLong(Value, val)
             RecordStore.PutValue(fileNumber, timestampPosition, val)
         End Set
     End Property
 
     Public Property Width() As Integer
         Get
-            Return RecordStore.GetLong(fileNumber, widthPosition)
+            Return RecordStore.GetInteger(fileNumber, widthPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(fileNumber, widthPosition, Value)
+            RecordStore.SetInteger(fileNumber, widthPosition, Value)
         End Set
     End Property
 
@@ -198,7 +198,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, unitPosition, Value, 2)
+            RecordStore.SetString(fileNumber, unitPosition, Value, 2)
         End Set
     End Property
 
@@ -208,7 +208,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As Short)
-            RecordStore.PutShort(fileNumber, levelPosition, Value)
+            RecordStore.SetShort(fileNumber, levelPosition, Value)
         End Set
     End Property
 
@@ -218,7 +218,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, pathPosition, Value, 256)
+            RecordStore.SetString(fileNumber, pathPosition, Value, 256)
         End Set
     End Property
 
@@ -228,17 +228,17 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, suffixPosition, Value, 5)
+            RecordStore.SetString(fileNumber, suffixPosition, Value, 5)
         End Set
     End Property
 
     Public Property Offset() As Integer
         Get
-            Return RecordStore.GetLong(fileNumber, offsetPosition)
+            Return RecordStore.GetInteger(fileNumber, offsetPosition)
         End Get
 
         Set(ByVal Value As Integer)
-            RecordStore.Put(fileNumber, offsetPosition, Value)
+            RecordStore.SetInteger(fileNumber, offsetPosition, Value)
         End Set
     End Property
 
@@ -248,7 +248,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, prefixPosition, Value, 5)
+            RecordStore.SetString(fileNumber, prefixPosition, Value, 5)
         End Set
     End Property
 
@@ -258,7 +258,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, notePosition, Value, 21)
+            RecordStore.SetString(fileNumber, notePosition, Value, 21)
         End Set
     End Property
 
@@ -268,7 +268,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, remarkPosition, Value, 21)
+            RecordStore.SetString(fileNumber, remarkPosition, Value, 21)
         End Set
     End Property
 
@@ -278,7 +278,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
         End Get
 
         Set(ByVal Value As String)
-            RecordStore.PutString(fileNumber, ownerPosition, Value, 31)
+            RecordStore.SetString(fileNumber, ownerPosition, Value, 31)
         End Set
     End Property
 
@@ -296,7 +296,7 @@ Public NotInheritable Class RecordView3 : Inherits RecordBase
             timestampPosition = -1
         End If
 
-        ' The field at 0 is read with GetLong, so the next field starts at 4.
+        ' The field at 0 is read with GetInteger, so the next field starts at 4.
         offsetPosition = 0
         ' No length is passed for this field. Its room runs from 4 up to the next field at 20.
         aliasPosition = 4

@@ -41,17 +41,17 @@ Public NotInheritable Class SheetRecord
             Return False
         End If
         'Version of current
-        vVers = RecordStore.dbb_Base(vCurr).dbb_BaseVersion
+        vVers = RecordStore.Files(vCurr).Version
         'Variables setup
         pVars()
         Return True
     End Function
 
     ''' <summary>
-    ''' Only calls glb_GLTable for the current file and clears no entry here. Always returns 0.
+    ''' Only calls ClearRecord for the current file and clears no entry here. Always returns 0.
     ''' </summary>
     Public Function Reset() As Short
-        RecordStore.glb_GLTable(vCurr)
+        RecordStore.ClearRecord(vCurr)
         Return 0
     End Function
 
@@ -65,55 +65,55 @@ Public NotInheritable Class SheetRecord
     ''' </summary>
     Public Property SmallValue(ByVal perd As Short) As Short
         Get
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             Return RecordStore.GetShort(vCurr, (pSect + pSmal) + p * pDspl)
         End Get
         Set(ByVal value As Short)
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             RecordStore.SetShort(vCurr, (pSect + pSmal) + p * pDspl, value)
         End Set
     End Property
 
     Public Property LargeValue(ByVal perd As Short) As Integer
         Get
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             Return RecordStore.GetInteger(vCurr, (pSect + pLarg) + p * pDspl)
         End Get
         Set(ByVal value As Integer)
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             RecordStore.SetInteger(vCurr, (pSect + pLarg) + p * pDspl, value)
         End Set
     End Property
 
     Public Property MediumValue(ByVal perd As Short) As Integer
         Get
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             Return RecordStore.GetInteger(vCurr, (pSect + pMedm) + p * pDspl)
         End Get
         Set(ByVal value As Integer)
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             RecordStore.SetInteger(vCurr, (pSect + pMedm) + p * pDspl, value)
         End Set
     End Property
 
     Public Property ExtraValue(ByVal perd As Short) As Integer
         Get
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             Return RecordStore.GetInteger(vCurr, (pSect + pExtr) + p * pDspl)
         End Get
         Set(ByVal value As Integer)
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             RecordStore.SetInteger(vCurr, (pSect + pExtr) + p * pDspl, value)
         End Set
     End Property
 
     Public Property ShortAlternate(ByVal perd As Short) As Short
         Get
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             Return RecordStore.GetShort(vCurr, (pSect + pShrt) + p * pDspl)
         End Get
         Set(ByVal value As Short)
-            Dim p As Short = RecordStore.MapIndex(1, pCols, perd) - 1
+            Dim p As Short = RecordStore.Clamp(1, pCols, perd) - 1
             RecordStore.SetShort(vCurr, (pSect + pShrt) + p * pDspl, value)
         End Set
     End Property

@@ -114,22 +114,22 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Function CreateNew() As Short
 
-        RecordStore.NewClear(fileNumber)
+        RecordStore.ClearRecord(fileNumber)
 
-        ' After NewClear, only the Number fields and the two rate tables are written here.
-        ' Strings, dates, bits, words and longs stay as NewClear leaves them.
-        RecordStore.PutNumber(fileNumber, weightPos, 0)
-        RecordStore.PutNumber(fileNumber, ratioPos, 0)
-        RecordStore.PutNumber(fileNumber, bonusPos, 0)
-        RecordStore.PutNumber(fileNumber, costPos, 0)
-        RecordStore.PutNumber(fileNumber, progressPos, 0)
+        ' After ClearRecord, only the Number fields and the two rate tables are written here.
+        ' Strings, dates, bits, words and longs stay as ClearRecord leaves them.
+        RecordStore.SetDouble(fileNumber, weightPos, 0)
+        RecordStore.SetDouble(fileNumber, ratioPos, 0)
+        RecordStore.SetDouble(fileNumber, bonusPos, 0)
+        RecordStore.SetDouble(fileNumber, costPos, 0)
+        RecordStore.SetDouble(fileNumber, progressPos, 0)
 
         ' The loop covers 42 entries, indexes 0 to 41, the same range Amount and Value accept.
         ' Each table is 42 strides long. At level 21, valuePos 186 plus 42 times 20 gives 1026,
         ' which is amountPos, and 1026 plus 840 gives 1866, which is expiresPos.
         For i As Short = 0 To 41
-            RecordStore.PutNumber(fileNumber, amountPos + (i * rateStride), 0)
-            RecordStore.PutNumber(fileNumber, valuePos + (i * rateStride), 0)
+            RecordStore.SetDouble(fileNumber, amountPos + (i * rateStride), 0)
+            RecordStore.SetDouble(fileNumber, valuePos + (i * rateStride), 0)
         Next
 
         Return 0
@@ -138,10 +138,10 @@ Public NotInheritable Class SlotRecord
 
     Public Property IsActive() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isActivePos))
+            Return (RecordStore.GetBoolean(fileNumber, isActivePos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isActivePos, value)
+            RecordStore.SetBoolean(fileNumber, isActivePos, value)
         End Set
     End Property
 
@@ -161,9 +161,9 @@ Public NotInheritable Class SlotRecord
         End Get
         Set(value As String)
             If versionLevel < 26.0 Then
-                RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 31)
+                RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 31)
             Else
-                RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 51)
+                RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyNameLn, value, 51)
             End If
         End Set
     End Property
@@ -182,9 +182,9 @@ Public NotInheritable Class SlotRecord
         End Get
         Set(value As String)
             If versionLevel < 26.0 Then
-                RecordStore.PutString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 31)
+                RecordStore.SetString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 31)
             Else
-                RecordStore.PutString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 51)
+                RecordStore.SetString(fileNumber, titlePos + RecordStore.LocalLoadNameLn, value, 51)
             End If
         End Set
     End Property
@@ -198,7 +198,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyAddressLn, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyAddressLn, value, 21)
+            RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyAddressLn, value, 21)
         End Set
     End Property
 
@@ -207,7 +207,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyCityLn, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyCityLn, value, 16)
+            RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyCityLn, value, 16)
         End Set
     End Property
 
@@ -220,7 +220,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyCountryLn, RecordStore.CompanyCountrySz))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyCountryLn, value, RecordStore.CompanyCountrySz)
+            RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyCountryLn, value, RecordStore.CompanyCountrySz)
         End Set
     End Property
 
@@ -229,7 +229,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyStateLn, 3))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyStateLn, value, 3)
+            RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyStateLn, value, 3)
         End Set
     End Property
 
@@ -238,7 +238,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, titlePos + RecordStore.CompanyZipNumberLn, 13))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, titlePos + RecordStore.CompanyZipNumberLn, value, 13)
+            RecordStore.SetString(fileNumber, titlePos + RecordStore.CompanyZipNumberLn, value, 13)
         End Set
     End Property
 
@@ -256,7 +256,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, notesPos, 31))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, notesPos, value, 31)
+            RecordStore.SetString(fileNumber, notesPos, value, 31)
         End Set
     End Property
 
@@ -274,7 +274,7 @@ Public NotInheritable Class SlotRecord
             End If
         End Get
         Set(value As String)
-            If (versionLevel >= 10.0 And versionLevel <= 17.0) Then RecordStore.PutString(fileNumber, detailPos, value, 31)
+            If (versionLevel >= 10.0 And versionLevel <= 17.0) Then RecordStore.SetString(fileNumber, detailPos, value, 31)
         End Set
     End Property
 
@@ -283,25 +283,25 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, remarkPos, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, remarkPos, value, 16)
+            RecordStore.SetString(fileNumber, remarkPos, value, 16)
         End Set
     End Property
 
     Public Property IsLocked() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isLockedPos))
+            Return (RecordStore.GetBoolean(fileNumber, isLockedPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isLockedPos, value)
+            RecordStore.SetBoolean(fileNumber, isLockedPos, value)
         End Set
     End Property
 
     Public Property IsHidden() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isHiddenPos))
+            Return (RecordStore.GetBoolean(fileNumber, isHiddenPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isHiddenPos, value)
+            RecordStore.SetBoolean(fileNumber, isHiddenPos, value)
         End Set
     End Property
 
@@ -310,25 +310,25 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, captionPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, captionPos, value, 21)
+            RecordStore.SetString(fileNumber, captionPos, value, 21)
         End Set
     End Property
 
     Public Property Weight() As Double
         Get
-            Return (RecordStore.GetNumber(fileNumber, weightPos))
+            Return (RecordStore.GetDouble(fileNumber, weightPos))
         End Get
         Set(value As Double)
-            RecordStore.PutNumber(fileNumber, weightPos, value)
+            RecordStore.SetDouble(fileNumber, weightPos, value)
         End Set
     End Property
 
     Public Property Level() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, levelPos))
+            Return (RecordStore.GetInteger(fileNumber, levelPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, levelPos, value)
+            RecordStore.SetInteger(fileNumber, levelPos, value)
         End Set
     End Property
 
@@ -337,7 +337,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, descriptionPos, 251))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, descriptionPos, value, 251)
+            RecordStore.SetString(fileNumber, descriptionPos, value, 251)
         End Set
     End Property
 
@@ -366,10 +366,10 @@ Public NotInheritable Class SlotRecord
 
     Public Property Ratio() As Double
         Get
-            Return (RecordStore.GetNumber(fileNumber, ratioPos))
+            Return (RecordStore.GetDouble(fileNumber, ratioPos))
         End Get
         Set(value As Double)
-            RecordStore.PutNumber(fileNumber, ratioPos, value)
+            RecordStore.SetDouble(fileNumber, ratioPos, value)
         End Set
     End Property
 
@@ -395,7 +395,7 @@ Public NotInheritable Class SlotRecord
             Else
                 vlen = 21
             End If
-            RecordStore.PutString(fileNumber, summaryPos, value, vlen)
+            RecordStore.SetString(fileNumber, summaryPos, value, vlen)
         End Set
     End Property
 
@@ -404,7 +404,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, commentPos, 40))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, commentPos, value, 40)
+            RecordStore.SetString(fileNumber, commentPos, value, 40)
         End Set
     End Property
 
@@ -413,7 +413,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, nicknamePos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, nicknamePos, value, 21)
+            RecordStore.SetString(fileNumber, nicknamePos, value, 21)
         End Set
     End Property
 
@@ -431,68 +431,68 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, shortCodePos, 9))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, shortCodePos, value, 9)
+            RecordStore.SetString(fileNumber, shortCodePos, value, 9)
         End Set
     End Property
 
     ''' <summary>
-    ''' EntryName takes a 1-based index from 1 to 5, which is made 0-based after CoreCo_Index, and
+    ''' EntryName takes a 1-based index from 1 to 5, which is made 0-based after Clamp, and
     ''' each entry is a 41-long slot. For example, index 3 gives i = 2 and offset entryNamePos + 82.
     ''' The five slots span 205, so at level 21 they run from 2036 up to widthPos 2241.
     ''' </summary>
     Public Property EntryName(ByVal itemIndex As Short) As String
         Get
-            Dim i As Short = RecordStore.CoreCo_Index(1, 5, itemIndex) - 1
+            Dim i As Short = RecordStore.Clamp(1, 5, itemIndex) - 1
             Return (RecordStore.GetString(fileNumber, entryNamePos + (i * 41), 41))
         End Get
         Set(value As String)
-            Dim i As Short = RecordStore.CoreCo_Index(1, 5, itemIndex) - 1
-            RecordStore.PutString(fileNumber, entryNamePos + (i * 41), value, 41)
+            Dim i As Short = RecordStore.Clamp(1, 5, itemIndex) - 1
+            RecordStore.SetString(fileNumber, entryNamePos + (i * 41), value, 41)
         End Set
     End Property
 
     Public Property Score() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, scorePos))
+            Return (RecordStore.GetInteger(fileNumber, scorePos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, scorePos, value)
+            RecordStore.SetInteger(fileNumber, scorePos, value)
         End Set
     End Property
 
     Public Property Rank() As Short
         Get
-            Return (RecordStore.GetWord(fileNumber, rankPos))
+            Return (RecordStore.GetShort(fileNumber, rankPos))
         End Get
         Set(value As Short)
-            RecordStore.PutWord(fileNumber, rankPos, value)
+            RecordStore.SetShort(fileNumber, rankPos, value)
         End Set
     End Property
 
     Public Property Bonus() As Double
         Get
-            Return (RecordStore.GetNumber(fileNumber, bonusPos))
+            Return (RecordStore.GetDouble(fileNumber, bonusPos))
         End Get
         Set(value As Double)
-            RecordStore.PutNumber(fileNumber, bonusPos, value)
+            RecordStore.SetDouble(fileNumber, bonusPos, value)
         End Set
     End Property
 
     Public Property IsEnabled() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isEnabledPos))
+            Return (RecordStore.GetBoolean(fileNumber, isEnabledPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isEnabledPos, value)
+            RecordStore.SetBoolean(fileNumber, isEnabledPos, value)
         End Set
     End Property
 
     Public Property IsVisible() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isVisiblePos))
+            Return (RecordStore.GetBoolean(fileNumber, isVisiblePos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isVisiblePos, value)
+            RecordStore.SetBoolean(fileNumber, isVisiblePos, value)
         End Set
     End Property
 
@@ -501,7 +501,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, signaturePos, 65))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, signaturePos, value, 65)
+            RecordStore.SetString(fileNumber, signaturePos, value, 65)
         End Set
     End Property
 
@@ -510,7 +510,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, aliasPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, aliasPos, value, 21)
+            RecordStore.SetString(fileNumber, aliasPos, value, 21)
         End Set
     End Property
 
@@ -521,15 +521,15 @@ Public NotInheritable Class SlotRecord
     Public Property Mode() As Integer
         Get
             ' Only the low bit is returned, so Mode reads 0 or 1.
-            Return (RecordStore.GetLong(fileNumber, statusPos) And 1)
+            Return (RecordStore.GetInteger(fileNumber, statusPos) And 1)
         End Get
         Set(value As Integer)
             ' The stored Long is rebuilt from Mode's low bit plus the stored 4 bit, so any other
             ' bits are cleared on write. For example, stored 7 with value 0 writes 0 + 4 = 4.
             Dim tmp As Integer
             tmp = value And 1
-            tmp = tmp + (RecordStore.GetLong(fileNumber, statusPos) And 4)
-            RecordStore.PutLong(fileNumber, statusPos, tmp)
+            tmp = tmp + (RecordStore.GetInteger(fileNumber, statusPos) And 4)
+            RecordStore.SetInteger(fileNumber, statusPos, tmp)
         End Set
     End Property
 
@@ -538,24 +538,24 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property IsPublic() As Boolean
         Get
-            Return ((RecordStore.GetLong(fileNumber, statusPos) And 4) = 0)
+            Return ((RecordStore.GetInteger(fileNumber, statusPos) And 4) = 0)
         End Get
         Set(value As Boolean)
             ' Keeps only the stored Mode bit and adds 4 when the value is False, so other bits are
             ' cleared. For example, stored 6 with value True writes 0.
             Dim tmp As Integer
-            tmp = RecordStore.GetLong(fileNumber, statusPos) And 1
+            tmp = RecordStore.GetInteger(fileNumber, statusPos) And 1
             If value = False Then tmp = tmp + 4
-            RecordStore.PutLong(fileNumber, statusPos, tmp)
+            RecordStore.SetInteger(fileNumber, statusPos, tmp)
         End Set
     End Property
 
     Public Property Index() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, indexPos))
+            Return (RecordStore.GetInteger(fileNumber, indexPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, indexPos, value)
+            RecordStore.SetInteger(fileNumber, indexPos, value)
         End Set
     End Property
 
@@ -564,16 +564,16 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, originPos, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, originPos, value, 16)
+            RecordStore.SetString(fileNumber, originPos, value, 16)
         End Set
     End Property
 
     Public Property Region() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, regionPos))
+            Return (RecordStore.GetInteger(fileNumber, regionPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, regionPos, value)
+            RecordStore.SetInteger(fileNumber, regionPos, value)
         End Set
     End Property
 
@@ -582,16 +582,16 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, zonePos, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, zonePos, value, 16)
+            RecordStore.SetString(fileNumber, zonePos, value, 16)
         End Set
     End Property
 
     Public Property Group() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, groupPos))
+            Return (RecordStore.GetInteger(fileNumber, groupPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, groupPos, value)
+            RecordStore.SetInteger(fileNumber, groupPos, value)
         End Set
     End Property
 
@@ -600,28 +600,28 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Path() As String
         Get
-            Return (RecordStore.GetMemo(fileNumber, pathPos))
+            Return (RecordStore.GetString(fileNumber, pathPos))
         End Get
         Set(value As String)
-            RecordStore.PutMemo(fileNumber, pathPos, value)
+            RecordStore.SetString(fileNumber, pathPos, value)
         End Set
     End Property
 
     Public Property IsFavorite() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isFavoritePos))
+            Return (RecordStore.GetBoolean(fileNumber, isFavoritePos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isFavoritePos, value)
+            RecordStore.SetBoolean(fileNumber, isFavoritePos, value)
         End Set
     End Property
 
     Public Property Priority() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, priorityPos))
+            Return (RecordStore.GetInteger(fileNumber, priorityPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, priorityPos, value)
+            RecordStore.SetInteger(fileNumber, priorityPos, value)
         End Set
     End Property
 
@@ -636,10 +636,10 @@ Public NotInheritable Class SlotRecord
 
     Public Property Cost() As Double
         Get
-            Return (RecordStore.GetNumber(fileNumber, costPos))
+            Return (RecordStore.GetDouble(fileNumber, costPos))
         End Get
         Set(value As Double)
-            RecordStore.PutNumber(fileNumber, costPos, value)
+            RecordStore.SetDouble(fileNumber, costPos, value)
         End Set
     End Property
 
@@ -654,27 +654,27 @@ Public NotInheritable Class SlotRecord
 
     Public Property Progress() As Double
         Get
-            Return (RecordStore.GetNumber(fileNumber, progressPos))
+            Return (RecordStore.GetDouble(fileNumber, progressPos))
         End Get
         Set(value As Double)
-            RecordStore.PutNumber(fileNumber, progressPos, value)
+            RecordStore.SetDouble(fileNumber, progressPos, value)
         End Set
     End Property
 
     ''' <summary>
-    ''' Token is kept as a memo. The record holds only the value at tokenPos that GetMemoSize reads
+    ''' Token is kept as a memo. The record holds only the value at tokenPos that GetValue reads
     ''' back, and the text is fetched by that value.
     ''' </summary>
     Public Property Token() As String
         Get
-            Return RecordStore.GetMemo(RecordStore.GetMemoSize(fileNumber, tokenPos))
+            Return RecordStore.LongToText(RecordStore.GetValue(fileNumber, tokenPos))
         End Get
         Set(value As String)
-            ' PutMemo runs first and ret is handed to it; whatever ret holds afterwards is what
+            ' TextToLong runs first and ret is handed to it; whatever ret holds afterwards is what
             ' gets stored at tokenPos.
             Dim ret As Long
-            RecordStore.PutMemo(value, ret)
-            RecordStore.PutMemoSize(fileNumber, tokenPos, ret)
+            RecordStore.TextToLong(value, ret)
+            RecordStore.PutValue(fileNumber, tokenPos, ret)
         End Set
     End Property
 
@@ -689,28 +689,28 @@ Public NotInheritable Class SlotRecord
 
     Public Property Tier() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, tierPos))
+            Return (RecordStore.GetInteger(fileNumber, tierPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, tierPos, value)
+            RecordStore.SetInteger(fileNumber, tierPos, value)
         End Set
     End Property
 
     Public Property Quality() As Short
         Get
-            Return (RecordStore.GetWord(fileNumber, qualityPos))
+            Return (RecordStore.GetShort(fileNumber, qualityPos))
         End Get
         Set(value As Short)
-            RecordStore.PutWord(fileNumber, qualityPos, value)
+            RecordStore.SetShort(fileNumber, qualityPos, value)
         End Set
     End Property
 
     Public Property Slot() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, slotPos))
+            Return (RecordStore.GetInteger(fileNumber, slotPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, slotPos, value)
+            RecordStore.SetInteger(fileNumber, slotPos, value)
         End Set
     End Property
 
@@ -719,16 +719,16 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, headerPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, headerPos, value, 21)
+            RecordStore.SetString(fileNumber, headerPos, value, 21)
         End Set
     End Property
 
     Public Property Serial() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, serialPos))
+            Return (RecordStore.GetInteger(fileNumber, serialPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, serialPos, value)
+            RecordStore.SetInteger(fileNumber, serialPos, value)
         End Set
     End Property
 
@@ -737,34 +737,34 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, footerPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, footerPos, value, 21)
+            RecordStore.SetString(fileNumber, footerPos, value, 21)
         End Set
     End Property
 
     Public Property IsReserved() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isReservedPos))
+            Return (RecordStore.GetBoolean(fileNumber, isReservedPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isReservedPos, value)
+            RecordStore.SetBoolean(fileNumber, isReservedPos, value)
         End Set
     End Property
 
     Public Property Stage() As Short
         Get
-            Return (RecordStore.GetWord(fileNumber, stagePos))
+            Return (RecordStore.GetShort(fileNumber, stagePos))
         End Get
         Set(value As Short)
-            RecordStore.PutWord(fileNumber, stagePos, value)
+            RecordStore.SetShort(fileNumber, stagePos, value)
         End Set
     End Property
 
     Public Property IsCompleted() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isCompletedPos))
+            Return (RecordStore.GetBoolean(fileNumber, isCompletedPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isCompletedPos, value)
+            RecordStore.SetBoolean(fileNumber, isCompletedPos, value)
         End Set
     End Property
 
@@ -775,12 +775,12 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Amount(ByVal rate_index As Short) As Double
         Get
-            Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            Return (RecordStore.GetNumber(fileNumber, amountPos + (i * rateStride)))
+            Dim i As Short = RecordStore.Clamp(0, 41, rate_index)
+            Return (RecordStore.GetDouble(fileNumber, amountPos + (i * rateStride)))
         End Get
         Set(value As Double)
-            Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            RecordStore.PutNumber(fileNumber, amountPos + (i * rateStride), value)
+            Dim i As Short = RecordStore.Clamp(0, 41, rate_index)
+            RecordStore.SetDouble(fileNumber, amountPos + (i * rateStride), value)
         End Set
     End Property
 
@@ -789,7 +789,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, headingPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, headingPos, value, 21)
+            RecordStore.SetString(fileNumber, headingPos, value, 21)
         End Set
     End Property
 
@@ -799,12 +799,12 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Value(ByVal rate_index As Short) As Double
         Get
-            Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            Return (RecordStore.GetNumber(fileNumber, valuePos + (i * rateStride)))
+            Dim i As Short = RecordStore.Clamp(0, 41, rate_index)
+            Return (RecordStore.GetDouble(fileNumber, valuePos + (i * rateStride)))
         End Get
         Set(value As Double)
-            Dim i As Short = RecordStore.CoreCo_Index(0, 41, rate_index)
-            RecordStore.PutNumber(fileNumber, valuePos + (i * rateStride), value)
+            Dim i As Short = RecordStore.Clamp(0, 41, rate_index)
+            RecordStore.SetDouble(fileNumber, valuePos + (i * rateStride), value)
         End Set
     End Property
 
@@ -813,25 +813,25 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, extraPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, extraPos, value, 21)
+            RecordStore.SetString(fileNumber, extraPos, value, 21)
         End Set
     End Property
 
     Public Property Width() As Integer
         Get
-            Return (RecordStore.GetLong(fileNumber, widthPos))
+            Return (RecordStore.GetInteger(fileNumber, widthPos))
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, widthPos, value)
+            RecordStore.SetInteger(fileNumber, widthPos, value)
         End Set
     End Property
 
     Public Property Depth() As Short
         Get
-            Return (RecordStore.GetWord(fileNumber, depthPos))
+            Return (RecordStore.GetShort(fileNumber, depthPos))
         End Get
         Set(value As Short)
-            RecordStore.PutWord(fileNumber, depthPos, value)
+            RecordStore.SetShort(fileNumber, depthPos, value)
         End Set
     End Property
 
@@ -840,7 +840,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, hintPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, hintPos, value, 21)
+            RecordStore.SetString(fileNumber, hintPos, value, 21)
         End Set
     End Property
 
@@ -849,7 +849,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, bannerPos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, bannerPos, value, 21)
+            RecordStore.SetString(fileNumber, bannerPos, value, 21)
         End Set
     End Property
 
@@ -858,7 +858,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, badgePos, 21))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, badgePos, value, 21)
+            RecordStore.SetString(fileNumber, badgePos, value, 21)
         End Set
     End Property
 
@@ -868,11 +868,11 @@ Public NotInheritable Class SlotRecord
     ''' </summary>
     Public Property Flag(ByVal itemIndex As Short) As Byte
         Get
-            Dim i As Short = RecordStore.CoreCo_Index(1, 7, itemIndex) - 1
+            Dim i As Short = RecordStore.Clamp(1, 7, itemIndex) - 1
             Return RecordStore.GetByte(fileNumber, flagPos + i)
         End Get
         Set(value As Byte)
-            Dim i As Short = RecordStore.CoreCo_Index(1, 7, itemIndex) - 1
+            Dim i As Short = RecordStore.Clamp(1, 7, itemIndex) - 1
             RecordStore.PutByte(fileNumber, flagPos + i, value)
         End Set
     End Property
@@ -888,19 +888,19 @@ Public NotInheritable Class SlotRecord
 
     Public Property Total() As Integer
         Get
-            Return RecordStore.GetLong(fileNumber, totalPos)
+            Return RecordStore.GetInteger(fileNumber, totalPos)
         End Get
         Set(value As Integer)
-            RecordStore.PutLong(fileNumber, totalPos, value)
+            RecordStore.SetInteger(fileNumber, totalPos, value)
         End Set
     End Property
 
     Public Property IsArchived() As Boolean
         Get
-            Return (RecordStore.GetBIT(fileNumber, isArchivedPos))
+            Return (RecordStore.GetBoolean(fileNumber, isArchivedPos))
         End Get
         Set(value As Boolean)
-            RecordStore.PutBIT(fileNumber, isArchivedPos, value)
+            RecordStore.SetBoolean(fileNumber, isArchivedPos, value)
         End Set
     End Property
 
@@ -909,7 +909,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, bodyPos, 256))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, bodyPos, value, 256)
+            RecordStore.SetString(fileNumber, bodyPos, value, 256)
         End Set
     End Property
 
@@ -918,7 +918,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, primaryPos, 16))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, primaryPos, value, 16)
+            RecordStore.SetString(fileNumber, primaryPos, value, 16)
         End Set
     End Property
 
@@ -927,7 +927,7 @@ Public NotInheritable Class SlotRecord
             Return (RecordStore.GetString(fileNumber, secondaryPos, 31))
         End Get
         Set(value As String)
-            RecordStore.PutString(fileNumber, secondaryPos, value, 31)
+            RecordStore.SetString(fileNumber, secondaryPos, value, 31)
         End Set
     End Property
 

@@ -120,11 +120,11 @@ Public NotInheritable Class VersionedRecord
     Public Property SlotText(ByVal position As Short) As String
         Get
             Dim slot As Short = RecordStore.Clamp(1, 4, position)
-            Return RecordStore.GetFixedString(recordHandle, offSlot + (slot - 1S) * 18S + 2S, 16)
+            Return RecordStore.GetString(recordHandle, offSlot + (slot - 1S) * 18S + 2S, 16)
         End Get
         Set(ByVal value As String)
             Dim slot As Short = RecordStore.Clamp(1, 4, position)
-            RecordStore.SetFixedString(recordHandle, offSlot + (slot - 1S) * 18S + 2S, value, 16)
+            RecordStore.SetString(recordHandle, offSlot + (slot - 1S) * 18S + 2S, value, 16)
         End Set
     End Property
 
@@ -185,11 +185,11 @@ Public NotInheritable Class VersionedRecord
     Public Property ItemText(ByVal position As Short) As String
         Get
             Dim item As Short = RecordStore.Clamp(1, 5, position)
-            Return RecordStore.GetFixedString(recordHandle, offItem + (item - 1S) * 18S, 17)
+            Return RecordStore.GetString(recordHandle, offItem + (item - 1S) * 18S, 17)
         End Get
         Set(ByVal value As String)
             Dim item As Short = RecordStore.Clamp(1, 5, position)
-            RecordStore.SetFixedString(recordHandle, offItem + (item - 1S) * 18S, value, 17)
+            RecordStore.SetString(recordHandle, offItem + (item - 1S) * 18S, value, 17)
         End Set
     End Property
 
@@ -258,19 +258,19 @@ Public NotInheritable Class VersionedRecord
 
     Public Property Title() As String
         Get
-            Return RecordStore.GetFixedString(recordHandle, offTitle, 9)
+            Return RecordStore.GetString(recordHandle, offTitle, 9)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetFixedString(recordHandle, offTitle, value, 9)
+            RecordStore.SetString(recordHandle, offTitle, value, 9)
         End Set
     End Property
 
     Public Property Description() As String
         Get
-            Return RecordStore.GetFixedString(recordHandle, offDescription, 21)
+            Return RecordStore.GetString(recordHandle, offDescription, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetFixedString(recordHandle, offDescription, value, 21)
+            RecordStore.SetString(recordHandle, offDescription, value, 21)
         End Set
     End Property
 
@@ -294,28 +294,28 @@ Public NotInheritable Class VersionedRecord
 
     Public Property Label() As String
         Get
-            Return RecordStore.GetFixedString(recordHandle, offLabel, 21)
+            Return RecordStore.GetString(recordHandle, offLabel, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetFixedString(recordHandle, offLabel, value, 21)
+            RecordStore.SetString(recordHandle, offLabel, value, 21)
         End Set
     End Property
 
     Public Property Note() As String
         Get
-            Return RecordStore.GetFixedString(recordHandle, offNote, 21)
+            Return RecordStore.GetString(recordHandle, offNote, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetFixedString(recordHandle, offNote, value, 21)
+            RecordStore.SetString(recordHandle, offNote, value, 21)
         End Set
     End Property
 
     Public Property Extra() As String
         Get
-            Return RecordStore.GetFixedString(recordHandle, offExtra, 21)
+            Return RecordStore.GetString(recordHandle, offExtra, 21)
         End Get
         Set(ByVal value As String)
-            RecordStore.SetFixedString(recordHandle, offExtra, value, 21)
+            RecordStore.SetString(recordHandle, offExtra, value, 21)
         End Set
     End Property
 

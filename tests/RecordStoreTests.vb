@@ -65,7 +65,7 @@ Public Class RecordStoreTests
     Public Sub DataPathEndsWithTheSeparatorThatPathLacks()
         RecordStore.Path = "company"
         Assert.Equal("company" & IO.Path.DirectorySeparatorChar, RecordStore.DataPath)
-        Assert.Equal("company", RecordStore.CompanyPath)
+        Assert.Equal("company", RecordStore.Path)
         RecordStore.DataPath = String.Empty
         Assert.Equal(String.Empty, RecordStore.DataPath)
     End Sub

@@ -80,7 +80,7 @@ Public Module SampleCompany
         Directory.CreateDirectory(folder)
         RecordStore.DataPath = IO.Path.GetFullPath(folder)
         Dim names As New ComClassExports.SecondaryComServer
-        MakeCompanyFiles(RecordStore.CompanyPath, names)
+        MakeCompanyFiles(RecordStore.Path, names)
         CreateDataFiles(names)
         SamplePassesA.Make(names)
         SamplePassesB.Make(names)

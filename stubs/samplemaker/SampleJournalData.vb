@@ -37,7 +37,7 @@ Public Module SampleJournalData
         periods.TrySelectRecord(file.Handle())
         periods.Clear()
         ' No property of the record class holds the record id, so it is written at its offset.
-        RecordStore.PokeShort(file.Handle(), 0, 4S)
+        RecordStore.SetShort(file.Handle(), 0, 4S)
         periods.SetCount = 12
         For year As Integer = 0 To 2
             For month As Integer = 1 To 12
