@@ -23,14 +23,14 @@ Module BalanceReportWriter
         Status = Ledger_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileNames.PrimaryFileSuffix(), 0)
         ' Failures here throw instead of showing a message, so the caller must catch
         ' ApplicationException.
-        If Status <> StatusCodes.SuccessCode() Then
+        If Status <> StatusCodes.StatusOk() Then
             Ledger_File = Nothing
             FileNames = Nothing
             StatusCodes = Nothing
             Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(Status))
         End If
         Status = Entry_File.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & FileNames.SecondaryFileSuffix(), -2)
-        If Status <> StatusCodes.SuccessCode() Then
+        If Status <> StatusCodes.StatusOk() Then
             ' The ledger is already open, so it is closed before throwing.
             Ledger_File.Close()
             Ledger_File = Nothing
@@ -63,13 +63,13 @@ Module BalanceReportWriter
             KeyNumber = 11
         End If
 
-        Ledger_File.SetOption(3, 0)
-        Ledger_File.SetOption(0, 2)
-        Ledger_File.SetCriteria(StringTable.GetString(1208425602), 1, 4)
+        Ledger_File.SetKey(3, 0)
+        Ledger_File.SetKey(0, 2)
+        Ledger_File.SetKey(StringTable.GetString(1208425602), 1, 4)
         Status = Ledger_File.GetGreaterOrEqual(7, 0)
         ' The scan ends at end of file or at the first record that is not type 3. Only the run of
         ' type-3 records reached from the start position under key 7 is visited.
-        Do Until Status <> StatusCodes.SuccessCode() Or Account_Info.JournalType() <> 3
+        Do Until Status <> StatusCodes.StatusOk() Or Account_Info.JournalType() <> 3
             ' Only accounts showing a zero balance are recalculated. Non-zero balances are never
             ' touched.
             If Account_Info.Balance() = 0 Then
@@ -79,7 +79,7 @@ Module BalanceReportWriter
                 ' Entries are read from the first key at or above the account number until another
                 ' account's entry appears. This needs one account's entries to sit together in
                 ' this order.
-                Do Until Status <> StatusCodes.SuccessCode() Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
+                Do Until Status <> StatusCodes.StatusOk() Or Entry_Reader.DocumentKey() <> Account_Info.DocumentKey()
                     ' Amounts are subtracted, so entries of 100 and -25.5 give a balance of -74.5.
                     RunningTotal -= Entry_Reader.Amount()
                     Status = Entry_File.GetNext(KeyNumber, 0)
@@ -96,8 +96,8 @@ Module BalanceReportWriter
                     End If
                     If ApplyChanges Then
                         Account_Info.Balance = RunningTotal
-                        Status = Ledger_File.WriteRecord(KeyNumber, 0)
-                        If Status = StatusCodes.SuccessCode() Then
+                        Status = Ledger_File.Update(KeyNumber, 0)
+                        If Status = StatusCodes.StatusOk() Then
                             CorrectedCount = CorrectedCount + 1
                         End If
                     Else

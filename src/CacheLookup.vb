@@ -3,7 +3,7 @@
 ''' RecordStore handle whose buffer is the data buffer of every operation. A key is set with SetKey
 ''' (a value or a text at a byte offset in the key buffer) before a Get that positions by key. Every
 ''' operation returns the record manager's status: 0 ok, 4 key not found, 9 end of file, others
-''' errors. The callers know the operations under several names; each name calls the same member.
+''' errors.
 ''' </summary>
 Public Class CacheLookup
 
@@ -53,14 +53,6 @@ Public Class CacheLookup
         Return 0
     End Function
 
-    Public Function OpenFile(ByVal path As String, ByVal mode As Integer) As Short
-        Return Open(path, mode)
-    End Function
-
-    Public Function OpenDb(ByVal path As String, ByVal mode As Integer) As Short
-        Return Open(path, mode)
-    End Function
-
     ''' <summary>
     ''' Closes the file and frees its handle. Without an open file it only returns status 3.
     ''' </summary>
@@ -72,10 +64,6 @@ Public Class CacheLookup
         recordHandle = -1
     End Function
 
-    Public Function CloseFile() As Short
-        Return Close()
-    End Function
-
 #End Region
 
 #Region "Handle, record count and stamp"
@@ -85,30 +73,6 @@ Public Class CacheLookup
     ''' </summary>
     Public Function FileHandle() As Short
         Return recordHandle
-    End Function
-
-    Public Function GetBuffer() As Short
-        Return FileHandle()
-    End Function
-
-    Public Function BufferHandle() As Short
-        Return FileHandle()
-    End Function
-
-    Public Function Handle() As Short
-        Return FileHandle()
-    End Function
-
-    Public Function Buffer() As Short
-        Return FileHandle()
-    End Function
-
-    Public Function GetHandle() As Short
-        Return FileHandle()
-    End Function
-
-    Public Function RecordIndex() As Short
-        Return FileHandle()
     End Function
 
     Private Function ReadStat(ByRef stat As PackedRecord) As Short
@@ -132,18 +96,6 @@ Public Class CacheLookup
     Public Function GetStamp() As String
         Dim count As Integer = Threading.Interlocked.Increment(stampCount) Mod 10000
         Return Now.ToString("yyMMddHHmmss") & count.ToString("0000")
-    End Function
-
-    Public Function PositionKey() As String
-        Return GetStamp()
-    End Function
-
-    Public Function CurrentPosition() As String
-        Return GetStamp()
-    End Function
-
-    Public Function CurrentKey() As String
-        Return GetStamp()
     End Function
 
 #End Region
@@ -186,30 +138,6 @@ Public Class CacheLookup
         SetKey(text, Len(text) + 1, offset)
     End Sub
 
-    Public Sub SetKeyField(ByVal value As Integer, ByVal offset As Integer)
-        SetKey(value, offset)
-    End Sub
-
-    Public Sub SetOption(ByVal value As Integer, ByVal offset As Integer)
-        SetKey(value, offset)
-    End Sub
-
-    Public Sub SeekKey(ByVal value As Integer, ByVal offset As Integer)
-        SetKey(value, offset)
-    End Sub
-
-    Public Sub Seek(ByVal value As Integer, ByVal offset As Integer)
-        SetKey(value, offset)
-    End Sub
-
-    Public Sub SetKeyText(ByVal text As String, ByVal length As Integer, ByVal offset As Integer)
-        SetKey(text, length, offset)
-    End Sub
-
-    Public Sub SetCriteria(ByVal text As String, ByVal length As Integer, ByVal offset As Integer)
-        SetKey(text, length, offset)
-    End Sub
-
 #End Region
 
 #Region "Record operations"
@@ -236,35 +164,11 @@ Public Class CacheLookup
         Return Execute(OpGetEqual, keyNumber)
     End Function
 
-    Public Function SeekEqual(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetEqual(keyNumber)
-    End Function
-
-    Public Function Find(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetEqual(keyNumber)
-    End Function
-
-    Public Function ReadForUpdate(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetEqual(keyNumber)
-    End Function
-
     ''' <summary>
     ''' Reads the record after the current one in the key's order; 9 at the end of the file.
     ''' </summary>
     Public Function GetNext(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
         Return Execute(OpGetNext, keyNumber)
-    End Function
-
-    Public Function MoveNext(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetNext(keyNumber)
-    End Function
-
-    Public Function NextItem(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetNext(keyNumber)
-    End Function
-
-    Public Function GetNextKey(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetNext(keyNumber)
     End Function
 
     ''' <summary>
@@ -274,20 +178,8 @@ Public Class CacheLookup
         Return Execute(OpGetGreaterOrEqual, keyNumber)
     End Function
 
-    Public Function SeekGreaterOrEqual(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetGreaterOrEqual(keyNumber)
-    End Function
-
     Public Function GetFirst(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
         Return Execute(OpGetFirst, keyNumber)
-    End Function
-
-    Public Function MoveFirst(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetFirst(keyNumber)
-    End Function
-
-    Public Function FirstItem(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return GetFirst(keyNumber)
     End Function
 
     Public Function GetLast(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
@@ -307,14 +199,6 @@ Public Class CacheLookup
     ''' </summary>
     Public Function Update(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
         Return Execute(OpUpdate, keyNumber)
-    End Function
-
-    Public Function WriteRecord(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return Update(keyNumber)
-    End Function
-
-    Public Function ReplItem(ByVal keyNumber As Integer, Optional ByVal lockBias As Integer = 0) As Short
-        Return Update(keyNumber)
     End Function
 
     ''' <summary>

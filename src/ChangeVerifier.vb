@@ -30,13 +30,13 @@ Friend Module ChangeVerifier
         Dim reportPath As String = String.Empty
 
         status = mainFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.MainFileName(), 0)
-        If status <> statusCodes.edrvSuccess() Then
+        If status <> statusCodes.StatusOk() Then
             mainFile = Nothing
             Throw New ApplicationException(StringTable.GetString(1208425128) & CStr(status))
         End If
 
         status = lookupFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.LookupFileName(), -2)
-        If status <> statusCodes.edrvSuccess() Then
+        If status <> statusCodes.StatusOk() Then
             mainFile.Close()
             mainFile = Nothing
             lookupFile = Nothing
@@ -45,10 +45,10 @@ Friend Module ChangeVerifier
 
         ' The accessors are given each file's record index, so this must come after both opens
         ' succeed.
-        mainRecord.TrySelectRecord(mainFile.RecordIndex())
-        lookupRecord.TrySelectRecord(lookupFile.RecordIndex())
+        mainRecord.TrySelectRecord(mainFile.FileHandle())
+        lookupRecord.TrySelectRecord(lookupFile.FileHandle())
 
-        status = mainFile.FirstItem(0)
+        status = mainFile.GetFirst(0)
 
         If Options.ReportEnabled Then
             report = New ReportWriter("Dev repair", "File: #ENTERPRISE.ACCDB")
@@ -63,19 +63,19 @@ Friend Module ChangeVerifier
             report.WriteLine(String.Empty)
         End If
 
-        ' status from Find or ReplItem is overwritten by NextItem. A key missing from the lookup
+        ' status from GetEqual or Update is overwritten by GetNext. A key missing from the lookup
         ' file is therefore neither an error nor a difference.
-        Do While status <> statusCodes.edrvEndOfFile()
+        Do While status <> statusCodes.StatusEndOfFile()
 
-            If status <> statusCodes.edrvSuccess() Then
+            If status <> statusCodes.StatusOk() Then
                 errorCount += 1
             Else
                 differs = False
 
-                lookupFile.SeekKey(mainRecord.PrimaryCode, 0)
-                status = lookupFile.Find(1, 0)
+                lookupFile.SetKey(CInt(mainRecord.PrimaryCode), 0)
+                status = lookupFile.GetEqual(1, 0)
 
-                If status = statusCodes.edrvSuccess() Then
+                If status = statusCodes.StatusOk() Then
 
                     If mainRecord.PrimaryTitle <> lookupRecord.Title Then
                         differs = True
@@ -106,10 +106,10 @@ Friend Module ChangeVerifier
                     ' This seek replaces the lookup record that lookupRecord shows, so the primary fields
                     ' must be compared and copied before it. The secondary key is checked only
                     ' when the primary code was found.
-                    lookupFile.SeekKey(mainRecord.SecondaryKey, 0)
-                    status = lookupFile.Find(1, 0)
+                    lookupFile.SetKey(CInt(mainRecord.SecondaryKey), 0)
+                    status = lookupFile.GetEqual(1, 0)
 
-                    If status = statusCodes.edrvSuccess() Then
+                    If status = statusCodes.StatusOk() Then
 
                         If mainRecord.SecondaryTitle <> lookupRecord.Title Then
                             differs = True
@@ -152,8 +152,8 @@ Friend Module ChangeVerifier
                             report.WriteLine(StringTable.GetString(1208425942) & CStr(mainRecord.PrimaryCode) & StringTable.GetString(1208425920) & CStr(mainRecord.SecondaryKey))
                         End If
                         ' Runs once per record, after both sets of fields have been copied.
-                        status = mainFile.ReplItem(0, 0)
-                        If status <> statusCodes.edrvSuccess() Then
+                        status = mainFile.Update(0, 0)
+                        If status <> statusCodes.StatusOk() Then
                             errorCount += 1
                         End If
                     End If
@@ -161,16 +161,16 @@ Friend Module ChangeVerifier
 
             End If
 
-            status = mainFile.NextItem(0)
+            status = mainFile.GetNext(0)
 
         Loop
 
         'Close all files
 
-        mainFile.CloseFile()
+        mainFile.Close()
         mainRecord = Nothing
         mainFile = Nothing
-        lookupFile.CloseFile()
+        lookupFile.Close()
         lookupRecord = Nothing
         lookupRecord = Nothing
         fileNames = Nothing

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The record manager's status codes that the callers tell apart, under each caller's name: 0 for
+''' The record manager's status codes that the callers tell apart: 0 for
 ''' success, 9 for the end of the file and 4 for a key that is not found.
 ''' </summary>
 Public MustInherit Class ComServerBase
@@ -11,36 +11,8 @@ Public MustInherit Class ComServerBase
         Return 0
     End Function
 
-    Public Function NoError() As Short
-        Return StatusOk()
-    End Function
-
-    Public Function SuccessCode() As Short
-        Return StatusOk()
-    End Function
-
-    Public Function SuccessStatus() As Short
-        Return StatusOk()
-    End Function
-
-    Public Function edrvSuccess() As Short
-        Return StatusOk()
-    End Function
-
     Public Function StatusEndOfFile() As Short
         Return 9
-    End Function
-
-    Public Function EndOfFile() As Short
-        Return StatusEndOfFile()
-    End Function
-
-    Public Function EndOfFileCode() As Short
-        Return StatusEndOfFile()
-    End Function
-
-    Public Function edrvEndOfFile() As Short
-        Return StatusEndOfFile()
     End Function
 
     Public Function KeyNotFound() As Short

@@ -64,9 +64,9 @@ Module ConsistencyChecker
 
         ' These calls take the table handles, so they run only after all three opens have
         ' succeeded.
-        view.Activate(viewTable.Handle)
-        slot.Open(slotTable.Handle)
-        summary.Load(summaryTable.Handle)
+        view.Activate(viewTable.FileHandle)
+        slot.Open(slotTable.FileHandle)
+        summary.Load(summaryTable.FileHandle)
 
         If Options.CreateReport Then
             report = New ReportWriter(StringTable.GetString(1208425399), StringTable.GetString(1208425367))
@@ -91,7 +91,7 @@ Module ConsistencyChecker
                 slotTable.SetKey(view.Priority, 0)
                 ' The summary lookup runs only when the slot lookup found a match, so one view
                 ' record is counted at most once.
-                status = slotTable.Find(4, 0)
+                status = slotTable.GetEqual(4, 0)
                 If status <> statusCodes.StatusOk Then
                     badCount = badCount + 1
                     ' Without fix, bad records are only counted. Nothing is deleted and no record
@@ -101,7 +101,7 @@ Module ConsistencyChecker
                     End If
                 Else
                     summaryTable.SetKey(view.Flags, 0)
-                    status = summaryTable.Find(0, 0)
+                    status = summaryTable.GetEqual(0, 0)
                     If status <> statusCodes.StatusOk Then
                         badCount = badCount + 1
                         If fix Then
@@ -206,8 +206,8 @@ Module RecordReconciler
             Throw New System.ApplicationException(StringTable.GetString(1208425444) & CStr(status))
         End If
 
-        summary.Load(summaryTable.Handle)
-        view.Activate(viewTable.Handle)
+        summary.Load(summaryTable.FileHandle)
+        view.Activate(viewTable.FileHandle)
 
         If Options.CreateReport Then
             report = New ReportWriter(StringTable.GetString(1208423932), StringTable.GetString(1208423910))
@@ -241,16 +241,16 @@ Module RecordReconciler
                 ' record is added only when that key is missing.
                 viewTable.SetKey(summary.[End], 0)
                 viewTable.SetKey(CByte(1), 4)
-                If viewTable.Find(2, 0) <> statusCodes.StatusOk Then
+                If viewTable.GetEqual(2, 0) <> statusCodes.StatusOk Then
                     If fix Then
-                        ' The view buffer still holds the record read by GetLast or Find. Without
+                        ' The view buffer still holds the record read by GetLast or GetEqual. Without
                         ' Clear, its other fields would be carried into the new record.
                         view.OpenCheckIndex()
                         nextNumber = nextNumber + 1
                         view.Offset = nextNumber
                         view.Flags = summary.Start
                         view.Priority = summary.[End]
-                        view.[Alias] = viewTable.CurrentKey
+                        view.[Alias] = viewTable.GetStamp
                         view.Enabled = True
                         view.Level = 1
                         If viewTable.Insert(0) <> statusCodes.StatusOk Then

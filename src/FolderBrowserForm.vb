@@ -571,7 +571,7 @@ Public Class FolderBrowserForm
                     oDatasource = New CacheLookup
                     oPathRecord = New DetailRecord
                     'open path file
-                    RecordStore.gErrorCode = oDatasource.OpenDb(Directory.FullName & "\" & mSageData.GetPathFileName(), -2)
+                    RecordStore.gErrorCode = oDatasource.Open(Directory.FullName & "\" & mSageData.GetPathFileName(), -2)
                     If RecordStore.gErrorCode = 0 Then
                         oPathRecord.Load(oDatasource.FileHandle())
                         oDatasource.GetFirst(0)

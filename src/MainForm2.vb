@@ -57,13 +57,13 @@ Public NotInheritable Class MainForm2
 
         ' The record's setters write into the lookup buffer, so it is attached before the fields
         ' are filled and Insert is called.
-        record.Attach(lookup.GetBuffer())
+        record.Attach(lookup.FileHandle())
         ' The key length is taken from the code string written below, plus one, not from the key
         ' text.
         lookup.SetKey(StringTable.GetText(1208463945), CShort(Len(StringTable.GetText(1208463927)) + 1), 0S)
 
         ' Success here means the record already exists, and only a message is shown.
-        RecordStore.LastStatus = lookup.SeekEqual(0S, 0S)
+        RecordStore.LastStatus = lookup.GetEqual(0S, 0S)
         If RecordStore.LastStatus = statusCodes.StatusOk() Then
             MsgBox(StringTable.GetText(1208463910), , Nothing)
         Else
@@ -142,12 +142,12 @@ Public NotInheritable Class MainForm2
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), 0S)
 
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
 
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
 
         _reportWriter.WriteLine(String.Empty)
         _reportWriter.WriteLine(StringTable.GetText(1208464795))
@@ -164,7 +164,7 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             ' The table holds only the current document's lines and is cleared for each header.
             _resultsTable.Rows.Clear()
 
@@ -172,7 +172,7 @@ Public NotInheritable Class MainForm2
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
 
             tot_cost = 0
@@ -184,7 +184,7 @@ Public NotInheritable Class MainForm2
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
             ' The same seek again, so the second loop starts from the document's first line.
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 ' Each pass of the For reads the current line and moves to the next. One sweep
@@ -208,7 +208,7 @@ Public NotInheritable Class MainForm2
                         referenceKeys(referenceCount) = entry.ReferenceKey
                     End If
 
-                    status = detailFile.MoveNext(1S, 0S)
+                    status = detailFile.GetNext(1S, 0S)
 
                 Next
             End While
@@ -266,7 +266,7 @@ Public NotInheritable Class MainForm2
             End If
 
             ' Moves along the header index used by the initial seek.
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
 
         End While
 
@@ -343,12 +343,12 @@ Public NotInheritable Class MainForm2
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), 0S)
 
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
 
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
 
         _reportWriter.WriteLine(String.Empty)
         _reportWriter.WriteLine(StringTable.GetText(1208464795))
@@ -363,14 +363,14 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
 
             ' process transactions
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
 
             tot_cost = 0
@@ -381,7 +381,7 @@ Public NotInheritable Class MainForm2
 
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 ' Each pass of the For reads the current line and moves to the next. One sweep
@@ -405,7 +405,7 @@ Public NotInheritable Class MainForm2
                         referenceKeys(referenceCount) = entry.ReferenceKey
                     End If
 
-                    status = detailFile.MoveNext(1S, 0S)
+                    status = detailFile.GetNext(1S, 0S)
 
                 Next
             End While
@@ -462,7 +462,7 @@ Public NotInheritable Class MainForm2
 
             End If
 
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
 
         End While
 
@@ -522,11 +522,11 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), -2S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
         While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
@@ -534,12 +534,12 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
             total = 0
             max_line_num = 0
@@ -571,7 +571,7 @@ Public NotInheritable Class MainForm2
                     insertedCount += 1
                 End If
             End If
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
         End While
         entry = Nothing
         detailFile.Close()
@@ -633,11 +633,11 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), 0S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
         While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
@@ -645,12 +645,12 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
             total = 0
             max_line_num = 0
@@ -723,7 +723,7 @@ Public NotInheritable Class MainForm2
                     insertedCount += 1
                 End If
             End If
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
         End While
         MainStatusLabel.Text = String.Empty
         entry = Nothing
@@ -810,17 +810,17 @@ Public NotInheritable Class MainForm2
         status = lineHeaderFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = lineFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), -2S)
 
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
-        lineHeader.TrySelectRecord(lineHeaderFile.GetBuffer())
-        lineEntry.Attach(lineFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
+        lineHeader.TrySelectRecord(lineHeaderFile.FileHandle())
+        lineEntry.Attach(lineFile.FileHandle())
 
         headerFile.SetKey(journalType, 0S)
         ' The header seek here keys on journal type with 0 in two other key positions, not on the
         ' text the other passes use.
         headerFile.SetKey(0, 2S)
         headerFile.SetKey(0, 6S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
 
         While status = statusCodes.StatusOk()
 
@@ -830,14 +830,14 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
 
             ' process transactions
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
 
             tot_cost = 0
@@ -851,7 +851,7 @@ Public NotInheritable Class MainForm2
 
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
 
@@ -886,7 +886,7 @@ Public NotInheritable Class MainForm2
                     referenceKeys(referenceCount) = entry.ReferenceKey
                 End If
 
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
 
             End While
 
@@ -950,11 +950,11 @@ Public NotInheritable Class MainForm2
                 ' reference followed by the same text the main seek uses. The key length is the
                 ' reference length plus one.
                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
-                status = lineHeaderFile.SeekEqual(9S, 0S)
+                status = lineHeaderFile.GetEqual(9S, 0S)
                 If status = statusCodes.StatusOk() Then
                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                     lineFile.SetKey(0S, 4S)
-                    status = lineFile.SeekGreaterOrEqual(1S, 0S)
+                    status = lineFile.GetGreaterOrEqual(1S, 0S)
                     While status = statusCodes.StatusOk()
                         If lineEntry.DocumentKey <> lineHeader.DocumentKey Then Exit While
                         linkLine = lineEntry.LinkNumber
@@ -968,7 +968,7 @@ Public NotInheritable Class MainForm2
                             groupUsed(linkLine) = True
                             groupLine(linkLine) = lineEntry.LineNumber
                         End If
-                        status = lineFile.MoveNext(1S, 0S)
+                        status = lineFile.GetNext(1S, 0S)
                     End While
                 End If
 
@@ -1086,11 +1086,11 @@ Public NotInheritable Class MainForm2
                                 ' at a free line number of this document.
                                 lineHeaderFile.SetKey(10S, 0S)
                                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
-                                status = lineHeaderFile.SeekEqual(9S, 0S)
+                                status = lineHeaderFile.GetEqual(9S, 0S)
                                 If status = statusCodes.StatusOk() Then
                                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                                     lineFile.SetKey(groupLine(groupIndex), 4S)
-                                    status = lineFile.SeekGreaterOrEqual(1S, 0S)
+                                    status = lineFile.GetGreaterOrEqual(1S, 0S)
                                     While status = statusCodes.StatusOk()
                                         If lineEntry.DocumentKey <> lineHeader.DocumentKey OrElse lineEntry.LineNumber <> groupLine(groupIndex) Then Exit While
 
@@ -1236,7 +1236,7 @@ Public NotInheritable Class MainForm2
                                             End If
                                         End If
 
-                                        status = lineFile.MoveNext(1S, 0S)
+                                        status = lineFile.GetNext(1S, 0S)
                                     End While
                                 End If
                             End If
@@ -1305,7 +1305,7 @@ Public NotInheritable Class MainForm2
                 End If
             End If
 
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
 
         End While
 
@@ -1386,11 +1386,11 @@ Public NotInheritable Class MainForm2
         SetButtonsEnabled(False)
         status = headerFile.Open(RecordStore.DataPath & StringTable.GetText(1208447606), 0S)
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetText(1208447666), 0S)
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
         While status = statusCodes.StatusOk()
             If header.JournalType <> journalType Then Exit While
             record_count += 1
@@ -1398,12 +1398,12 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
             total = 0
             max_line_num = 0
@@ -1462,7 +1462,7 @@ Public NotInheritable Class MainForm2
                 If System.Math.Abs(total - adjustAmount) < 0.00001 Then
                     detailFile.SetKey(header.DocumentKey, 0S)
                     detailFile.SetKey(0S, 4S)
-                    status = detailFile.SeekEqual(1S, 0S)
+                    status = detailFile.GetEqual(1S, 0S)
                     If status = statusCodes.StatusOk() Then
                         newAmount = entry.Amount - total
                         entry.Amount = newAmount
@@ -1514,7 +1514,7 @@ Public NotInheritable Class MainForm2
                     End If
                 End If
             End If
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
         End While
         MainStatusLabel.Text = String.Empty
         entry = Nothing
@@ -1603,14 +1603,14 @@ Public NotInheritable Class MainForm2
         status = lineHeaderFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.HeaderFileName(), -2S)
         status = lineFile.Open(RecordStore.DataPath & StringTable.GetText(1208429051) & fileNames.DetailFileName(), -2S)
 
-        header.TrySelectRecord(headerFile.GetBuffer())
-        entry.Attach(detailFile.GetBuffer())
-        lineHeader.TrySelectRecord(lineHeaderFile.GetBuffer())
-        lineEntry.Attach(lineFile.GetBuffer())
+        header.TrySelectRecord(headerFile.FileHandle())
+        entry.Attach(detailFile.FileHandle())
+        lineHeader.TrySelectRecord(lineHeaderFile.FileHandle())
+        lineEntry.Attach(lineFile.FileHandle())
 
         headerFile.SetKey(journalType, 0S)
         headerFile.SetKey(StringTable.GetText(1208425602), 1S, 2S)
-        status = headerFile.SeekGreaterOrEqual(9S, 0S)
+        status = headerFile.GetGreaterOrEqual(9S, 0S)
 
         While status = statusCodes.StatusOk()
 
@@ -1620,14 +1620,14 @@ Public NotInheritable Class MainForm2
             System.Windows.Forms.Application.DoEvents()
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             _resultsTable.Rows.Clear()
 
             ' process transactions
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
                 AddEntryRow(entry)
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
             End While
 
             tot_cost = 0
@@ -1641,7 +1641,7 @@ Public NotInheritable Class MainForm2
 
             detailFile.SetKey(header.DocumentKey, 0S)
             detailFile.SetKey(0S, 4S)
-            status = detailFile.SeekGreaterOrEqual(1S, 0S)
+            status = detailFile.GetGreaterOrEqual(1S, 0S)
             While status = statusCodes.StatusOk()
                 If entry.DocumentKey <> header.DocumentKey Then Exit While
 
@@ -1674,7 +1674,7 @@ Public NotInheritable Class MainForm2
                     referenceKeys(referenceCount) = entry.ReferenceKey
                 End If
 
-                status = detailFile.MoveNext(1S, 0S)
+                status = detailFile.GetNext(1S, 0S)
 
             End While
 
@@ -1738,11 +1738,11 @@ Public NotInheritable Class MainForm2
                 ' reference followed by the same text the main seek uses. The key length is the
                 ' reference length plus one.
                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
-                status = lineHeaderFile.SeekEqual(9S, 0S)
+                status = lineHeaderFile.GetEqual(9S, 0S)
                 If status = statusCodes.StatusOk() Then
                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                     lineFile.SetKey(0S, 4S)
-                    status = lineFile.SeekGreaterOrEqual(1S, 0S)
+                    status = lineFile.GetGreaterOrEqual(1S, 0S)
                     While status = statusCodes.StatusOk()
                         If lineEntry.DocumentKey <> lineHeader.DocumentKey Then Exit While
                         linkLine = lineEntry.LinkNumber
@@ -1761,7 +1761,7 @@ Public NotInheritable Class MainForm2
                             groupUsed(linkLine) = True
                             groupLine(linkLine) = lineEntry.LineNumber
                         End If
-                        status = lineFile.MoveNext(1S, 0S)
+                        status = lineFile.GetNext(1S, 0S)
                     End While
                 End If
 
@@ -1876,11 +1876,11 @@ Public NotInheritable Class MainForm2
                                 ' at a free line number of this document.
                                 lineHeaderFile.SetKey(11S, 0S)
                                 lineHeaderFile.SetKey(header.LinkedReference & StringTable.GetText(1208425602), CShort(Len(header.LinkedReference) + 1), 2S)
-                                status = lineHeaderFile.SeekEqual(9S, 0S)
+                                status = lineHeaderFile.GetEqual(9S, 0S)
                                 If status = statusCodes.StatusOk() Then
                                     lineFile.SetKey(lineHeader.DocumentKey, 0S)
                                     lineFile.SetKey(groupLine(groupIndex), 4S)
-                                    status = lineFile.SeekGreaterOrEqual(1S, 0S)
+                                    status = lineFile.GetGreaterOrEqual(1S, 0S)
                                     While status = statusCodes.StatusOk()
                                         If lineEntry.DocumentKey <> lineHeader.DocumentKey OrElse lineEntry.LineNumber <> groupLine(groupIndex) Then Exit While
 
@@ -2033,7 +2033,7 @@ Public NotInheritable Class MainForm2
                                             End If
                                         End If
 
-                                        status = lineFile.MoveNext(1S, 0S)
+                                        status = lineFile.GetNext(1S, 0S)
                                     End While
                                 End If
                             End If
@@ -2102,7 +2102,7 @@ Public NotInheritable Class MainForm2
                 End If
             End If
 
-            status = headerFile.MoveNext(9S, 0S)
+            status = headerFile.GetNext(9S, 0S)
 
         End While
 
@@ -2172,9 +2172,9 @@ Public NotInheritable Class MainForm2
         defaultAccount = 0
 
         Dim status As Short = lookup.Open(RecordStore.DataPath & StringTable.GetText(1208453480), -2S)
-        record.Attach(lookup.GetBuffer())
+        record.Attach(lookup.FileHandle())
         lookup.SetKey(StringTable.GetText(1208463945), CShort(Len(StringTable.GetText(1208463927)) + 1), 0S)
-        status = lookup.SeekEqual(0S, 0S)
+        status = lookup.GetEqual(0S, 0S)
         If status = 0 Then defaultAccount = record.Count
         record = Nothing
         lookup.Close()
@@ -2389,14 +2389,14 @@ Public NotInheritable Class MainForm2
         Dim docKey As Integer = CInt(_resultsTable.Rows(rowIndex).Item(StringTable.GetText(1208443773)))
         lineFile.SetKey(docKey, 0S)
         lineFile.SetKey(CShort(_resultsTable.Rows(rowIndex).Item(StringTable.GetText(1208465298))), 4S)
-        Dim status As Short = lineFile.SeekGreaterOrEqual(1S, 0S)
+        Dim status As Short = lineFile.GetGreaterOrEqual(1S, 0S)
 
         While status = statusCodes.StatusOk() And lineEntry.DocumentKey = docKey
             If lineEntry.LineType = lineType Then
                 account = lineEntry.AccountId
                 Exit While
             End If
-            status = lineFile.MoveNext(1S, 0S)
+            status = lineFile.GetNext(1S, 0S)
 
         End While
         ' When no line matched or its account is 0, the item's account is used with lineType as
@@ -2422,9 +2422,9 @@ Public NotInheritable Class MainForm2
 
         RecordStore.LastStatus = lookup.Open(RecordStore.DataPath & StringTable.GetText(1208422469), -2S)
         If RecordStore.LastStatus = 0 Then  ' file open correctly
-            reader.Attach(lookup.GetBuffer())
+            reader.Attach(lookup.FileHandle())
             lookup.SetKey(key, 0S)
-            RecordStore.LastStatus = lookup.SeekEqual(2S, 0S)
+            RecordStore.LastStatus = lookup.GetEqual(2S, 0S)
             If RecordStore.LastStatus = 0 Then
                 If flag = 1 Then
                     result = reader.GetPrimaryValue()

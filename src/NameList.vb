@@ -19,15 +19,15 @@ Module NameList
 
         ' The path is taken from the main form's data path text box rather than
         ' RecordStore.DataPath.
-        status = dataFile.OpenFile(My.Forms.MainForm.CompanyPathLabel.Text & StringTable.GetString(1208444244), CShort(-2))
+        status = dataFile.Open(My.Forms.MainForm.CompanyPathLabel.Text & StringTable.GetString(1208444244), CShort(-2))
 
         If status = 0 Then
 
             status = dataFile.GetFirst(CShort(0), CShort(0))
             Do While status = 0
                 ' Rows whose short at offset 86 equals 16 are left out of the list.
-                If RecordStore.GetShort(dataFile.BufferHandle(), CShort(86)) <> 16 Then
-                    name = RecordStore.GetString(dataFile.BufferHandle(), CShort(22), CShort(64))
+                If RecordStore.GetShort(dataFile.FileHandle(), CShort(86)) <> 16 Then
+                    name = RecordStore.GetString(dataFile.FileHandle(), CShort(22), CShort(64))
                     ' When the prefix matches, exactly the first two characters are dropped.
                     If name.StartsWith(StringTable.GetString(1208444228)) Then
                         name = name.Substring(2)
@@ -40,7 +40,7 @@ Module NameList
                 End If
                 status = dataFile.GetNext(CShort(0), CShort(0))
             Loop
-            dataFile.CloseFile()
+            dataFile.Close()
         Else
             MsgBox(StringTable.GetString(1208444219) + CStr(status))
         End If
@@ -110,9 +110,9 @@ Module NameList
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
         typeKey = recordType
-        status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), CShort(-2))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), CShort(-2))
         If status = statusCodes.StatusOk() Then
-            record.TrySelectRecord(dataFile.BufferHandle())
+            record.TrySelectRecord(dataFile.FileHandle())
             ' Seeks the first key-0 entry at or after this period and type. The walk stops at the
             ' first record with another period or type.
             dataFile.SetKey(CByte(0), CShort(0))
@@ -141,7 +141,7 @@ Module NameList
         End If
 
         record = Nothing
-        dataFile.CloseFile()
+        dataFile.Close()
         dataFile = Nothing
 
         Return latest
@@ -164,7 +164,7 @@ Module NameList
 
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
-        status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DateFile(), CShort(-2))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DateFile(), CShort(-2))
         If status <> statusCodes.StatusOk() Then
             dataFile = Nothing
             Return -1
@@ -173,14 +173,14 @@ Module NameList
         '###################################################
         'Check top 41 text fields
         '###################################################
-        record.TrySelectRecord(dataFile.BufferHandle())
+        record.TrySelectRecord(dataFile.FileHandle())
         dataFile.SetKey(CShort(4), CShort(0))
 
         status = dataFile.GetEqual(CShort(0), CShort(0))
 
 
         If status <> statusCodes.StatusOk() Then
-            status = dataFile.CloseFile()
+            status = dataFile.Close()
             dataFile = Nothing : record = Nothing
             Return (-1)
         End If
@@ -206,7 +206,7 @@ Module NameList
         Loop Until index > 41
 
 
-        status = dataFile.CloseFile()
+        status = dataFile.Close()
 
         dataFile = Nothing : record = Nothing : statusCodes = Nothing : fileNames = Nothing
 

@@ -17,9 +17,9 @@ Module Reconciler
         Dim status As Short
         Dim reportPath As String = String.Empty
 
-        status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208424694), CShort(0))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208424694), CShort(0))
         If status = 0 Then
-            classRecord.Attach(dataFile.BufferHandle())
+            classRecord.Attach(dataFile.FileHandle())
             If Options.WriteReport Then
                 ' Create a Version Check File
                 report = New ReportWriter(StringTable.GetString(1208424677), StringTable.GetString(1208424651))
@@ -88,7 +88,7 @@ Module Reconciler
             '*************************************************************
             'Close table files
             '***************************************************************^
-            dataFile.CloseFile()
+            dataFile.Close()
             classRecord = Nothing
         Else
             ' When the file fails to open, no report is created and 0 is returned.

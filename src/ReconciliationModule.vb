@@ -25,13 +25,13 @@ Module ReconciliationModule
     cols = Nothing
 
     status = transFile.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransFileName(), 0)
-    If Not (status = statusCodes.SuccessCode()) Then
+    If Not (status = statusCodes.StatusOk()) Then
       transFile = Nothing
       Throw New ApplicationException("An error occurred while Opening  GLTRANS file, Error Code:" & status)
     End If
 
     status = transHeaderFile.Open(RecordStore.DataPath + StringTable.GetString(1208429051) + fileNames.GetTransHeaderFileName(), -2)
-    If Not (status = statusCodes.SuccessCode()) Then
+    If Not (status = statusCodes.StatusOk()) Then
       transHeaderFile = Nothing
       ' The first file is closed before throwing so it is not left open.
       transFile.Close()
@@ -39,8 +39,8 @@ Module ReconciliationModule
       Throw New ApplicationException("An error occurred while Opening  GLTRANSHDR file, Error Code:" & status)
     End If
 
-    GLAudTable.TrySelectRecord(transFile.GetHandle())
-    GLAnalTable.Attach(transHeaderFile.GetHandle())
+    GLAudTable.TrySelectRecord(transFile.FileHandle())
+    GLAnalTable.Attach(transHeaderFile.FileHandle())
 
     If Options.WriteToOutFile Then
       output = New ReportWriter("Properties for GLTRANS has problems", "Analysis Code Table - Transactions with no related GLAnalysis trans")
@@ -57,10 +57,10 @@ Module ReconciliationModule
       output.WriteLine(String.Empty)
     End If
 
-    status = transFile.MoveFirst(1, 0)
+    status = transFile.GetFirst(1, 0)
     ' A failed read other than end of file is counted as an error and the scan goes on.
-    Do While status <> statusCodes.EndOfFileCode()
-      If status <> statusCodes.SuccessCode() Then
+    Do While status <> statusCodes.StatusEndOfFile()
+      If status <> statusCodes.StatusOk() Then
         errorCount += 1
       ElseIf GLAudTable.JournalType() = 3 Or GLAudTable.JournalType() = 4 Or (GLAudTable.JournalType() = 3 And GLAudTable.Balance() = 2) Or (GLAudTable.JournalType() = 4 And GLAudTable.Balance() = 3) Then
         ' Journal types 9 and 12 are never listed or checked.
@@ -75,14 +75,14 @@ Module ReconciliationModule
         End If
 
       End If
-      status = transFile.MoveNext(1, 0)
+      status = transFile.GetNext(1, 0)
 
     Loop
     Dim currJournaNr = -1
     Dim rowIndex = 0
-    status = transHeaderFile.MoveFirst(1, 0)
+    status = transHeaderFile.GetFirst(1, 0)
     ' This scan stops at the first status other than success.
-    Do While status = statusCodes.SuccessCode()
+    Do While status = statusCodes.StatusOk()
       GLAnalTable.ReadCurrent()
       Dim isCASHMGMT As Boolean = (GLAnalTable.ModuleType() = 3 And (GLAnalTable.SourceType() >= 13 And GLAnalTable.SourceType() <= 15 Or (GLAnalTable.SourceType() = 0 And GLAnalTable.Status() = -1))) Or (GLAnalTable.ModuleType() = 4 And GLAnalTable.SourceType() >= 19 And GLAnalTable.SourceType() <= 21)
       'header type cash management 
@@ -110,7 +110,7 @@ Module ReconciliationModule
           End If
         End If
       End If
-      status = transHeaderFile.MoveNext(1, 0)
+      status = transHeaderFile.GetNext(1, 0)
     Loop
     Dim row As DataRow
     Dim diff As Double
@@ -128,15 +128,15 @@ Module ReconciliationModule
                            & " Alloc Amount : " & CDbl(row.Item("GLAlloc")) & " Anal Amount : " & CDbl(row.Item("GLAnal")))
         End If
         If (applyFixes) Then
-          transFile.Seek(CInt(row.Item("JournalNr").ToString()), 0)
-          status = transFile.ReadForUpdate(1, 0)
-          If status = statusCodes.SuccessCode() Then
+          transFile.SetKey(CInt(row.Item("JournalNr").ToString()), 0)
+          status = transFile.GetEqual(1, 0)
+          If status = statusCodes.StatusOk() Then
             ' Taking the difference off the journal's first ledger amount makes the check above
             ' come out zero; a journal of one row gets the negated analysis total.
             GLAudTable.Balance = GLAudTable.Balance() - CDbl(row.Item("GLAlloc")) - CDbl(row.Item("GLAnal"))
 
             status = transFile.Update(1, 0)
-            If status = statusCodes.SuccessCode() Then
+            If status = statusCodes.StatusOk() Then
               fixedCount += 1
             Else
               errorCount += 1

@@ -110,7 +110,7 @@ Module RecordExporter
                         StkCode_Record.Text15 = CStr(LokDataRow.Item(StringTable.GetString(1208445246)))
                         ' The new record takes the file's current position as left by the failed
                         ' lookup.
-                        StkCode_Record.Text24 = StkCode_File.CurrentPosition()
+                        StkCode_Record.Text24 = StkCode_File.GetStamp()
                         Status = StkCode_File.Insert(KeyNumber)
                         ' In write mode only successful updates are counted. A failed update is
                         ' still in the report but not in the total.

@@ -31,7 +31,7 @@ Friend Module RecordLoader
 
         status = periodFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.CompanyFileName(), -2)
 
-        If status <> statusCodes.NoError() Then
+        If status <> statusCodes.StatusOk() Then
             MsgBox(StringTable.GetString(1208418448) & CStr(status))
             periodFile = Nothing
             statusCodes = Nothing
@@ -43,11 +43,11 @@ Friend Module RecordLoader
 
         ' Looks up the period record on key 0. If the lookup fails, the file is closed and False
         ' is returned.
-        periodFile.SetKeyField(4, 0)
+        periodFile.SetKey(4, 0)
 
         status = periodFile.GetEqual(0, 0)
 
-        If status <> statusCodes.NoError() Then
+        If status <> statusCodes.StatusOk() Then
             MsgBox(StringTable.GetString(1208418403) & CStr(status))
             periodFile.Close()
             periodFile = Nothing
@@ -59,7 +59,7 @@ Friend Module RecordLoader
         End If
 
 
-        periodDates.TrySelectRecord(periodFile.Handle())
+        periodDates.TrySelectRecord(periodFile.FileHandle())
         periodDates.CalculatePeriods()
 
         ' All 42 start and end dates are copied out so the period file can be closed before the
@@ -76,7 +76,7 @@ Friend Module RecordLoader
 
         status = entryFile.Open(prefix & StringTable.GetString(1208429051) & fileNames.JournalFileName(), -2)
 
-        If status <> statusCodes.NoError() Then
+        If status <> statusCodes.StatusOk() Then
             MsgBox(StringTable.GetString(1208418358) & prefix & ".adm, code = " & CStr(status))
             entryFile = Nothing
             GoTo computeDownExit
@@ -90,7 +90,7 @@ Friend Module RecordLoader
             GoTo computeDownExit
         End If
 
-        entry.TrySelectRecord(entryFile.Handle())
+        entry.TrySelectRecord(entryFile.FileHandle())
 
         My.Forms.MainForm.StatusLabel.ForeColor = Color.DarkBlue
         My.Forms.MainForm.StatusLabel.Text = StringTable.GetString(1208419278) & CStr(recordCount) & StringTable.GetString(1208419262)
@@ -106,7 +106,7 @@ Friend Module RecordLoader
 
         status = entryFile.GetFirst(0)
 
-        While (status = statusCodes.NoError())
+        While (status = statusCodes.StatusOk())
 
             recordIndex += 1
 
@@ -137,7 +137,7 @@ Friend Module RecordLoader
 
             ' End of file ends the loop normally. Any other error shows a message and jumps to
             ' cleanup.
-            If status <> statusCodes.NoError() And status <> statusCodes.EndOfFile() Then
+            If status <> statusCodes.StatusOk() And status <> statusCodes.StatusEndOfFile() Then
                 MsgBox(StringTable.GetString(1208419239))
                 entryFile.Close()
                 GoTo computeDownExit
@@ -154,7 +154,7 @@ Friend Module RecordLoader
 ' failed to open or a read failed, so the last status is neither success nor end of file.
 computeDownExit:
 
-        LoadRecords = (status = statusCodes.NoError() Or status = statusCodes.EndOfFile())
+        LoadRecords = (status = statusCodes.StatusOk() Or status = statusCodes.StatusEndOfFile())
         entryFile = Nothing
         statusCodes = Nothing
         fileNames = Nothing

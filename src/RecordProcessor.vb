@@ -29,21 +29,21 @@ Friend Module RecordProcessor
         ' The journal is opened with mode 0, where the detail file and the files in LoadRecords
         ' use -2. Only the journal is updated or deleted here.
         status = entryFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalFileName(), 0)
-        If status <> statusCodes.NoError() Then
+        If status <> statusCodes.StatusOk() Then
             entryFile = Nothing
             Throw New ApplicationException(StringTable.GetString(1208424465) & CStr(status))
         End If
 
         status = detailFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.JournalDetailFileName(), -2)
-        If status <> statusCodes.NoError() Then
+        If status <> statusCodes.StatusOk() Then
             detailFile = Nothing
             entryFile.Close()
             entryFile = Nothing
             Throw New ApplicationException(StringTable.GetString(1208425895) & CStr(status))
         End If
 
-        entry.TrySelectRecord(entryFile.Handle())
-        detail.Attach(detailFile.Handle())
+        entry.TrySelectRecord(entryFile.FileHandle())
+        detail.Attach(detailFile.FileHandle())
 
         If Options.WriteReport Then
             report = New ReportWriter(StringTable.GetString(1208425850), StringTable.GetString(1208425821))
@@ -60,24 +60,24 @@ Friend Module RecordProcessor
 
         ' Seeds key 7 with 7 in its first field, so GetGreaterOrEqual starts at the first type-7
         ' entry.
-        entryFile.SetKeyField(7, 0)
-        entryFile.SetKeyField(0, 2)
-        entryFile.SetKeyText(StringTable.GetString(1208425602), 1, 4)
+        entryFile.SetKey(7, 0)
+        entryFile.SetKey(0, 2)
+        entryFile.SetKey(StringTable.GetString(1208425602), 1, 4)
 
         status = entryFile.GetGreaterOrEqual(7, 0)
 
         ' The scan stops at end of file or at the first entry of another type.
-        While Not (status = statusCodes.EndOfFile()) And entry.JournalType() = 7
+        While Not (status = statusCodes.StatusEndOfFile()) And entry.JournalType() = 7
 
             ' A read error is counted, and the scan still moves on to the next key.
-            If status <> statusCodes.NoError() Then
+            If status <> statusCodes.StatusOk() Then
                 errorCount += 1
             ElseIf entry.LinkNumber() = 0 Then
-                detailFile.SetKeyField(entry.DocumentKey(), 0)
-                detailFile.SetKeyField(0, 4)
+                detailFile.SetKey(entry.DocumentKey(), 0)
+                detailFile.SetKey(0, 4)
                 status = detailFile.GetEqual(1, 0)
 
-                If status = statusCodes.NoError() Then
+                If status = statusCodes.StatusOk() Then
                     If Options.WriteReport Then
                         If fixErrors Then
                             report.WriteLine(StringTable.GetString(1208425594) & CStr(entry.DocumentKey()) & StringTable.GetString(1208425579))
@@ -90,7 +90,7 @@ Friend Module RecordProcessor
                     If fixErrors Then
                         entry.LinkNumber = detail.EntryId()
                         status = entryFile.Update(7, 0)
-                        If status = statusCodes.NoError() Then
+                        If status = statusCodes.StatusOk() Then
                             fixedCount += 1
                         Else
                             errorCount += 1
@@ -112,7 +112,7 @@ Friend Module RecordProcessor
 
                     If fixErrors Then
                         status = entryFile.Delete()
-                        If status = statusCodes.NoError() Then
+                        If status = statusCodes.StatusOk() Then
                             fixedCount += 1
                         Else
                             errorCount += 1
@@ -124,7 +124,7 @@ Friend Module RecordProcessor
                 End If
             End If
 
-            status = entryFile.GetNextKey(7, 0)
+            status = entryFile.GetNext(7, 0)
         End While
 
         detailFile.Close()

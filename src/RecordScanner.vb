@@ -18,9 +18,9 @@ Module RecordScanner
         Dim period As Short
         Dim reportPath As String = String.Empty
 
-        status = dataFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208422750), CShort(0))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), CShort(0))
         If status = 0 Then
-            itemRecord.TrySelectRecord(dataFile.BufferHandle())
+            itemRecord.TrySelectRecord(dataFile.FileHandle())
             If Options.WriteReport Then
                 ' Create a Version Check File
                 report = New ReportWriter(StringTable.GetString(1208446857), StringTable.GetString(1208446843))
@@ -95,7 +95,7 @@ Module RecordScanner
             '##################################################
             'Close table files
             '##################################################
-            dataFile.CloseFile()
+            dataFile.Close()
             itemRecord = Nothing
         Else
             MsgBox(StringTable.GetString(1208424465) + CStr(status))

@@ -36,7 +36,7 @@ Module ReportGenerator
     count = 0
 
     status = entryFile.Open(RecordStore.DataPath & "pjmp", -2)
-    If status <> statusCodes.SuccessStatus Then
+    If status <> statusCodes.StatusOk Then
       entryFile = Nothing
       statusCodes = Nothing
       MsgBox("Error bjx-204523>>>" & status)
@@ -45,7 +45,7 @@ Module ReportGenerator
 
     ' The entry file is already open at this point, so it is closed before leaving.
     status = journalFile.Open(RecordStore.DataPath & "jpac", 0)
-    If status <> statusCodes.SuccessStatus Then
+    If status <> statusCodes.StatusOk Then
       entryFile.Close()
       entryFile = Nothing
       journalFile = Nothing
@@ -53,10 +53,10 @@ Module ReportGenerator
       MsgBox("Error bjx-204524>>>" & status)
       Exit Sub
     End If
-    reader.Attach(entryFile.Buffer)
+    reader.Attach(entryFile.FileHandle)
     ' record is tied to journalFile's buffer here. InsertRecord passes nothing but journalFile to
     ' Insert, so this binding must be in place before any insert.
-    record.TrySelectRecord(journalFile.Buffer)
+    record.TrySelectRecord(journalFile.FileHandle)
     columns = table.Columns
     columns.Add("t", GetType(Integer))
     columns.Add("Bill", GetType(Integer))
@@ -80,7 +80,7 @@ Module ReportGenerator
     progress.MessageText = entryFile.RecordCount
 
     status = entryFile.GetFirst(1, 0)
-    Do While status = statusCodes.SuccessStatus
+    Do While status = statusCodes.StatusOk
       count += 1
       progress.Title = count
       entryId = reader.EntryId
@@ -95,7 +95,7 @@ Module ReportGenerator
         Catch ex As Exception
           MsgBox("Error>>>" & entryId & StringTable.GetString(1208418847) & ex.Message, MsgBoxStyle.OkOnly, "bjx-204525")
         End Try
-        If status = statusCodes.SuccessStatus Then
+        If status = statusCodes.StatusOk Then
           found = True
         Else
           ' A repeat of an id that is not in the journal adds no new row. It raises ty instead, so
@@ -585,7 +585,7 @@ Module ReportGenerator
     Dim status As Short
     status = lookup.Open(RecordStore.DataPath & "gap", -2)
     If status = 0 Then
-      view.Load(lookup.Buffer)
+      view.Load(lookup.FileHandle)
       lookup.SetKey(CShort(1), CShort(0))
       status = lookup.GetEqual(1, 0)
       If status = 0 Then
@@ -613,11 +613,11 @@ Module ReportGenerator
     Dim fileNames As New SecondaryComServer
     Try
       status = lookup.Open(RecordStore.DataPath & "jag" & fileNames.FileExtension, 0)
-      If status = statusCodes.SuccessStatus Then
-        slot.Open(lookup.Buffer)
+      If status = statusCodes.StatusOk Then
+        slot.Open(lookup.FileHandle)
         lookup.SetKey(CInt(accountId), 0)
         status = lookup.GetEqual(4, 0)
-        If status = statusCodes.SuccessStatus Then
+        If status = statusCodes.StatusOk Then
           target = record
           target.PaidInFull = slot.IsHidden
           ' Day offsets count from TransactionDate, which the caller must set first. A Score of 30
@@ -661,7 +661,7 @@ Module ReportGenerator
     Dim status As Short
     status = lookup.Open(RecordStore.DataPath & "uo", -2)
     If status = 0 Then
-      summary.Load(lookup.Buffer)
+      summary.Load(lookup.FileHandle)
       lookup.SetKey(accountId, 0)
       lookup.SetKey(0, 4)
       status = lookup.GetEqual(2, 0)
@@ -688,7 +688,7 @@ Module ReportGenerator
     Dim status As Short
     status = lookup.Open(RecordStore.DataPath & "uo", -2)
     If status = 0 Then
-      summary.Load(lookup.Buffer)
+      summary.Load(lookup.FileHandle)
       lookup.SetKey(accountId, 0)
       lookup.SetKey(0, 4)
       status = lookup.GetEqual(1, 0)
@@ -719,7 +719,7 @@ Module ReportGenerator
     Dim status As Short
     status = lookup.Open(RecordStore.DataPath & "agu", -2)
     If status = 0 Then
-      view.SetFileNumber(lookup.Buffer)
+      view.SetFileNumber(lookup.FileHandle)
       lookup.SetKey(accountId, 0)
       status = lookup.GetEqual(4, 0)
       If status = 0 Then

@@ -19,7 +19,7 @@ Module SlotScanner
 
         status = table.Open(RecordStore.DataPath & StringTable.GetString(1208422750), 0)
         If status = 0 Then
-            entry.TrySelectRecord(table.Handle)
+            entry.TrySelectRecord(table.FileHandle)
             If Options.CreateReport Then
                 report = New ReportWriter(StringTable.GetString(1208446680), StringTable.GetString(1208446666))
                 reportPath = report.GetFilePath()

@@ -30,25 +30,25 @@ Module Verifier
         lastId = 0
         report = Nothing
 
-        status = balanceFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
+        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
         If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420296) + CStr(status))
         End If
 
-        status = historyFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.HistoryFile(), CShort(0))
+        status = historyFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.HistoryFile(), CShort(0))
         If status <> statusCodes.StatusOk() Then
             'Error
 
-            balanceFile.CloseFile()
+            balanceFile.Close()
             balanceFile = Nothing
             historyFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420251) + CStr(status))
         End If
 
-        balanceRecord.Load(balanceFile.BufferHandle())
-        historyRecord.Open(historyFile.BufferHandle())
+        balanceRecord.Load(balanceFile.FileHandle())
+        historyRecord.Open(historyFile.FileHandle())
 
         '##################################################
         ' Print Version Report Header
@@ -134,7 +134,7 @@ Module Verifier
                         ' rows the other way, through Step.
                         balanceRecord.[End] = historyRecord.Priority()
                         balanceRecord.[Step] = 0
-                        balanceRecord.Footer = balanceFile.PositionKey()
+                        balanceRecord.Footer = balanceFile.GetStamp()
                         ' Inserts through key 2, the same key used for the lookup.
                         status = balanceFile.Insert(CShort(2))
 
@@ -155,10 +155,10 @@ Module Verifier
         '*****************************************************
         ' Close Files
         '******************************************************
-        historyFile.CloseFile()
+        historyFile.Close()
         historyRecord = Nothing
         historyFile = Nothing
-        balanceFile.CloseFile()
+        balanceFile.Close()
         balanceRecord = Nothing
         balanceFile = Nothing
         fileNames = Nothing
@@ -211,7 +211,7 @@ Module Verifier
         fixedCount = 0
         lastId = 0
 
-        status = balanceFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
+        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
         If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
@@ -219,17 +219,17 @@ Module Verifier
         End If
 
         ' Open File
-        status = paymentFile.OpenFile(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
+        status = paymentFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
         If status <> statusCodes.StatusOk() Then
             'Error
-            balanceFile.CloseFile()
+            balanceFile.Close()
             balanceFile = Nothing
             paymentFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420205) + CStr(status))
         End If
 
-        balanceRecord.Load(balanceFile.BufferHandle())
-        paymentRecord.Initialize(paymentFile.BufferHandle())
+        balanceRecord.Load(balanceFile.FileHandle())
+        paymentRecord.Initialize(paymentFile.FileHandle())
 
         '*************************************************************
         ' Process Open History
@@ -282,7 +282,7 @@ Module Verifier
                         ' that Number finds this row.
                         balanceRecord.[Step] = paymentRecord.Number()
 
-                        balanceRecord.Footer = balanceFile.PositionKey()
+                        balanceRecord.Footer = balanceFile.GetStamp()
                         status = balanceFile.Insert(CShort(1))
                         If status <> statusCodes.StatusOk() Then
                             errorCount += 1
@@ -296,10 +296,10 @@ Module Verifier
 
         ' Close Files
 
-        paymentFile.CloseFile()
+        paymentFile.Close()
         paymentRecord = Nothing
         paymentFile = Nothing
-        balanceFile.CloseFile()
+        balanceFile.Close()
         balanceRecord = Nothing
         balanceFile = Nothing
         fileNames = Nothing

@@ -56,10 +56,10 @@ Public Class MaintenanceTests
         entry.Attach(file.FileHandle())
         file.SetKey(documentKey, 0)
         file.SetKey(0S, 4)
-        Dim status As Short = file.SeekGreaterOrEqual(1)
+        Dim status As Short = file.GetGreaterOrEqual(1)
         While status = 0 AndAlso entry.DocumentKey = documentKey
             result.Add(FormattableString.Invariant($"{entry.LineNumber} {entry.Amount} {entry.AccountId} {entry.TransactionKind}"))
-            status = file.MoveNext(1)
+            status = file.GetNext(1)
         End While
         file.Close()
         Return result
@@ -78,7 +78,7 @@ Public Class MaintenanceTests
         For Each documentKey As Integer In documentKeys
             file.SetKey(documentKey, 0)
             file.SetKey(0S, 4)
-            Assert.Equal(0S, file.SeekEqual(1))
+            Assert.Equal(0S, file.GetEqual(1))
             result.Add(FormattableString.Invariant($"{entry.ItemId} {entry.Quantity} '{entry.Description}'"))
         Next
         file.Close()
@@ -115,7 +115,7 @@ Public Class MaintenanceTests
         Dim record As New RecordAccessor3
         record.Attach(file.FileHandle())
         file.SetKey(StringTable.GetText(1208463927), 16, 0)
-        Assert.Equal(0S, file.SeekEqual(0))
+        Assert.Equal(0S, file.GetEqual(0))
         Assert.Equal(StringTable.GetText(1208464891), record.Name)
         Assert.Equal(24S, record.Number)
         Assert.Equal(0, record.Count)
@@ -129,7 +129,7 @@ Public Class MaintenanceTests
         Dim file As New CacheLookup
         Assert.Equal(0S, file.Open(SampleCompany.TableFile(1208453480), 0))
         file.SetKey(StringTable.GetText(1208463945), 16, 0)
-        Assert.Equal(0S, file.SeekEqual(0))
+        Assert.Equal(0S, file.GetEqual(0))
         Assert.Equal(0S, file.Delete())
         file.Close()
         Assert.Equal({Message(1208464656)}, Press(Function(f) f.RemoveFinanceChargesButton))
@@ -173,7 +173,7 @@ Public Class MaintenanceTests
         Dim header As New RecordAccessor
         header.TrySelectRecord(headers.FileHandle())
         headers.SetKey(2003, 0)
-        Assert.Equal(0S, headers.SeekEqual(1))
+        Assert.Equal(0S, headers.GetEqual(1))
         Assert.Equal(-105.3, header.Amount)
         headers.Close()
     End Sub

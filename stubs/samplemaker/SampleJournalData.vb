@@ -34,10 +34,10 @@ Public Module SampleJournalData
     Private Sub AddPeriods(ByVal fileName As String)
         Dim file As CacheLookup = OpenData(fileName)
         Dim periods As New RecordAccessor2
-        periods.TrySelectRecord(file.Handle())
+        periods.TrySelectRecord(file.FileHandle())
         periods.Clear()
         ' No property of the record class holds the record id, so it is written at its offset.
-        RecordStore.SetShort(file.Handle(), 0, 4S)
+        RecordStore.SetShort(file.FileHandle(), 0, 4S)
         periods.SetCount = 12
         For year As Integer = 0 To 2
             For month As Integer = 1 To 12
@@ -57,7 +57,7 @@ Public Module SampleJournalData
     Private Sub AddEntries(ByVal fileName As String)
         Dim file As CacheLookup = OpenData(fileName)
         Dim entry As New RecordAccessor
-        entry.TrySelectRecord(file.Handle())
+        entry.TrySelectRecord(file.FileHandle())
         Dim sequence As Integer = 0
         For Each item As Object() In New Object() {
                 New Object() {1S, #1/15/2019#}, New Object() {2S, #2/10/2019#}, New Object() {3S, #5/2/2019#},
@@ -83,7 +83,7 @@ Public Module SampleJournalData
     Private Sub AddLines()
         Dim file As CacheLookup = OpenData(RecordStore.DataPath & "pjmp")
         Dim line As New EntryReader
-        line.Attach(file.Handle())
+        line.Attach(file.FileHandle())
         Dim document As Integer = 0
         ' entry id, journal type, date, customer, vendor, amount, times
         For Each item As Object() In New Object() {
@@ -117,7 +117,7 @@ Public Module SampleJournalData
 
         Dim journal As CacheLookup = OpenData(RecordStore.DataPath & "jpac")
         Dim record As New RecordAccessor
-        record.TrySelectRecord(journal.Handle())
+        record.TrySelectRecord(journal.FileHandle())
         record.Reset()
         record.JournalType = 3
         record.Period = 3
@@ -136,7 +136,7 @@ Public Module SampleJournalData
     Private Sub AddLookups(ByVal names As ComClassExports.SecondaryComServer)
         Dim file As CacheLookup = OpenData(RecordStore.DataPath & "gap")
         Dim view As New RecordView
-        view.Load(file.Handle())
+        view.Load(file.FileHandle())
         view.Reset()
         view.ShortField3 = 1
         view.SetTitle(1, "Sample Salesperson")
@@ -145,7 +145,7 @@ Public Module SampleJournalData
 
         file = OpenData(RecordStore.DataPath & "jag" & names.FileExtension())
         Dim terms As New SlotRecord
-        terms.Open(file.Handle())
+        terms.Open(file.FileHandle())
         terms.CreateNew()
         terms.Nickname = "Sample terms"
         terms.Priority = CustomerId
@@ -158,7 +158,7 @@ Public Module SampleJournalData
 
         file = OpenData(RecordStore.DataPath & "uo")
         Dim address As New SummaryRecord
-        address.Load(file.Handle())
+        address.Load(file.FileHandle())
         For Each item As Object() In New Object() {New Object() {1, CustomerId, 0, "Customer Seven"}, New Object() {2, 0, VendorId, "Vendor Nine"}}
             address.ClearRecord()
             address.Start = CInt(item(0))
@@ -173,7 +173,7 @@ Public Module SampleJournalData
 
         file = OpenData(RecordStore.DataPath & "agu")
         Dim payment As New RecordView2
-        payment.SetFileNumber(file.Handle())
+        payment.SetFileNumber(file.FileHandle())
         payment.ClearFields()
         payment.Number5 = 5
         payment.Choice1 = 3

@@ -71,7 +71,7 @@ Public Module SampleMaintenanceA
     Private Sub AddSetupRecord()
         Dim file As CacheLookup = SampleCompany.OpenData(SampleCompany.TableFile(1208453480))
         Dim record As New RecordAccessor3
-        record.Attach(file.GetBuffer())
+        record.Attach(file.FileHandle())
         RecordStore.ClearRecord(file.FileHandle())
         record.Name = StringTable.GetText(1208464891)
         record.Code = StringTable.GetText(1208463945)
