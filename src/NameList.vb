@@ -19,15 +19,15 @@ Module NameList
 
         ' The path is taken from the main form's data path text box rather than
         ' RecordStore.DataPath.
-        status = dataFile.Open(My.Forms.MainForm.CompanyPathLabel.Text & StringTable.GetString(1208444244), CShort(-2))
+        status = dataFile.Open(My.Forms.MainForm.CompanyPathLabel.Text & StringTable.GetString(1208444244), -2)
 
         If status = 0 Then
 
-            status = dataFile.GetFirst(CShort(0), CShort(0))
+            status = dataFile.GetFirst(0, 0)
             Do While status = 0
                 ' Rows whose short at offset 86 equals 16 are left out of the list.
-                If RecordStore.GetShort(dataFile.FileHandle(), CShort(86)) <> 16 Then
-                    name = RecordStore.GetString(dataFile.FileHandle(), CShort(22), CShort(64))
+                If RecordStore.GetShort(dataFile.FileHandle(), 86) <> 16 Then
+                    name = RecordStore.GetString(dataFile.FileHandle(), 22, 64)
                     ' When the prefix matches, exactly the first two characters are dropped.
                     If name.StartsWith(StringTable.GetString(1208444228)) Then
                         name = name.Substring(2)
@@ -38,7 +38,7 @@ Module NameList
                     ' against.
                     Names(NameCount) = name.ToUpper.Trim
                 End If
-                status = dataFile.GetNext(CShort(0), CShort(0))
+                status = dataFile.GetNext(0, 0)
             Loop
             dataFile.Close()
         Else
@@ -110,17 +110,17 @@ Module NameList
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
         typeKey = recordType
-        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), CShort(-2))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DetailFile(), -2)
         If status = statusCodes.StatusOk() Then
             record.TrySelectRecord(dataFile.FileHandle())
             ' Seeks the first key-0 entry at or after this period and type. The walk stops at the
             ' first record with another period or type.
-            dataFile.SetKey(CByte(0), CShort(0))
-            dataFile.SetKey(CInt(1), CShort(1))
-            dataFile.SetKey(period, CShort(5))
-            dataFile.SetKey(typeKey, CShort(7))
-            dataFile.SetKey(CByte(0), CShort(9))
-            status = dataFile.GetGreaterOrEqual(CShort(0), CShort(0))
+            dataFile.SetKey(CByte(0), 0)
+            dataFile.SetKey(CInt(1), 1)
+            dataFile.SetKey(period, 5)
+            dataFile.SetKey(typeKey, 7)
+            dataFile.SetKey(CByte(0), 9)
+            status = dataFile.GetGreaterOrEqual(0, 0)
             While Not done
                 If status <> statusCodes.StatusOk() Then
                     done = True
@@ -129,7 +129,7 @@ Module NameList
                         If record.Sequence() > latest Then
                             latest = record.Sequence()
                         End If
-                        status = dataFile.GetNext(CShort(0), CShort(0))
+                        status = dataFile.GetNext(0, 0)
                     Else
                         done = True
                     End If
@@ -164,7 +164,7 @@ Module NameList
 
         Dim fileNames As New ComClassExports.SecondaryComServer()
 
-        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DateFile(), CShort(-2))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.DateFile(), -2)
         If status <> statusCodes.StatusOk() Then
             dataFile = Nothing
             Return -1
@@ -174,9 +174,9 @@ Module NameList
         'Check top 41 text fields
         '###################################################
         record.TrySelectRecord(dataFile.FileHandle())
-        dataFile.SetKey(CShort(4), CShort(0))
+        dataFile.SetKey(CShort(4), 0)
 
-        status = dataFile.GetEqual(CShort(0), CShort(0))
+        status = dataFile.GetEqual(0, 0)
 
 
         If status <> statusCodes.StatusOk() Then

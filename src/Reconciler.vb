@@ -17,7 +17,7 @@ Module Reconciler
         Dim status As Short
         Dim reportPath As String = String.Empty
 
-        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208424694), CShort(0))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208424694), 0)
         If status = 0 Then
             classRecord.Attach(dataFile.FileHandle())
             If Options.WriteReport Then
@@ -35,7 +35,7 @@ Module Reconciler
             End If
 
 
-            status = dataFile.GetFirst(CShort(0), CShort(0))
+            status = dataFile.GetFirst(0, 0)
             Do While status = 0
                 Dim slot As Short = 0
                 Do
@@ -81,7 +81,7 @@ Module Reconciler
                 '*************************************************************
                 ' Proces Next A/P history record 
                 '***************************************************************^
-                status = dataFile.GetNext(CShort(0), CShort(0))
+                status = dataFile.GetNext(0, 0)
 
             Loop
 

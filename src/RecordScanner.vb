@@ -18,7 +18,7 @@ Module RecordScanner
         Dim period As Short
         Dim reportPath As String = String.Empty
 
-        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), CShort(0))
+        status = dataFile.Open(RecordStore.DataPath & StringTable.GetString(1208422750), 0)
         If status = 0 Then
             itemRecord.TrySelectRecord(dataFile.FileHandle())
             If Options.WriteReport Then
@@ -45,10 +45,10 @@ Module RecordScanner
 
                 ' The seek key is type 10, the current period, and the string set at 1 and 4.
                 ' GetGreaterOrEqual lands on the first record at or after that key.
-                dataFile.SetKey(CShort(10), CShort(0))
-                dataFile.SetKey(period, CShort(2))
-                dataFile.SetKey(StringTable.GetString(1208425602), CShort(1), CShort(4))
-                status = dataFile.GetGreaterOrEqual(CShort(7), CShort(0))
+                dataFile.SetKey(CShort(10), 0)
+                dataFile.SetKey(period, 2)
+                dataFile.SetKey(StringTable.GetString(1208425602), 1, 4)
+                status = dataFile.GetGreaterOrEqual(7, 0)
                 Do While status = 0
 
                     ' The walk leaves the period once a record has a higher period or another
@@ -82,7 +82,7 @@ Module RecordScanner
 
                         End If
                     End If
-                    status = dataFile.GetNext(CShort(7), CShort(0))
+                    status = dataFile.GetNext(7, 0)
 
                 Loop
 

@@ -586,7 +586,7 @@ Module ReportGenerator
     status = lookup.Open(RecordStore.DataPath & "gap", -2)
     If status = 0 Then
       view.Load(lookup.FileHandle)
-      lookup.SetKey(CShort(1), CShort(0))
+      lookup.SetKey(CShort(1), 0)
       status = lookup.GetEqual(1, 0)
       If status = 0 Then
         LookupName = view.GetTitle(nameIndex)

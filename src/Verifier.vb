@@ -30,14 +30,14 @@ Module Verifier
         lastId = 0
         report = Nothing
 
-        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
+        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), 0)
         If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
             Throw New System.ApplicationException(StringTable.GetString(1208420296) + CStr(status))
         End If
 
-        status = historyFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.HistoryFile(), CShort(0))
+        status = historyFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.HistoryFile(), 0)
         If status <> statusCodes.StatusOk() Then
             'Error
 
@@ -76,12 +76,12 @@ Module Verifier
 
         'Position to the first record
 
-        status = historyFile.GetFirst(CShort(0), CShort(0))
+        status = historyFile.GetFirst(0, 0)
 
 
         ' The last balance-info row seeds lastId, and each inserted row takes the next number; a
         ' last value of 57 gives new rows 58, 59 and so on.
-        balanceFile.GetLast(CShort(0), CShort(0))
+        balanceFile.GetLast(0, 0)
 
         lastId = balanceRecord.Start
 
@@ -95,9 +95,9 @@ Module Verifier
                 '*************************************************************
                 ' Search if open or payment info is in history
                 '***************************************************************
-                balanceFile.SetKey(historyRecord.Priority(), CShort(0))
-                balanceFile.SetKey(0, CShort(4))
-                status = balanceFile.GetEqual(CShort(2), CShort(0))
+                balanceFile.SetKey(historyRecord.Priority(), 0)
+                balanceFile.SetKey(0, 4)
+                status = balanceFile.GetEqual(2, 0)
 
                 ' Any status other than OK counts as a missing row, not only not-found.
                 If status <> statusCodes.StatusOk() Then
@@ -136,7 +136,7 @@ Module Verifier
                         balanceRecord.[Step] = 0
                         balanceRecord.Footer = balanceFile.GetStamp()
                         ' Inserts through key 2, the same key used for the lookup.
-                        status = balanceFile.Insert(CShort(2))
+                        status = balanceFile.Insert(2)
 
 
                         If status <> statusCodes.StatusOk() Then
@@ -149,7 +149,7 @@ Module Verifier
                 End If
 
             End If
-            status = historyFile.GetNext(CShort(0), CShort(0))
+            status = historyFile.GetNext(0, 0)
         Loop
 
         '*****************************************************
@@ -211,7 +211,7 @@ Module Verifier
         fixedCount = 0
         lastId = 0
 
-        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), CShort(0))
+        status = balanceFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.BalanceInfoFile(), 0)
         If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile = Nothing
@@ -219,7 +219,7 @@ Module Verifier
         End If
 
         ' Open File
-        status = paymentFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), CShort(0))
+        status = paymentFile.Open(RecordStore.DataPath & StringTable.GetString(1208429051) & fileNames.PaymentFile(), 0)
         If status <> statusCodes.StatusOk() Then
             'Error
             balanceFile.Close()
@@ -237,8 +237,8 @@ Module Verifier
 
         'Position to the first record
 
-        status = paymentFile.GetFirst(CShort(0), CShort(0))
-        balanceFile.GetLast(CShort(0), CShort(0))
+        status = paymentFile.GetFirst(0, 0)
+        balanceFile.GetLast(0, 0)
 
         lastId = balanceRecord.Start
 
@@ -251,10 +251,10 @@ Module Verifier
                 '*************************************************************
                 ' Search if open or payment info is in history
                 '***************************************************************
-                balanceFile.SetKey(paymentRecord.Number(), CShort(0))
-                balanceFile.SetKey(0, CShort(4))
+                balanceFile.SetKey(paymentRecord.Number(), 0)
+                balanceFile.SetKey(0, 4)
                 ' Key 1 here, where VerifyRecords uses key 2.
-                status = balanceFile.GetEqual(CShort(1), CShort(0))
+                status = balanceFile.GetEqual(1, 0)
 
                 If status <> statusCodes.StatusOk() Then
 
@@ -283,7 +283,7 @@ Module Verifier
                         balanceRecord.[Step] = paymentRecord.Number()
 
                         balanceRecord.Footer = balanceFile.GetStamp()
-                        status = balanceFile.Insert(CShort(1))
+                        status = balanceFile.Insert(1)
                         If status <> statusCodes.StatusOk() Then
                             errorCount += 1
                         End If
@@ -291,7 +291,7 @@ Module Verifier
                     fixedCount += 1
                 End If
             End If
-            status = paymentFile.GetNext(CShort(0), CShort(0))
+            status = paymentFile.GetNext(0, 0)
         Loop
 
         ' Close Files
